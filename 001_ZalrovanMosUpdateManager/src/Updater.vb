@@ -1,0 +1,4 @@
+Imports System.Net.Cache
+
+Public Class Updater
+End Class

@@ -1,0 +1,56 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class AttentionForm
+    Inherits System.Windows.Forms.Form
+
+    'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Windows フォーム デザイナーで必要です。
+    Private components As System.ComponentModel.IContainer
+
+    'メモ: 以下のプロシージャは Windows フォーム デザイナーで必要です。
+    'Windows フォーム デザイナーを使用して変更できます。  
+    'コード エディターを使って変更しないでください。
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(AttentionForm))
+        Me.AttentionWebBrowser = New System.Windows.Forms.WebBrowser()
+        Me.SuspendLayout()
+        '
+        'AttentionWebBrowser
+        '
+        Me.AttentionWebBrowser.AllowWebBrowserDrop = False
+        Me.AttentionWebBrowser.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.AttentionWebBrowser.IsWebBrowserContextMenuEnabled = False
+        Me.AttentionWebBrowser.Location = New System.Drawing.Point(0, 0)
+        Me.AttentionWebBrowser.MinimumSize = New System.Drawing.Size(20, 20)
+        Me.AttentionWebBrowser.Name = "AttentionWebBrowser"
+        Me.AttentionWebBrowser.Size = New System.Drawing.Size(839, 661)
+        Me.AttentionWebBrowser.TabIndex = 5
+        Me.AttentionWebBrowser.WebBrowserShortcutsEnabled = False
+        '
+        'AttentionForm
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(839, 661)
+        Me.Controls.Add(Me.AttentionWebBrowser)
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MinimizeBox = False
+        Me.Name = "AttentionForm"
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.Text = "利用上の注意点"
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents AttentionWebBrowser As System.Windows.Forms.WebBrowser
+End Class

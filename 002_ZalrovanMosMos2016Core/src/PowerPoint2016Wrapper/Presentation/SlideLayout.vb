@@ -1,0 +1,19 @@
+Imports DocumentFormat.OpenXml.Packaging
+
+Namespace PowerPoint2016Wrapper.Presentation
+    Public Class SlideLayout
+        Inherits Wrapper(Of DocumentFormat.OpenXml.Presentation.SlideLayout)
+
+        Public Sub New(document As PresentationDocument, source As DocumentFormat.OpenXml.Presentation.SlideLayout)
+            MyBase.New(document, source)
+        End Sub
+
+        Public ReadOnly Property Name As String
+            Get
+                ' Expects the layout's p:cSld to carry a name attribute. Value is read without a
+                ' Nothing check.
+                Return Source.CommonSlideData.Name.Value
+            End Get
+        End Property
+    End Class
+End Namespace

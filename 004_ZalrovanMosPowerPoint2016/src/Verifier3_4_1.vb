@@ -1,0 +1,99 @@
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports Diagram = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Diagram
+Imports DocA = DocumentFormat.OpenXml.Drawing
+Imports DocAD = DocumentFormat.OpenXml.Drawing.Diagrams
+Imports DocX = DocumentFormat.OpenXml.Presentation
+
+Public Class Verifier3_4_1
+    Inherits AbstractPresentationDocumentVerifier
+
+    Private Const MeanSlide5Title As String = "ことわざとは" '5
+    Private Const MeanSlide7Title As String = "雨降って地固まる" '7
+
+    Private Const Slide7ShapeName As String = "テキスト ボックス 7"
+
+    Protected Overrides Function VerifyInner() As Boolean
+        ' 引き取り手順3： スライド5内のスマートアート グラフィック図形内のテキストが、回答ファイルと一致していることを確認
+        Dim wSlide = Me.WorkDocument.Slides.GetBySlideTitle(MeanSlide5Title)
+        Dim aSlide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanSlide5Title)
+
+        Dim wGrf = wSlide.GraphicFrames.FirstOrDefault
+        If wGrf Is Nothing Then Return False
+        Dim aGrf = aSlide.GraphicFrames.FirstOrDefault
+
+        Dim wGr = wGrf.Graphic
+        Dim aGr = aGrf.Graphic
+
+        Dim wGrD = wGr.GraphicData
+        Dim aGrD = aGr.GraphicData
+
+        Dim wRelIds As Diagram.RelationshipIds = wGrD.RelationshipIds
+        Dim aRelIds As Diagram.RelationshipIds = aGrD.RelationshipIds
+
+        If wRelIds.DataModel Is Nothing OrElse wRelIds.DataModel.PointList Is Nothing Then Return False
+        Dim wPoints = wRelIds.DataModel.PointList
+
+        ' The work diagram must contain a point of type Document that carries a property set,
+        ' or the check fails before any text is compared.
+        Dim wfirstPoint = wPoints.Where(Function(p) p.Type = DocAD.PointValues.Document).FirstOrDefault
+        If wfirstPoint Is Nothing Then Return False
+
+        If wfirstPoint.PropertySet Is Nothing Then Return False
+
+        Dim wPointList = wRelIds.DataModel.PointList
+        Dim aPointList = aRelIds.DataModel.PointList
+        ' Points are paired by position with the answer's points, so both lists must have the
+        ' same length.
+        If Not wPointList.Count = aPointList.Count Then Return False
+
+        '対象TextBoxの要素追加確認
+        For i = 0 To wPointList.Count - 1
+            Dim w = wPointList(i).Source
+            Dim ans = aPointList(i).Source
+
+            'テキスト確認
+            Dim eRs = w.Descendants(Of DocA.Run)()
+            Dim wRs = ans.Descendants(Of DocA.Run)()
+
+            Dim eCount = eRs.Count
+            Dim wCount = wRs.Count
+
+            ' Runs inside each point are also paired by index, so an extra or split run fails
+            ' even when the joined text matches.
+            If Not eCount = wCount Then Return False
+            For j = 0 To eCount - 1
+
+                '書式設定が一致する想定
+                Dim wR = eRs(j)
+                Dim ansR = wRs(j)
+
+                'スペルチェック
+                Dim wRss = wR.Descendants(Of DocA.RunProperties)()
+                ' A run flagged with a spelling error fails the check even when its text
+                ' matches the answer.
+                If wRss.FirstOrDefault(Function(rp) rp.SpellingError IsNot Nothing AndAlso rp.SpellingError.Value) IsNot Nothing Then Return False
+
+                Dim eT = wR.InnerText
+                Dim wT = ansR.InnerText
+                ' Run text is compared by exact ordinal equality.
+                If Not eT.Equals(wT) Then Return False
+            Next
+        Next
+
+        ' 引き取り手順5： スライド7内の図形「テキスト ボックス 7」というテキストがアニメーション再生されることを確認
+        Dim s7W = Me.WorkDocument.Slides.GetBySlideTitle(MeanSlide7Title)
+        If s7W Is Nothing Then Return False
+
+        Dim s7A = Me.AnswerDocument.Slides.GetBySlideTitle(MeanSlide7Title)
+        ' The text box is found by name on both slides, and its text must match the answer's
+        ' box of the same name.
+        Dim tb7W = s7W.ShapeTree.GetShapeByName(Slide7ShapeName)
+        If tb7W Is Nothing Then Return False
+
+        Dim tb7A = s7A.ShapeTree.GetShapeByName(Slide7ShapeName)
+        If Not tb7W.Text.Equals(tb7A.Text) Then Return False
+
+        Return True
+    End Function
+End Class

@@ -1,0 +1,57 @@
+Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.OpenXml.Office.Drawing
+
+''' <summary>
+'''  3.2.4 表を挿入できる
+''' </summary>
+Public Class Verifier3_2_4
+
+    Inherits AbstractPresentationDocumentVerifier
+
+    Const MeanTitleText As String = "活き活きパソコン倶楽部の特徴"
+    Protected Overrides Function VerifyInner() As Boolean
+
+        Dim workSlide As PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        Dim originalSlide As PowerPoint2016Wrapper.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
+
+        ' Frame counts must match before the first frame of each slide is read.
+        If workSlide.GraphicFrames.Count <> originalSlide.GraphicFrames.Count Then Return False
+
+
+        ' Only the first graphic frame is compared, through the drawing its graphic data
+        ' points to.
+        Dim workSld As PowerPoint2016Wrapper.Drawing.ShapeTree = workSlide.GraphicFrames.FirstOrDefault().Graphic.GraphicData.RelationshipIds.Drawing.ShapeTree
+        Dim originalSld As PowerPoint2016Wrapper.Drawing.ShapeTree = originalSlide.GraphicFrames.FirstOrDefault().Graphic.GraphicData.RelationshipIds.Drawing.ShapeTree
+
+        ' Equal counts let the loop pair shapes by index, so shape order must match the
+        ' answer.
+        If workSld.Shapes.Count <> originalSld.Shapes.Count Then Return False
+
+        Dim workShp As Shape
+        Dim originalShp As Shape
+
+        For i = 0 To workSld.Shapes.Count - 1
+            workShp = workSld.Shapes(i)
+            originalShp = originalSld.Shapes(i)
+
+            '作業結果と正解の形状を比較する（プリセット列挙型の値で比較する）
+            If workShp.ShapeProperties.PresetGeometry.Preset <> originalShp.ShapeProperties.PresetGeometry.Preset Then
+                Return False
+            End If
+
+            ' Text is checked only where the answer shape has a text body, with an exact,
+            ' case-sensitive comparison.
+            If originalShp.TextBody IsNot Nothing Then
+                If Not String.Equals(workShp.Text, originalShp.Text) Then
+                    Return False
+                End If
+
+            End If
+        Next
+
+        Return True
+
+    End Function
+
+
+End Class
