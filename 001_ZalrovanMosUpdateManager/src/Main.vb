@@ -63,6 +63,7 @@ Public Class Main
             Dim tempPath As New DirectoryInfo(Path.Combine(workPath.FullName, "UpdateTemp"))
             If Not tempPath.Exists Then
                 tempPath.Create()
+                tempPath.Refresh()
                 Application.DoEvents()
             End If
 

@@ -1,0 +1,63 @@
+Imports System.IO
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Paths of the built programs and small process helpers shared by the tests.
+Public Module TestSupport
+    Public ReadOnly Property OutputFolder As String = Path.GetDirectoryName(New Uri(GetType(TestSupport).Assembly.CodeBase).LocalPath)
+
+    Public ReadOnly Property Configuration As String = New DirectoryInfo(OutputFolder).Name
+
+    Public ReadOnly Property RepositoryRoot As String = New DirectoryInfo(OutputFolder).Parent.Parent.Parent.FullName
+
+    ' The output folder of a project's build, e.g. BuildOutput("001_ZalrovanMosUpdateManager/src").
+    Public Function BuildOutput(projectFolder As String) As String
+        Return Path.Combine(RepositoryRoot, projectFolder, "bin", Configuration)
+    End Function
+
+    Public Function NewTempFolder() As DirectoryInfo
+        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "zmt-" & Guid.NewGuid().ToString("N")))
+    End Function
+
+    Public Function Run(fileName As String, arguments As String, Optional environment As Dictionary(Of String, String) = Nothing) As Process
+        Dim info As New ProcessStartInfo(fileName, arguments) With {.UseShellExecute = False}
+        If environment IsNot Nothing Then
+            For Each pair In environment
+                info.EnvironmentVariables(pair.Key) = pair.Value
+            Next
+        End If
+        Return Process.Start(info)
+    End Function
+
+    Public Function RunToEnd(fileName As String, arguments As String) As String
+        Dim info As New ProcessStartInfo(fileName, arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p = Process.Start(info)
+            Dim output As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return output
+        End Using
+    End Function
+
+    ' Waits until the condition holds or the time is up; returns whether it held.
+    Public Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 60) As Boolean
+        Dim limit As Date = Date.Now.AddSeconds(seconds)
+        While Date.Now < limit
+            If condition() Then Return True
+            Threading.Thread.Sleep(250)
+        End While
+        Return condition()
+    End Function
+
+    ' Clicks a point of the first top-level window whose title holds the text, as a user would (xdotool).
+    Public Sub ClickWindow(titlePart As String, fromRight As Integer, fromBottom As Integer)
+        Dim window As String = Nothing
+        Assert.True(WaitFor(Function()
+                                window = RunToEnd("xdotool", $"search --name ""{titlePart}""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault()
+                                Return window IsNot Nothing
+                            End Function), "no window titled " & titlePart)
+        Dim geometry As String() = RunToEnd("xdotool", "getwindowgeometry --shell " & window).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Dim width As Integer = CInt(geometry.First(Function(l) l.StartsWith("WIDTH=")).Substring(6))
+        Dim height As Integer = CInt(geometry.First(Function(l) l.StartsWith("HEIGHT=")).Substring(7))
+        RunToEnd("xdotool", $"mousemove --window {window} {width - fromRight} {height - fromBottom} click 1")
+    End Sub
+End Module
