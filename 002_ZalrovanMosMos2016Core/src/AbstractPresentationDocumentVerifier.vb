@@ -87,7 +87,7 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Protected ReadOnly Property AnswerDocumentForPractice As PresentationDocument
+    Protected Shadows ReadOnly Property AnswerDocumentForPractice As PresentationDocument
         Get
             Return MyBase.AnswerDocumentForPractice
         End Get
@@ -95,7 +95,7 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
 #End Region
 
 #Region "Office"
-    Protected ReadOnly Property WorkOfficeManager As PowerPoint16Manager
+    Protected Shadows ReadOnly Property WorkOfficeManager As PowerPoint16Manager
         Get
             Return MyBase.WorkOfficeManager
         End Get

@@ -358,7 +358,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
     ''' <param name="address">Rangeで設定されたアドレス "A1:B2"など</param>
     ''' <param name="expectedExpressionList">条件付き書式の記載を確認したい場合設定する</param>
     ''' <returns>一致する場合、true.</returns>
-    Protected Function IsSameConditionalFormatting(sheetIndex As Integer, address As String, Optional expectedExpressionList As List(Of String) = Nothing) As Boolean
+    Protected Overloads Function IsSameConditionalFormatting(sheetIndex As Integer, address As String, Optional expectedExpressionList As List(Of String) = Nothing) As Boolean
         ' The work sheet index is also passed as the answer sheet index, so both books are
         ' read at the same sheet position.
         Return IsSameConditionalFormatting(sheetIndex, address, sheetIndex, expectedExpressionList)

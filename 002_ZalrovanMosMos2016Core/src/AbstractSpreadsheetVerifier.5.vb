@@ -211,6 +211,41 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
         Return True
     End Function
 
+    ''' <summary>
+    ''' 塗りつぶしが等しいかどうか
+    ''' </summary>
+    ''' <param name="work"></param>
+    ''' <param name="answer"></param>
+    ''' <returns></returns>
+    ''' <remarks></remarks>
+    Protected Function IsSameFill(work As Fill, answer As Fill) As Boolean
+        ' If both formats have no fill, that counts as the same fill.
+        If work Is Nothing AndAlso answer Is Nothing Then Return True
+        If IsExistEither(work, answer) Then Return False
+        ' A pattern fill is compared by its pattern type and both of its colours.
+        If IsExistEither(work.PatternFill, answer.PatternFill) Then Return False
+        If work.PatternFill IsNot Nothing Then
+            If Not IsSameVal_OpenXmlSimpleType(work.PatternFill.PatternType, answer.PatternFill.PatternType) Then Return False
+            If Not IsSameFillColor(work.PatternFill.ForegroundColor, answer.PatternFill.ForegroundColor) Then Return False
+            If Not IsSameFillColor(work.PatternFill.BackgroundColor, answer.PatternFill.BackgroundColor) Then Return False
+        End If
+        ' A gradient fill is compared by its whole markup.
+        If IsExistEither(work.GradientFill, answer.GradientFill) Then Return False
+        If work.GradientFill IsNot Nothing AndAlso Not work.GradientFill.OuterXml.Equals(answer.GradientFill.OuterXml) Then Return False
+        Return True
+    End Function
+
+    Private Function IsSameFillColor(work As DocumentFormat.OpenXml.Spreadsheet.ColorType, answer As DocumentFormat.OpenXml.Spreadsheet.ColorType) As Boolean
+        If work Is Nothing AndAlso answer Is Nothing Then Return True
+        If IsExistEither(work, answer) Then Return False
+        ' Theme, tint, RGB and palette index must each match.
+        If Not IsSameVal_OpenXmlSimpleType(work.Theme, answer.Theme) Then Return False
+        If Not IsSameVal_OpenXmlSimpleType(work.Tint, answer.Tint) Then Return False
+        If Not IsSameVal_OpenXmlSimpleType(work.Rgb, answer.Rgb) Then Return False
+        If Not IsSameVal_OpenXmlSimpleType(work.Indexed, answer.Indexed) Then Return False
+        Return True
+    End Function
+
     Protected Function IsSameCellFontItalic(ByVal sheetIndex As Integer, ByVal row As Integer, ByVal columnLetter As String, ByVal answerSheetIndex As Integer) As Boolean
         ' The column letter is converted to a column number, and the numeric overload does the
         ' comparison.

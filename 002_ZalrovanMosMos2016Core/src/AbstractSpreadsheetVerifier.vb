@@ -8,6 +8,16 @@ Imports ClosedXML.Excel
 Partial Public MustInherit Class AbstractSpreadsheetVerifier
 	Inherits AbstractVerifier
 	''' <summary>
+	''' シートインデックスの種類。値はインデックスに足して ClosedXML のワークシート番号（1 から）にするためのずれです。
+	''' </summary>
+	Public Enum SheetIndexType
+		''' <summary>ClosedXML のワークシート番号（1 から）</summary>
+		OfficeDocument = 0
+		''' <summary>OpenXmlDocument のシートインデックス（0 から）</summary>
+		Document = 1
+	End Enum
+
+	''' <summary>
 	''' Overrides for Spreadsheet Document
 	''' </summary>
 	''' <param name="file"></param>
@@ -116,14 +126,14 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
 	''' <value></value>
 	''' <returns></returns>
 	''' <remarks></remarks>
-	Protected ReadOnly Property AnswerDocumentForPractice As SpreadsheetDocument
+	Protected Shadows ReadOnly Property AnswerDocumentForPractice As SpreadsheetDocument
 		Get
 			' This casts the base class's practice answer document to the spreadsheet type.
 			Return CType(MyBase.AnswerDocumentForPractice, SpreadsheetDocument)
 		End Get
 	End Property
 
-	Protected ReadOnly Property WorkOfficeManager As Excel16Manager
+	Protected Shadows ReadOnly Property WorkOfficeManager As Excel16Manager
 		Get
 			' This casts the base class's manager to the Excel-specific type.
 			Return CType(MyBase.WorkOfficeManager, Excel16Manager)
@@ -415,8 +425,8 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
 			Return False
 		End If
 
-		Dim workDocumentValue As String = WorkOfficeDocument.Worksheet(workSheetIndex + sheetIndexType).Cell(row, column).ValueCached
-		Dim answerDocumentValue As String = AnswerOfficeDocument.Worksheet(answerSheetIndex + sheetIndexType).Cell(row, column).ValueCached
+		Dim workDocumentValue As String = WorkOfficeDocument.Worksheet(workSheetIndex + sheetIndexType).Cell(row, column).CachedValue
+		Dim answerDocumentValue As String = AnswerOfficeDocument.Worksheet(answerSheetIndex + sheetIndexType).Cell(row, column).CachedValue
 
 		' A null cached value and an empty one count as equal, so two cells that are both
 		' blank always pass.
@@ -452,7 +462,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
 		End If
 
 		' The ranges are compared by their address text.
-		Return String.Equals(workDocuemtnValue.ToString(), answerDocumentValue.ToString())
+		Return String.Equals(CObj(workDocuemtnValue).ToString(), CObj(answerDocumentValue).ToString())
 	End Function
 
 	''' <summary>

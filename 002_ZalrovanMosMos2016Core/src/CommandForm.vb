@@ -200,10 +200,10 @@ Public Class CommandForm
         ' HWND_NOTOPMOST clears the TopMost flag set by the designer and places the bar above the
         ' other normal windows. The flags keep its size, position and focus unchanged.
         User32APIUtility.SetWindowPos(Me.Handle, User32APIUtility.HWND_NOTOPMOST, 0, 0, 0, 0,
-            User32APIUtility.SetWindowPosFlags.SWP_NOSIZE _
-            Or User32APIUtility.SetWindowPosFlags.SWP_NOMOVE _
-            Or User32APIUtility.SetWindowPosFlags.SWP_NOACTIVATE _
-            Or User32APIUtility.SetWindowPosFlags.SWP_SHOWWINDOW)
+            User32APIUtility.SetWindowPosFlags.NOSIZE _
+            Or User32APIUtility.SetWindowPosFlags.NOMOVE _
+            Or User32APIUtility.SetWindowPosFlags.NOACTIVATE _
+            Or User32APIUtility.SetWindowPosFlags.SHOWWINDOW)
         Application.DoEvents()
         Me.Refresh()
     End Sub

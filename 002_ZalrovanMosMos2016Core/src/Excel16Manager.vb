@@ -1144,12 +1144,12 @@ Partial Public Class Excel16Manager
         End If
 
         Select Case manager.CurrentTestContent.TestMode
-            Case Entity.TestMode.Practice
+            Case TestMode.Practice
                 Dim content As PracticeTestContent = DirectCast(manager.CurrentTestContent, PracticeTestContent)
                 Return content.CurrentTask.ProjectRow.TestRow.Number = testNumber AndAlso _
                         content.CurrentTask.ProjectRow.Number = projectNumber
 
-            Case Entity.TestMode.Real
+            Case TestMode.Real
 
                 Dim content As RealTestContent = DirectCast(manager.CurrentTestContent, RealTestContent)
                 Return content.CurrentProject.TestRow.Number = testNumber AndAlso _

@@ -529,7 +529,7 @@ Public Class MenuForm
     End Sub
 
     Private Sub ShowFront()
-        User32APIUtility.SetWindowPos(Me.Handle, User32APIUtility.HWND_TOP, 0, 0, 0, 0, User32APIUtility.SetWindowPosFlags.TOPMOST)
+        User32APIUtility.SetWindowPos(Me.Handle, User32APIUtility.HWND_TOPMOST, 0, 0, 0, 0, User32APIUtility.SetWindowPosFlags.NOMOVE Or User32APIUtility.SetWindowPosFlags.NOSIZE)
     End Sub
 
     Private Sub ShowWindow()

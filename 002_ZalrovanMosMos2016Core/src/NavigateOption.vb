@@ -3,6 +3,8 @@
 ''' </summary>
 Public Enum NavigateOption
 
+    None = 0
+
     ''' <summary>
     ''' To next command
     ''' </summary>

@@ -52,9 +52,9 @@ Public Class OfficeManagerFactory
     Public Shared Function IsReady(processName As String, Optional isSubApplication As Boolean = False) As Boolean
         If Not IsAlreadyRunOfficeApplication(processName) Then Return True
 
-        ' isSubApplication only switches the messages to the Excel-specific texts; the process
+        ' isSubApplication only switches the messages to the sub-application texts; the process
         ' checked is always processName.
-        If MessageBox.Show(AssemblyUtility.GetMessageText(If(isSubApplication, MessageTypes.MessageIsAlreadyRunExcelApplication, MessageTypes.MessageIsAlreadyRunOfficeApplication)),
+        If MessageBox.Show(AssemblyUtility.GetMessageText(If(isSubApplication, MessageTypes.MessageIsAlreadyRunSubApplication, MessageTypes.MessageIsAlreadyRunOfficeApplication)),
                    Application.ProductName,
                    MessageBoxButtons.YesNo,
                    MessageBoxIcon.Question,
@@ -70,7 +70,7 @@ Public Class OfficeManagerFactory
         End Try
 
         If ret Then
-            MessageBox.Show(AssemblyUtility.GetMessageText(If(isSubApplication, MessageTypes.MessageCouldNotEndExcelApplication, MessageTypes.MessageCouldNotEndOfficeApplication)),
+            MessageBox.Show(AssemblyUtility.GetMessageText(If(isSubApplication, MessageTypes.MessageCouldNotEndSubApplication, MessageTypes.MessageCouldNotEndOfficeApplication)),
                             Application.ProductName,
                             MessageBoxButtons.OK,
                             MessageBoxIcon.Asterisk,

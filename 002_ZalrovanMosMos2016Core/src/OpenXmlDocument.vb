@@ -41,7 +41,7 @@ Public MustInherit Class OpenXmlDocument
 	''' <typeparam name="T">OpenXmlSimpleType派生クラス</typeparam>
 	''' <param name="arg0">比較項目０</param>
 	''' <param name="arg1">比較項目１</param>
-	Protected Function IsSameVal_OpenXmlSimpleType(Of T As OpenXmlSimpleType)(ByVal arg0 As T, ByVal arg1 As T) As Boolean
+	Protected Friend Shared Function IsSameVal_OpenXmlSimpleType(Of T As OpenXmlSimpleType)(ByVal arg0 As T, ByVal arg1 As T) As Boolean
 		' Both missing counts as a match, and only one missing counts as a mismatch.
 		If arg0 Is Nothing AndAlso arg1 Is Nothing Then
 			Return True
@@ -64,7 +64,7 @@ Public MustInherit Class OpenXmlDocument
 	''' <param name="arg1">比較項目１</param>
 	''' <param name="permissibleRange">arg1に対して許可する数値幅</param>
 	''' <returns>arg0とarg1が一致する場合または、arg0の値がarg1±permissibleRangeの範囲内の場合</returns>
-	Protected Function IsSameVal_OpenXmlSimpleType(Of T As OpenXmlSimpleType)(ByVal arg0 As T, ByVal arg1 As T, ByVal permissibleRange As Integer) As Boolean
+	Protected Friend Shared Function IsSameVal_OpenXmlSimpleType(Of T As OpenXmlSimpleType)(ByVal arg0 As T, ByVal arg1 As T, ByVal permissibleRange As Double) As Boolean
 		If arg0 Is Nothing AndAlso arg1 Is Nothing Then
 			Return True
 		End If
@@ -75,14 +75,14 @@ Public MustInherit Class OpenXmlDocument
 			Return True
 		End If
 		Dim isSameVal As Boolean = arg0.InnerText = arg1.InnerText
-		Dim arg0_int As Integer
-		' If either text is not an Int32, the tolerance is ignored and only an exact text
+		Dim arg0_int As Double
+		' If either text is not a number, the tolerance is ignored and only an exact text
 		' match counts.
-		If Not Int32.TryParse(arg0.InnerText, arg0_int) Then
+		If Not Double.TryParse(arg0.InnerText, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, arg0_int) Then
 			Return isSameVal
 		End If
-		Dim arg1_int As Integer
-		If Not Int32.TryParse(arg1.InnerText, arg1_int) Then
+		Dim arg1_int As Double
+		If Not Double.TryParse(arg1.InnerText, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, arg1_int) Then
 			Return isSameVal
 		End If
 		' Both bounds are inclusive: with arg1 = 100 and permissibleRange = 5, arg0 from 95

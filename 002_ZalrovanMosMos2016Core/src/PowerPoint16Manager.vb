@@ -702,7 +702,7 @@ Partial Public Class PowerPoint16Manager
 	''' ウィンドウクラス名とタイトルでモーダル判定を行う
 	''' </summary>
 	''' <returns></returns>
-	Protected Function HasNonModalWindow() As Boolean
+	Protected Overloads Function HasNonModalWindow() As Boolean
 		' A match on any one listed window class is enough. Static lists are built once per
 		' instance.
 		Static WindowClasslist As List(Of String) = New List(Of String) From {

@@ -12,7 +12,7 @@ Public Class PresentationDocument
     Inherits OpenXmlDocument
 
     ''' <summary>pptxファイル</summary>
-    Private ReadOnly _presentation As PowerPoint2016Wrapper.Presentation.Presentation
+    Private ReadOnly _presentation As PowerPoint2016Wrapper.Presentation.PresentationRoot
     ''' <summary>Slides</summary>
     Private ReadOnly _slides As Slides
     ''' <summary>SlideMaster</summary>
@@ -30,7 +30,7 @@ Public Class PresentationDocument
         ' The wrappers receive Me, so they are created only after the base constructor has
         ' run.
         MyBase.New(file)
-        _presentation = New PowerPoint2016Wrapper.Presentation.Presentation(Me)
+        _presentation = New PowerPoint2016Wrapper.Presentation.PresentationRoot(Me)
         _slides = New Slides(Me)
         _slideMasters = New SlideMasters(Me)
         _handoutMasters = New HandoutMasters(Me)
@@ -99,7 +99,7 @@ Public Class PresentationDocument
     End Property
 
     ''' <summary>Presentaion</summary>
-    Public ReadOnly Property Presentation As PowerPoint2016Wrapper.Presentation.Presentation
+    Public ReadOnly Property Presentation As PowerPoint2016Wrapper.Presentation.PresentationRoot
         Get
             Return _presentation
         End Get

@@ -4,6 +4,8 @@ Public Class ResultImagesForm
     ''' <summary>ビジネスロジック</summary>
     Public WithEvents OfficeManager As AbstractOfficeManager
 
+    Public Property TestContent As ITestContent Implements ITileForm.TestContent
+
     Public Sub New()
         InitializeComponent()
         ApplyResources()

@@ -73,6 +73,15 @@ Public Class SectionResultPanel
     End Sub
 
 
+    ''' <summary>
+    ''' 章の「練習する」ボタンが押された時に発生します。
+    ''' </summary>
+    Public Event StudyButtonClicked(sender As Object, e As TestResultDetailPanel.StudyButtonClickEventArgs)
+
+    Private Sub MainSectionPanel_StudyButtonClicked(sender As Object, e As TestResultDetailPanel.StudyButtonClickEventArgs) Handles MainSectionPanel.StudyButtonClicked
+        RaiseEvent StudyButtonClicked(Me, e)
+    End Sub
+
     Private Sub BackButton_Click(sender As Object, e As EventArgs)
         Me.SendToBack()
     End Sub

@@ -68,10 +68,10 @@ Public Class TaskListForm
         User32APIUtility.SetWindowPos(Me.Handle,
                                       User32APIUtility.HWND_TOPMOST,
                                       0, 0, 0, 0,
-                                      User32APIUtility.SetWindowPosFlags.SWP_NOMOVE Or
-                                      User32APIUtility.SetWindowPosFlags.SWP_NOSIZE Or
-                                      User32APIUtility.SetWindowPosFlags.SWP_NOACTIVATE Or
-                                      User32APIUtility.SetWindowPosFlags.SWP_SHOWWINDOW)
+                                      User32APIUtility.SetWindowPosFlags.NOMOVE Or
+                                      User32APIUtility.SetWindowPosFlags.NOSIZE Or
+                                      User32APIUtility.SetWindowPosFlags.NOACTIVATE Or
+                                      User32APIUtility.SetWindowPosFlags.SHOWWINDOW)
     End Sub
 
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)

@@ -758,7 +758,7 @@ Public Class TestManager
 
             ' The question window gets the top 75% of the working area, rounded up, and the
             ' command panel gets the rest. For example, a height of 1040 gives 780 and 260.
-            Dim questionSize As New Size(screenBounds.Width, CInt(Math.Ceiling(screenBounds.Height * 0.75)))
+            Dim questionSize As New Size(screenBounds.Width, CInt(System.Math.Ceiling(screenBounds.Height * 0.75)))
             Dim answerSize As New Size(screenBounds.Width, screenBounds.Height - questionSize.Height)
 
             Application.DoEvents()
@@ -777,7 +777,7 @@ Public Class TestManager
             _currentOfficeManager.Top = CInt(PixelsToTwipsX(location.Y) * 72 / 1440)                'ポイント変換アプリの仕様によって端点の合わせ込み。VB6.0互換
             _currentOfficeManager.Width = CInt(PixelsToTwipsX(screenBounds.Width) * 72 / 1440)      'PV間で幅がズレるため、左上Version Double 72/1440を使用。VB6.0互換
             Dim height = PixelsToTwipsY(questionSize.Height)
-            _currentOfficeManager.Height = CInt(Math.Ceiling(height * 72 / 1440))                   'PV間でサイズがズレるため、左上Version Double 72/1440を使用。VB6.0互換
+            _currentOfficeManager.Height = CInt(System.Math.Ceiling(height * 72 / 1440))                   'PV間でサイズがズレるため、左上Version Double 72/1440を使用。VB6.0互換
 
             ' The Excel window is made 2 points larger each way than the computed size.
             If TypeOf _currentOfficeManager Is Excel16Manager Then

@@ -64,6 +64,13 @@ Public Class TestResultDetailPanel
     End Sub
 
     ''' <summary>
+    ''' セクション分析の「練習する」ボタンが押された場合に発生します。
+    ''' </summary>
+    Private Sub MainSectionResultPanel_StudyButtonClicked(sender As Object, e As StudyButtonClickEventArgs) Handles MainSectionResultPanel.StudyButtonClicked
+        RaiseEvent StudyButton_Clicked(Me, e)
+    End Sub
+
+    ''' <summary>
     ''' ヘッダの「章」ボタンが押された場合に発生します。
     ''' </summary>
     Private Sub MainTestResultHeader_SectionClicked(sender As Object, e As EventArgs) Handles MainTestResultHeader.SectionClicked
@@ -83,7 +90,7 @@ Public Class TestResultDetailPanel
         ' When nothing is wrong, only a message is shown, so the host never gets a Retry request
         ' with an empty list.
         If wrongList.Count = 0 Then
-            MessageBox.Show("不正解の問題はありません。", Common.AssemblyUtility.GetApplicationName(Nothing), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            MessageBox.Show("不正解の問題はありません。", AssemblyUtility.GetApplicationName(Nothing), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             Return
         End If
         RaiseEvent TaskButtonClicked(Me, New TaskButtonClickEventArgs(wrongList, TaskButtonClickType.Retry))

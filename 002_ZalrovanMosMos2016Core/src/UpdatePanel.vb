@@ -34,7 +34,7 @@ Public Class UpdatePanel
         ApplyUpdates(updates)
         ' The shield icon sits at the left of the button, and 10 pixels of extra left padding keep
         ' the text clear of it.
-        Me.InstallButton.Image = User32APIUtility.GetShieldIcon(True).ToBitmap
+        Me.InstallButton.Image = User32APIUtility.GetShieldIcon(True)?.ToBitmap
         Me.InstallButton.ImageAlign = ContentAlignment.MiddleLeft
         Me.InstallButton.Padding = New Padding(Me.InstallButton.Padding.Left + 10,
                                                Me.InstallButton.Padding.Top,

@@ -955,8 +955,8 @@ Public Class Word16Manager
 
         Dim versionInfo As FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(fileInfo.FullName)
 
-        ' True only when the executable's file major version is 15.
-        Return versionInfo.FileMajorPart = 15
+        ' True only when the executable's file major version is 16.
+        Return versionInfo.FileMajorPart = 16
 
     End Function
 #End Region
@@ -1172,7 +1172,7 @@ Public Class Word16Manager
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Protected Function HasNonModalWindow() As Boolean
+    Protected Overloads Function HasNonModalWindow() As Boolean
 
         ' The static lists are built once and reused on later calls. Returns True as soon as
         ' the base overload reports a window for either class name.
@@ -1697,7 +1697,7 @@ Public Class Word16Manager
                     If parameter.CloseDialogType = CloseDialogTypes.SendEnter Then
                         SendKeys.SendWait("{Enter}")
                     Else
-                        User32APIUtility.SendMessage(foundHwnd, User32APIUtility.WM_CLOSE, New System.IntPtr(0), New System.IntPtr(0))
+                        User32APIUtility.SendMessage(foundHwnd, User32APIUtility.WindowsMessageCodes.WM_CLOSE, New System.IntPtr(0), New System.IntPtr(0))
                     End If
 
                     System.Windows.Forms.Application.DoEvents()

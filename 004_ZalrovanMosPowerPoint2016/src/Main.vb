@@ -5,7 +5,7 @@ Imports Zalrovan.Mos.Mos2016.Core
 Public Class Main
   Private Const IsTrial As Boolean = False
   <STAThread>
-  Public Shared Sub bk()
+  Public Shared Sub Main()
     ' Every process with this executable's name counts, this one included, so more than one means
     ' another copy is already running. It exits before any handler or setting is touched.
     If System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess().ProcessName).Length > 1 Then
@@ -35,7 +35,7 @@ Public Class Main
       ' SettingsChanged.
       AddHandler SettingUtility.Instance.ValueChanged, AddressOf SettingsChanged
 
-      Mos2016.Core.Main.Main(My.Application.CommandLineArgs, False, "EXCEL")
+      Mos2016.Core.Main.Run(My.Application.CommandLineArgs, False, "EXCEL")
     Catch ex As Exception
       LogUtility.WriteException(ex, TraceEventType.Critical, "Main Exception")
     Finally

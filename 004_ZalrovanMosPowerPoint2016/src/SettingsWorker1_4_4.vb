@@ -15,7 +15,7 @@ Public Class SettingsWorker1_4_4
 
   Protected Overrides Sub BackupSettingsInner(ByVal mode As AbstractSettingsWorker.RestoreMode)
     ' At the user stage the files are deleted later rather than restored, so no copy is taken.
-    If mode = RestoreMode.AtUser Then
+    If mode = RestoreMode.User Then
       Exit Sub
     End If
     For Each fileName As String In FileNameList
@@ -31,12 +31,12 @@ Public Class SettingsWorker1_4_4
 
   Protected Overrides Sub RestoreSettingsInner(ByVal mode As AbstractSettingsWorker.RestoreMode)
     Select Case mode
-      Case RestoreMode.AtUser
+      Case RestoreMode.User
         ' レッスン終了時に削除
         For Each fileName As String In FileNameList
           Me.DeleteFile(fileName)
         Next
-      Case RestoreMode.AtWork
+      Case RestoreMode.Work
         ' レッスン開始時に復元
         For Each fileName As String In FileNameList
           Me.RestoreFile(fileName)

@@ -14,9 +14,9 @@ Public Class SettingsWorker2_5_7
     Dim registoryInfo = PowerPointRegistry(Of Integer).PowerPointSpellingOptions.GetRegistoryInfo
     Dim currentValues As New Values With {.PowerPointSpellingOptions = registoryInfo.Value}
     Select Case mode
-      Case RestoreMode.AtUser
+      Case RestoreMode.User
         _userValues = currentValues
-      Case RestoreMode.AtWork
+      Case RestoreMode.Work
         _workValues = currentValues
       Case Else
     End Select
@@ -24,9 +24,9 @@ Public Class SettingsWorker2_5_7
 
   Protected Overrides Sub RemoveBackupSettingsInner(ByVal mode As AbstractSettingsWorker.RestoreMode)
     Select Case mode
-      Case RestoreMode.AtUser
+      Case RestoreMode.User
         _userValues = Nothing
-      Case RestoreMode.AtWork
+      Case RestoreMode.Work
         _workValues = Nothing
       Case Else
     End Select
@@ -39,9 +39,9 @@ Public Class SettingsWorker2_5_7
   Protected Overrides Sub RestoreSettingsInner(ByVal mode As AbstractSettingsWorker.RestoreMode)
     Dim backupedValues As Values = Nothing
     Select Case mode
-      Case RestoreMode.AtUser
+      Case RestoreMode.User
         backupedValues = _userValues
-      Case RestoreMode.AtWork
+      Case RestoreMode.Work
         backupedValues = _workValues
       Case Else
     End Select

@@ -13,9 +13,9 @@ Public Class SettingsWorker5_4_3
   Protected Overrides Sub BackupSettingsInner(ByVal mode As AbstractSettingsWorker.RestoreMode)
     Dim values = PowerPointRegistry(Of Generic.Dictionary(Of String, Object)).TaskpaneMRU.GetValuesByRegistry
     Select Case mode
-      Case RestoreMode.AtUser
+      Case RestoreMode.User
         _userValues = values
-      Case RestoreMode.AtWork
+      Case RestoreMode.Work
         _workValues = values
       Case Else
     End Select
@@ -23,9 +23,9 @@ Public Class SettingsWorker5_4_3
 
   Protected Overrides Sub RemoveBackupSettingsInner(ByVal mode As AbstractSettingsWorker.RestoreMode)
     Select Case mode
-      Case RestoreMode.AtUser
+      Case RestoreMode.User
         _userValues = Nothing
-      Case RestoreMode.AtWork
+      Case RestoreMode.Work
         _workValues = Nothing
       Case Else
     End Select
@@ -38,9 +38,9 @@ Public Class SettingsWorker5_4_3
   Protected Overrides Sub RestoreSettingsInner(ByVal mode As AbstractSettingsWorker.RestoreMode)
     Dim backupedValues As Generic.Dictionary(Of String, Object) = Nothing
     Select Case mode
-      Case RestoreMode.AtUser
+      Case RestoreMode.User
         backupedValues = _userValues
-      Case RestoreMode.AtWork
+      Case RestoreMode.Work
         backupedValues = _workValues
       Case Else
     End Select

@@ -47,7 +47,7 @@ Public Class Verifier1_3_4
             If Not DurationTime.Equals(baseTran.Duration) Then Return False
 
             'Base-音声設定タグ
-            Dim workStartSoundAction = baseTran.Source.Descendants(Of Presentation.StartSoundAction)().FirstOrDefault()
+            Dim workStartSoundAction = baseTran.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.StartSoundAction)().FirstOrDefault()
             If workStartSoundAction Is Nothing Then Return False
             If workStartSoundAction.Sound Is Nothing Then Return False
             'CreateWavから作成したファイル名と異なると
@@ -71,7 +71,7 @@ Public Class Verifier1_3_4
             If fallbackTran.Speed <> TransitionSpeedValues.Slow Then Return False
 
             '設定値が異なると
-            Dim fallbackStartSoundAction = fallbackTran.Source.Descendants(Of Presentation.StartSoundAction)().FirstOrDefault()
+            Dim fallbackStartSoundAction = fallbackTran.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.StartSoundAction)().FirstOrDefault()
             If fallbackStartSoundAction Is Nothing Then Return False
             If fallbackStartSoundAction.Sound Is Nothing Then Return False
             If Not fallbackStartSoundAction.Sound.Name.Value.Equals(SoundFileName) Then Return False

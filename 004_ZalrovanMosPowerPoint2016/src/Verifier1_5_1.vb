@@ -46,7 +46,7 @@ Public Class Verifier1_5_1
             ' 再開の設定が「never」でないと
             If .Restart <> TimeNodeRestartValues.Never Then Return False
             ' ｢timing/cTn/nodeType｣の属性値が"tmRoot"でないと
-            If .NodeType <> TimeNodeValues.TmRoot Then Return False
+            If .NodeType <> TimeNodeValues.TmingRoot Then Return False
             ' 子タグ「timing/cTn/childTnLst」がないと
             If .ChildTimeNodeList Is Nothing Then Return False
             ' 子タグchildTnLstの下に「timing/cTn/childTnLst/video」がないと

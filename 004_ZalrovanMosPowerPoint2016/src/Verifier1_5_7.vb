@@ -19,7 +19,7 @@ Public Class Verifier1_5_7
         If Not WorkOfficeManager.LastStatus.PrintOptions.NumberOfCopies = 2 Then
             Return False
         End If
-        If Not WorkOfficeManager.LastStatus.PrintOptions.Collate = PowerPoint16Manager.PpPrintCopiesType.ppPrintCollate Then
+        If Not WorkOfficeManager.LastStatus.PrintOptions.Collate = PowerPoint16Manager.MsoTriState.msoTrue Then
             Return False
         End If
 
@@ -48,7 +48,7 @@ Public Class Verifier1_5_7
         If Not lastStatus.PrintOptions.NumberOfCopies = 2 Then
             Return False
         End If
-        If Not lastStatus.PrintOptions.Collate = PowerPoint16Manager.PpPrintCopiesType.ppPrintCollate Then
+        If Not lastStatus.PrintOptions.Collate = PowerPoint16Manager.MsoTriState.msoTrue Then
             Return False
         End If
 

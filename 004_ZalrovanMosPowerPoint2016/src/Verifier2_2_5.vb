@@ -20,16 +20,16 @@ Public Class Verifier2_2_5
     Private Const TargetText As String = "新年度より開始"
 
     ' 移動位置の許容誤差
-    Private Shared _tolerance As Rectangle
+    Private Shared _tolerance As System.Drawing.Rectangle
 
     ''' <summary>
     ''' Built once and shared by all instances. A default Rectangle is empty, so the first read
     ''' fills it. Width 11436263-6776581 = 4659682, height 6826685-5386192 = 1440493.
     ''' </summary>
-    Private ReadOnly Property Tolerance As Rectangle
+    Private ReadOnly Property Tolerance As System.Drawing.Rectangle
         Get
             If _tolerance.IsEmpty Then
-                _tolerance = Rectangle.FromLTRB(6776581, 5386192, 11436263, 6826685)
+                _tolerance = System.Drawing.Rectangle.FromLTRB(6776581, 5386192, 11436263, 6826685)
             End If
             Return _tolerance
         End Get
@@ -43,7 +43,7 @@ Public Class Verifier2_2_5
             Return False
         End If
 
-        Dim workSlideTree As ShapeTree = workSlide.ShapeTree
+        Dim workSlideTree As Presentation.ShapeTree = workSlide.ShapeTree
 
         ' 指定テキストを持つシェイプを検索
         Dim targetShape As Shape =
@@ -75,7 +75,7 @@ Public Class Verifier2_2_5
             Return False
         End If
 
-        Dim shapeArea As Rectangle =
+        Dim shapeArea As System.Drawing.Rectangle =
             GetShapeRectangle(targetShape.ShapeProperties.Transform2D)
 
         ' The whole shape must lie inside the area. For example, offset (7000000, 5500000)
@@ -88,10 +88,10 @@ Public Class Verifier2_2_5
     End Function
 
     ' 図形の位置と大きさから矩形座標を取得する
-    Private Function GetShapeRectangle(xfrm As Transform2D) As Rectangle
+    Private Function GetShapeRectangle(xfrm As Transform2D) As System.Drawing.Rectangle
         ' Offset and Extents must both be present. CInt throws OverflowException above
         ' 2147483647.
-        Return Rectangle.FromLTRB(CInt(xfrm.Offset.X), CInt(xfrm.Offset.Y),
+        Return System.Drawing.Rectangle.FromLTRB(CInt(xfrm.Offset.X), CInt(xfrm.Offset.Y),
                                   CInt(xfrm.Offset.X + xfrm.Extents.Cx),
                                   CInt(xfrm.Offset.Y + xfrm.Extents.Cy))
     End Function

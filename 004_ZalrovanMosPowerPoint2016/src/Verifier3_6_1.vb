@@ -79,7 +79,7 @@ Public Class Verifier3_6_1
         Dim shapeList As New LinkedList(Of String) '順序指定の都合上LinkedListを選択する
 
         ' Descendants walks in document order, which is the order the main sequence plays in.
-        For Each target As ShapeTarget In mainSequenceCommonTimeNode.Source.Descendants(Of ShapeTarget)
+        For Each target As DocumentFormat.OpenXml.Presentation.ShapeTarget In mainSequenceCommonTimeNode.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget)
 
             If target.ShapeId Is Nothing Then
                 'シェイプ指定がなければ処理をしない

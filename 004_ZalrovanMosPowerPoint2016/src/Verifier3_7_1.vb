@@ -47,7 +47,7 @@ Public Class Verifier3_7_1
         End If
 
         Dim ansPicture As Presentation.Picture = answerSlide.ShapeTree.Pictures.FirstOrDefault()
-        Dim wrkBlipFill As BlipFill = wrkPicture.BlipFill
+        Dim wrkBlipFill As Presentation.BlipFill = wrkPicture.BlipFill
         If wrkBlipFill Is Nothing Then
             Return False
         End If

@@ -16,7 +16,7 @@ Public Class Verifier4_4_2
     ''' </summary>
     ''' <returns></returns>
     Protected Overrides Function VerifyInner() As Boolean
-        If Not WorkOfficeManager.LastStatus.DisplayGridLines = ShowGridLines.True Then
+        If Not WorkOfficeManager.LastStatus.DisplayGridLines = PowerPoint16Manager.MsoTriState.msoTrue Then
             Return False
         End If
 
@@ -71,7 +71,7 @@ Public Class Verifier4_4_2
             Return False
         End If
 
-        If Not status.DisplayGridLines = ShowGridLines.True Then
+        If Not status.DisplayGridLines = PowerPoint16Manager.MsoTriState.msoTrue Then
             Return False
         End If
 

@@ -31,7 +31,7 @@ Public Class Verifier5_5_5
         'コメントマーカーを表示しない
         Dim workLastStatus = WorkOfficeManager.LastStatus
         ' Any value other than msoFalse fails, including msoTrue and the mixed state.
-        If workLastStatus.DisplayComments <> Mos2016.Core.PowerPoint2016Wrapper.OfficeCommons.MsoTriState.msoFalse Then
+        If workLastStatus.DisplayComments <> Mos2016.Core.PowerPoint16Manager.MsoTriState.msoFalse Then
             Return False
         End If
 
@@ -62,7 +62,7 @@ Public Class Verifier5_5_5
         If workLastStatus Is Nothing Then
             Return False
         End If
-        If workLastStatus.DisplayComments <> Mos2016.Core.PowerPoint2016Wrapper.OfficeCommons.MsoTriState.msoFalse Then
+        If workLastStatus.DisplayComments <> Mos2016.Core.PowerPoint16Manager.MsoTriState.msoFalse Then
             Return False
         End If
 

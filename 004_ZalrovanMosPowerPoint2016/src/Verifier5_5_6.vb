@@ -16,7 +16,7 @@ Public Class Verifier5_5_6
         Else
             Return False
         End If
-        If workLastStatus.PrintOptions.OutputType = Mos2016.Core.PowerPoint16Manager.PpPrintOutputType.PrintOutputTwoSlideHandouts Then
+        If workLastStatus.PrintOptions.OutputType = Mos2016.Core.PowerPoint16Manager.PpPrintOutputType.ppPrintOutputTwoSlideHandouts Then
         Else
             Return False
         End If
@@ -48,7 +48,7 @@ Public Class Verifier5_5_6
         Else
             Return False
         End If
-        If workLastStatus.PrintOptions.OutputType = Mos2016.Core.PowerPoint16Manager.PpPrintOutputType.PrintOutputTwoSlideHandouts Then
+        If workLastStatus.PrintOptions.OutputType = Mos2016.Core.PowerPoint16Manager.PpPrintOutputType.ppPrintOutputTwoSlideHandouts Then
         Else
             Return False
         End If

@@ -18,7 +18,7 @@ Public Class Verifier5_6_4
         Dim WorkLastStatusPrintOption As PowerPoint16Manager.PrintOptions = WorkOfficeManager.LastStatus.PrintOptions
         ' The print setting is read from the last recorded status of the candidate's PowerPoint
         ' session and must be notes page output.
-        If Not WorkLastStatusPrintOption.OutputType = PowerPoint16Manager.PpPrintOutputType.NotesPage Then Return False
+        If Not WorkLastStatusPrintOption.OutputType = PowerPoint16Manager.PpPrintOutputType.ppPrintOutputNotesPages Then Return False
 
         'ノートマスタ全スライド共通の変更（プレースホルダのサイズ）
         If Not IsSameNoteMaster() Then Return False
@@ -43,7 +43,7 @@ Public Class Verifier5_6_4
         End If
 
         '印刷設定　ノートページ
-        If (Not status.PrintOptions.OutputType = PowerPoint16Manager.PpPrintOutputType.NotesPage) Then Return False
+        If (Not status.PrintOptions.OutputType = PowerPoint16Manager.PpPrintOutputType.ppPrintOutputNotesPages) Then Return False
 
         'ノートマスタ全スライド共通の変更（プレースホルダのサイズ）
         If Not IsSameNoteMaster() Then Return False

@@ -54,7 +54,7 @@ Public Class Verifier5_7_2
             End If
             ' エフェクトカテゴリー：「開始」
             Dim nodeClass As Integer = workCTn.PresetClass.Value
-            If Not (nodeClass = DocumentFormat.OpenXml.Presentation.PresetClassValues.Entrance) Then
+            If Not (nodeClass = DocumentFormat.OpenXml.Presentation.TimeNodePresetClassValues.Entrance) Then
                 Return False
             End If
             ' エフェクト：「広がる」

@@ -115,7 +115,7 @@ Namespace PowerPoint2016Wrapper.Drawing
     ''' no stops gives an empty list.
     ''' </summary>
     Public Class GradientStopList
-        Inherits ListWrapper(Of DocumentFormat.OpenXml.Drawing.GradientStopList, Drawing.GradientStop)
+        Inherits ListWrapper(Of DocumentFormat.OpenXml.Drawing.GradientStopList, GradientStop)
 
         Public Sub New(document As PresentationDocument, source As DocumentFormat.OpenXml.Drawing.GradientStopList)
             MyBase.New(document, source)

@@ -22,7 +22,7 @@ Namespace PowerPoint2016Wrapper.Presentation
 
 			' HslColor
 			If source.HslColor IsNot Nothing Then
-				_hslColor = New HslColor(document, source.HslColor)
+				_hslColor = New Drawing.HslColor(document, source.HslColor)
 			End If
 
 			' PresetColor
@@ -54,9 +54,9 @@ Namespace PowerPoint2016Wrapper.Presentation
 			End Get
 		End Property
 
-		Private ReadOnly _hslColor As HslColor
+		Private ReadOnly _hslColor As Drawing.HslColor
 
-		Public ReadOnly Property HslColor As HslColor
+		Public ReadOnly Property HslColor As Drawing.HslColor
 			Get
 				Return _hslColor
 			End Get

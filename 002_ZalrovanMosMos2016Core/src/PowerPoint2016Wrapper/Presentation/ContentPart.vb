@@ -47,6 +47,10 @@ Namespace PowerPoint2016Wrapper.Presentation
                     If slide IsNot Nothing Then
                         For Each relation In slide.SlidePart.Parts
                             If String.Equals(Id, relation.RelationshipId) Then
+                                Using reader = System.Xml.XmlReader.Create(relation.OpenXmlPart.GetStream())
+                                    reader.MoveToContent()
+                                    _ink = New Ink(Document, New DocumentFormat.OpenXml.InkML.Ink(reader.ReadOuterXml()))
+                                End Using
                                 Exit For
                             End If
                         Next

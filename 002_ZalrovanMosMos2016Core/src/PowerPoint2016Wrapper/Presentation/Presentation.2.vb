@@ -141,11 +141,11 @@ Namespace PowerPoint2016Wrapper.Presentation
       MyBase.New(document, source)
     End Sub
 
-    Public ReadOnly Property Direction As EnumValue(Of SP.TransitionSlideDirectionValues)
+    Public ReadOnly Property Direction As DocumentFormat.OpenXml.EnumValue(Of SP.TransitionSlideDirectionValues)
       Get
         ' WipeTransition derives from the side-direction base type in the SDK, so the cast always
         ' succeeds. The dir attribute is read with no fallback value.
-        Return CType(DirectCast(Source, SP.SideDirectionTransitionType).Direction.Value, EnumValue(Of SP.TransitionSlideDirectionValues))
+        Return CType(DirectCast(Source, SP.SideDirectionTransitionType).Direction.Value, DocumentFormat.OpenXml.EnumValue(Of SP.TransitionSlideDirectionValues))
       End Get
     End Property
   End Class
@@ -232,14 +232,14 @@ Namespace PowerPoint2016Wrapper.Presentation
 
     Private ReadOnly _text As String
     ''' <summary>
-    ''' The text is captured at construction, so later edits to the element are not seen through tw.
+    ''' The text is captured at construction, so later edits to the element are not seen through Text.
     ''' </summary>
     Public Sub New(document As PresentationDocument, source As SP.Text)
       MyBase.New(document, source)
       _text = source.Text
     End Sub
 
-    Public ReadOnly Property tw As String
+    Public ReadOnly Property Text As String
       Get
         Return _text
       End Get

@@ -6,7 +6,7 @@ Namespace PowerPoint2016Wrapper.Presentation
     ''' Entry point over the presentation part. Lists and wrappers are built on first access and
     ''' then cached, so later edits to the document do not show up in them.
     ''' </summary>
-    Public Class Presentation
+    Public Class PresentationRoot
         Private ReadOnly _parent As PresentationDocument
         Private _slideIdList As Dictionary(Of String, UInt32)
         Private _slideMasterIdList As Dictionary(Of String, UInt32)
