@@ -52,7 +52,7 @@ Public Module TestSupport
     Public Sub ClickWindow(titlePart As String, fromRight As Integer, fromBottom As Integer)
         Dim window As String = Nothing
         Assert.True(WaitFor(Function()
-                                window = RunToEnd("xdotool", $"search --name ""{titlePart}""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault()
+                                window = RunToEnd("xdotool", "search --onlyvisible --name .").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault(Function(w) RunToEnd("xdotool", "getwindowname " & w).Contains(titlePart))
                                 Return window IsNot Nothing
                             End Function), "no window titled " & titlePart)
         Dim geometry As String() = RunToEnd("xdotool", "getwindowgeometry --shell " & window).Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)

@@ -37,7 +37,7 @@ Public Class UpdateManagerTests
 
         Dim app As DirectoryInfo = StartUpdate(New Uri(zipPath).AbsoluteUri, folder)
         Assert.True(WaitFor(Function() LogHas(folder, "UpdateTemp を削除しました")))
-        ClickWindow("MOS", 101, 30)
+        ClickWindow("更新プログラムの適用中", 101, 30)
 
         Dim restarted As String = Path.Combine(app.FullName, "restarted.txt")
         Assert.True(WaitFor(Function() File.Exists(restarted)))
@@ -52,7 +52,7 @@ Public Class UpdateManagerTests
         Dim folder As DirectoryInfo = NewTempFolder()
         Dim app As DirectoryInfo = StartUpdate(New Uri(Path.Combine(folder.FullName, "missing.zip")).AbsoluteUri, folder)
         Assert.True(WaitFor(Function() LogHas(folder, "ダウンロードに失敗しました")))
-        ClickWindow("MOS", 101, 30)
+        ClickWindow("更新プログラムの適用中", 101, 30)
 
         Dim restarted As String = Path.Combine(app.FullName, "restarted.txt")
         Assert.True(WaitFor(Function() File.Exists(restarted)))

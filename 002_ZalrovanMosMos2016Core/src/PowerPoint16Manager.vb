@@ -1032,6 +1032,7 @@ Partial Public Class PowerPoint16Manager
 			Me.PrintInBackground = source.PrintInBackground
 			Me.sectionIndex = source.SectionIndex
 			Me.SlideShowName = source.SlideShowName
+			Me.RangeType = source.RangeType
 			Me.PrintRanges = New PrintRanges(source.Ranges)
 		End Sub
 		Public ReadOnly ActivePrinter As String
@@ -1049,6 +1050,7 @@ Partial Public Class PowerPoint16Manager
 		Public ReadOnly PrintInBackground As MsoTriState
 		Public ReadOnly sectionIndex As Integer
 		Public ReadOnly SlideShowName As String
+		Public ReadOnly RangeType As PpPrintRangeType
 		Public ReadOnly PrintRanges As PrintRanges
 	End Class
 
@@ -1105,6 +1107,12 @@ Partial Public Class PowerPoint16Manager
 		ppPrintOutputSlides = 1
 		ppPrintOutputThreeSlideHandouts = 3
 		ppPrintOutputTwoSlideHandouts = 2
+	End Enum
+
+	'PpPrintRangeType
+	Public Enum PpPrintRangeType
+		ppPrintAll = 1
+		ppPrintSlideRange = 4
 	End Enum
 #End Region
 

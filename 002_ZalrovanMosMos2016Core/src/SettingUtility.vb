@@ -69,6 +69,19 @@ Public Class SettingUtility
         End Set
     End Property
 
+    ''' <summary>
+    ''' The program's UseStoreApp setting, copied in at startup; like SettingsButton_Visible, it raises no ValueChanged.
+    ''' </summary>
+    Private _useStoreApp As Boolean
+    Public Property UseStoreApp As Boolean
+        Get
+            Return _useStoreApp
+        End Get
+        Set(value As Boolean)
+            _useStoreApp = value
+        End Set
+    End Property
+
     Private _thumbnailNumberMode As ThumbnailNumberModes = ThumbnailNumberModes.Large
     Public Property ThumbnailNumberMode As ThumbnailNumberModes
         Get

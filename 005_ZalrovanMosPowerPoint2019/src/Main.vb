@@ -1,5 +1,5 @@
-Imports Zalrovan.Mos.Mos2019
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016
+Imports Zalrovan.Mos.Mos2016.Core
 Imports System.IO
 Imports System.Threading
 
@@ -49,7 +49,7 @@ Public Class Main
                 AddHandler SettingUtility.Instance.ValueChanged, AddressOf SettingsChanged
                 ' Blocks until the engine returns; the Finally block then quits the Office
                 ' applications.
-                Core.Main.Main(My.Application.CommandLineArgs, False, "EXCEL")
+                Core.Main.Run(My.Application.CommandLineArgs, False, "EXCEL")
 
             Catch ex As Exception
                 LogUtility.WriteException(ex, TraceEventType.Critical, "Main Exception")

@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 Public Class SettingsWorker1_2_5
     Inherits AbstractSettingsWorker
@@ -11,21 +11,21 @@ Public Class SettingsWorker1_2_5
 
 #Region "継承メソッド"
     Protected Overrides Sub BackupSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
-        ' Read in every mode; the value is kept only for StoreUser or StoreWork.
+        ' Read in every mode; the value is kept only for User or Work.
         Dim textValues As Dictionary(Of String, Object) = PowerPointRegistry(Of Dictionary(Of String, Object)).TaskpaneMRU.GetValuesByRegistry()
         Select Case mode
-            Case RestoreMode.StoreUser
+            Case RestoreMode.User
                 _userValues = textValues
-            Case RestoreMode.StoreWork
+            Case RestoreMode.Work
                 _workValues = textValues
         End Select
     End Sub
 
     Protected Overrides Sub RemoveBackupSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
         Select Case mode
-            Case RestoreMode.StoreUser
+            Case RestoreMode.User
                 _userValues = Nothing
-            Case RestoreMode.StoreWork
+            Case RestoreMode.Work
                 _workValues = Nothing
         End Select
     End Sub
@@ -39,9 +39,9 @@ Public Class SettingsWorker1_2_5
         ' Stays Nothing for any mode the Select does not match.
         Dim textValues As Dictionary(Of String, Object) = Nothing
         Select Case mode
-            Case RestoreMode.StoreUser
+            Case RestoreMode.User
                 textValues = _userValues
-            Case RestoreMode.StoreWork
+            Case RestoreMode.Work
                 textValues = _workValues
         End Select
         ' Passes Nothing if no backup was taken for this mode or it has already been removed.

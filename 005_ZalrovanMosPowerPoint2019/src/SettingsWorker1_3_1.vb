@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 Public Class SettingsWorker1_3_1
     Inherits AbstractSettingsWorker
@@ -12,7 +12,7 @@ Public Class SettingsWorker1_3_1
 #Region "継承メソッド"
     Protected Overrides Sub BackupSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
         ' Only the user's own values are captured. The work state is never saved.
-        If mode <> RestoreMode.StoreUser Then
+        If mode <> RestoreMode.User Then
             'ユーザーのレジストリにのみ変更を加える
             Return
         End If
@@ -22,11 +22,11 @@ Public Class SettingsWorker1_3_1
 
 
     Protected Overrides Sub RestoreSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
-        If mode <> RestoreMode.StoreUser Then
+        If mode <> RestoreMode.User Then
             'ユーザーのレジストリにのみ変更を加える
             Return
         End If
-        ' Writes back the last StoreUser snapshot, or Nothing once that snapshot has been removed.
+        ' Writes back the last User snapshot, or Nothing once that snapshot has been removed.
         PowerPointRegistry(Of Integer).DrawInkTab.SetRegistoryInfo(_drawInkTabValues)
         PowerPointRegistry(Of String()).InkToolboxPens.SetRegistoryInfo(_inkToolboxPens)
     End Sub
@@ -37,7 +37,7 @@ Public Class SettingsWorker1_3_1
     End Sub
 
     Protected Overrides Sub RemoveBackupSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
-        If mode <> RestoreMode.StoreUser Then
+        If mode <> RestoreMode.User Then
             'ユーザーのレジストリにのみ変更を加える
             Return
         End If

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.IO.Compression
-Imports Zalrovan.Mos.Mos2019
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016
+Imports Zalrovan.Mos.Mos2016.Core
 
 ''' <summary>
 ''' Backs up and restores the practice files in the user's Documents folder by base name, with any
@@ -23,8 +23,8 @@ Public Class SettingsWorker4_6_1
 
 #Region "継承メソッド"
     Protected Overrides Sub BackupSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
-        ' StoreUser takes no backup. On restore, StoreUser deletes the matching files instead.
-        If mode = RestoreMode.StoreUser Then
+        ' User takes no backup. On restore, User deletes the matching files instead.
+        If mode = RestoreMode.User Then
             Return
         End If
         For Each fn In FileNameList
@@ -44,11 +44,11 @@ Public Class SettingsWorker4_6_1
         Select Case mode
             ' Clears the task's leftover files from Documents so the user's folder holds none of
             ' them.
-            Case RestoreMode.StoreUser
+            Case RestoreMode.User
                 For Each fn In FileNameList
                     DeleteFile(fn)
                 Next
-            Case RestoreMode.StoreWork
+            Case RestoreMode.Work
                 For Each fn In FileNameList
                     RestoreFile(fn)
                 Next

@@ -1,18 +1,18 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 Public Class SettingsWorker5_1_5
     Inherits AbstractSettingsWorker
 
     ''' <summary>
     ''' Shared, so every instance sees the same snapshot, and a restore uses whatever the last
-    ''' StoreUser backup captured.
+    ''' User backup captured.
     ''' </summary>
     Private Shared _drawInkTabValues As RegistoryInfo(Of Integer)
     Private Shared _inkToolboxPens As RegistoryInfo(Of String())
 
 #Region "継承メソッド"
     Protected Overrides Sub BackupSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
-        If mode <> RestoreMode.StoreUser Then
+        If mode <> RestoreMode.User Then
             'ユーザーのレジストリにのみ変更を加える
             Return
         End If
@@ -22,7 +22,7 @@ Public Class SettingsWorker5_1_5
 
 
     Protected Overrides Sub RestoreSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
-        If mode <> RestoreMode.StoreUser Then
+        If mode <> RestoreMode.User Then
             'ユーザーのレジストリにのみ変更を加える
             Return
         End If
@@ -39,7 +39,7 @@ Public Class SettingsWorker5_1_5
     End Sub
 
     Protected Overrides Sub RemoveBackupSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
-        If mode <> RestoreMode.StoreUser Then
+        If mode <> RestoreMode.User Then
             'ユーザーのレジストリにのみ変更を加える
             Return
         End If

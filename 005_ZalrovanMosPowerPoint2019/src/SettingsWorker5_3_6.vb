@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 Public Class SettingsWorker5_3_6
     Inherits AbstractSettingsWorker
@@ -14,18 +14,18 @@ Public Class SettingsWorker5_3_6
         ' The registry is read in every mode, including modes that no Case below stores.
         Dim textValues As Dictionary(Of String, Object) = PowerPointRegistry(Of Dictionary(Of String, Object)).TaskpaneMRU.GetValuesByRegistry()
         Select Case mode
-            Case RestoreMode.StoreUser
+            Case RestoreMode.User
                 _userValues = textValues
-            Case RestoreMode.StoreWork
+            Case RestoreMode.Work
                 _workValues = textValues
         End Select
     End Sub
 
     Protected Overrides Sub RemoveBackupSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
         Select Case mode
-            Case RestoreMode.StoreUser
+            Case RestoreMode.User
                 _userValues = Nothing
-            Case RestoreMode.StoreWork
+            Case RestoreMode.Work
                 _workValues = Nothing
         End Select
     End Sub
@@ -36,13 +36,13 @@ Public Class SettingsWorker5_3_6
     End Sub
 
     Protected Overrides Sub RestoreSettingsInner(mode As AbstractSettingsWorker.RestoreMode)
-        ' For any mode other than StoreUser or StoreWork, this stays Nothing and Nothing is
+        ' For any mode other than User or Work, this stays Nothing and Nothing is
         ' written.
         Dim textValues As Dictionary(Of String, Object) = Nothing
         Select Case mode
-            Case RestoreMode.StoreUser
+            Case RestoreMode.User
                 textValues = _userValues
-            Case RestoreMode.StoreWork
+            Case RestoreMode.Work
                 textValues = _workValues
         End Select
         ' If the matching backup was removed or never taken, Nothing is passed.

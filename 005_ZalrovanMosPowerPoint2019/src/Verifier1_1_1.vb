@@ -1,8 +1,8 @@
-Imports Zalrovan.Mos.Mos2019
-Imports Zalrovan.Mos.Mos2019.Core.Excel16Wrapper
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016
+Imports Zalrovan.Mos.Mos2016.Core.Excel16Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
 
 Public Class Verifier1_1_1
     Inherits Core.AbstractPresentationDocumentVerifier

@@ -1,9 +1,9 @@
-Imports Zalrovan.Mos.Mos2019
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Charts
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Charts
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
 Imports DocumentFormat.OpenXml.Drawing.Charts
-Imports Zalrovan.Mos.Mos2019.Core.Excel16Wrapper.String
+Imports Zalrovan.Mos.Mos2016.Core.Excel16Wrapper.String
 Imports DocumentFormat.OpenXml
 
 Public Class Verifier1_1_3

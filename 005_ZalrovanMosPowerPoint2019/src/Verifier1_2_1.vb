@@ -1,9 +1,9 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint16Manager
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint16Manager
 Imports System.Diagnostics.TraceEventType
 Imports System.Reflection
 ''' <summary>
-''' Passes only when the last recorded print settings have output type pSlides and the grayscale
+''' Passes only when the last recorded print settings have two-slide handouts and the grayscale
 ''' colour type.
 ''' </summary>
 Public Class Verifier1_2_1
@@ -14,10 +14,10 @@ Public Class Verifier1_2_1
     ''' </summary>
     Protected Overrides Function VerifyInner() As Boolean
         '2スライド×グレースケール
-        If WorkOfficeManager.LastStatus.PrintOptions.OutputType <> PpPrintOutputType.pSlides Then '2スライドではない
+        If WorkOfficeManager.LastStatus.PrintOptions.OutputType <> PpPrintOutputType.ppPrintOutputTwoSlideHandouts Then '2スライドではない
             Return False
         End If
-        If WorkOfficeManager.LastStatus.PrintOptions.PrintColorType <> PpPrintColorType.pGrayscale Then 'グレースケールではない
+        If WorkOfficeManager.LastStatus.PrintOptions.PrintColorType <> PpPrintColorType.ppPrintBlackAndWhite Then 'グレースケールではない
             Return False
         End If
         Return True
@@ -37,12 +37,12 @@ Public Class Verifier1_2_1
         If lastStatus Is Nothing Then
             Return False
         End If
-        LogUtility.WriteEntry(MethodBase.GetCurrentMethod, "1_2_1-2 2スライド判定：" & (lastStatus.PrintOptions.OutputType = PpPrintOutputType.pSlides), Information)
-        If lastStatus.PrintOptions.OutputType <> PpPrintOutputType.pSlides Then
+        LogUtility.WriteEntry(MethodBase.GetCurrentMethod, "1_2_1-2 2スライド判定：" & (lastStatus.PrintOptions.OutputType = PpPrintOutputType.ppPrintOutputTwoSlideHandouts), Information)
+        If lastStatus.PrintOptions.OutputType <> PpPrintOutputType.ppPrintOutputTwoSlideHandouts Then
             Return False
         End If
-        LogUtility.WriteEntry(MethodBase.GetCurrentMethod, "1_2_1-3 グレースケール判定：" & (lastStatus.PrintOptions.PrintColorType = PpPrintColorType.pGrayscale), Information)
-        If lastStatus.PrintOptions.PrintColorType <> PpPrintColorType.pGrayscale Then
+        LogUtility.WriteEntry(MethodBase.GetCurrentMethod, "1_2_1-3 グレースケール判定：" & (lastStatus.PrintOptions.PrintColorType = PpPrintColorType.ppPrintBlackAndWhite), Information)
+        If lastStatus.PrintOptions.PrintColorType <> PpPrintColorType.ppPrintBlackAndWhite Then
             Return False
         End If
         Return True

@@ -1,6 +1,6 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 Public Class Verifier1_2_3
     Inherits AbstractPresentationDocumentVerifier
@@ -25,7 +25,7 @@ Public Class Verifier1_2_3
         If Not TargetShape.TextBody.Paragraphs.Count = 1 Then Return False
         Dim TargetParagraph As Drawing.Paragraph = TargetShape.TextBody.Paragraphs.FirstOrDefault
 
-        Dim sb As New Text.StringBuilder
+        Dim sb As New System.Text.StringBuilder
 
         For Each TargetRun As Drawing.Run In TargetParagraph.Runs
 

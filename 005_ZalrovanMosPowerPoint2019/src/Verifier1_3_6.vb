@@ -1,8 +1,8 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint16Manager
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Zalrovan.Mos.Mos2019.Core.PowerPointEnumConst
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint16Manager
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core.PowerPointEnumConst
 
 ''' <summary>
 '''ジョブ1.3.6の検証を行います。
@@ -19,7 +19,7 @@ Public Class Verifier1_3_6
     Protected Overrides Function VerifyInner() As Boolean
 
         ' 出力オプション：ノート
-        If Not Me.WorkOfficeManager.LastStatus.PrintOptions.OutputType = PpPrintOutputType.ppPrintOutputNotes Then
+        If Not Me.WorkOfficeManager.LastStatus.PrintOptions.OutputType = PpPrintOutputType.ppPrintOutputNotesPages Then
             ' Print settings come from the last status recorded by the work office manager, not
             ' from the saved file.
             Return False
@@ -99,8 +99,8 @@ Public Class Verifier1_3_6
         End If
 
         ' 出力オプション：ノート
-        LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod, "1_3_6-2 ノート判定：" & (printerStatus.PrintOptions.OutputType = PpPrintOutputType.ppPrintOutputNotes), TraceEventType.Information)
-        If Not printerStatus.PrintOptions.OutputType = PpPrintOutputType.ppPrintOutputNotes Then
+        LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod, "1_3_6-2 ノート判定：" & (printerStatus.PrintOptions.OutputType = PpPrintOutputType.ppPrintOutputNotesPages), TraceEventType.Information)
+        If Not printerStatus.PrintOptions.OutputType = PpPrintOutputType.ppPrintOutputNotesPages Then
             Return False
         End If
 

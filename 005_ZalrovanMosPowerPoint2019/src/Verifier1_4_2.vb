@@ -12,9 +12,9 @@ Imports DGM = DocumentFormat.OpenXml.Drawing.Diagrams
 Imports P = DocumentFormat.OpenXml.Presentation
 Imports X = DocumentFormat.OpenXml
 
-Imports Zalrovan.Mos.Mos2019.Core
-Imports PW = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports PWD = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Diagram
+Imports Zalrovan.Mos.Mos2016.Core
+Imports PW = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports PWD = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Diagram
 
 ''' <summary>
 ''' 1_4_2.pptxの採点クラス

@@ -12,7 +12,7 @@ Imports DGM = DocumentFormat.OpenXml.Drawing.Diagrams
 Imports P = DocumentFormat.OpenXml.Presentation
 Imports X = DocumentFormat.OpenXml
 
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 Imports P14 = DocumentFormat.OpenXml.Office2010.PowerPoint
 

@@ -12,8 +12,8 @@ Imports DGM = DocumentFormat.OpenXml.Drawing.Diagrams
 Imports P = DocumentFormat.OpenXml.Presentation
 Imports X = DocumentFormat.OpenXml
 
-Imports Zalrovan.Mos.Mos2019.Core
-Imports PW = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports PW = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' 1_4_4.pptxの採点クラス

@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 ''' <summary>
 ''' Checks the audio on the slide titled MeanTitleText. Its media settings are compared with the

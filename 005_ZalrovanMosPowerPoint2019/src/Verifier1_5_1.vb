@@ -1,5 +1,5 @@
 Imports DocumentFormat.OpenXml
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 ''' <summary>
 ''' Checks the position and size of the 3D model on the slide whose centered title is

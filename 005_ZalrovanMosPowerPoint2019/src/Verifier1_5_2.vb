@@ -1,6 +1,6 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
 
 ''' <summary>
 ''' 1.5.2	塗りつぶしの色，枠線の色を変更しよう

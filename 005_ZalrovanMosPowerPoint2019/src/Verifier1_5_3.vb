@@ -1,7 +1,7 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 Imports DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 ''' <summary>
 ''' 1.5.3	オブジェクトのアニメーションを設定しよう
 ''' </summary>
@@ -37,13 +37,13 @@ Public Class Verifier1_5_3
 
         ' Only the first motion effect whose first ShapeTarget points at this shape is used. Any
         ' further motion effects on the same shape are ignored.
-        Dim workAnimMotion As AnimateMotion = CType(workSlideFrom.Timing, Wrapper(Of Timing)).Source.Descendants(Of AnimateMotion).FirstOrDefault(Function(am) am.Descendants(Of ShapeTarget).FirstOrDefault IsNot Nothing AndAlso am.Descendants(Of ShapeTarget).FirstOrDefault.ShapeId.Value.Equals(workAnimeId))
+        Dim workAnimMotion As DocumentFormat.OpenXml.Presentation.AnimateMotion = CType(workSlideFrom.Timing, Wrapper(Of DocumentFormat.OpenXml.Presentation.Timing)).Source.Descendants(Of DocumentFormat.OpenXml.Presentation.AnimateMotion).FirstOrDefault(Function(am) am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault IsNot Nothing AndAlso am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault.ShapeId.Value.Equals(workAnimeId))
 
         If workAnimMotion Is Nothing Then
             Return False
         End If
 
-        Dim answerAnimMotion = CType(answerSlideFrom.Timing, Wrapper(Of Timing)).Source.Descendants(Of AnimateMotion).FirstOrDefault(Function(am) am.Descendants(Of ShapeTarget).FirstOrDefault IsNot Nothing AndAlso am.Descendants(Of ShapeTarget).FirstOrDefault.ShapeId.Value.Equals(answerAnimeId))
+        Dim answerAnimMotion = CType(answerSlideFrom.Timing, Wrapper(Of DocumentFormat.OpenXml.Presentation.Timing)).Source.Descendants(Of DocumentFormat.OpenXml.Presentation.AnimateMotion).FirstOrDefault(Function(am) am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault IsNot Nothing AndAlso am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault.ShapeId.Value.Equals(answerAnimeId))
         If Not IsSameAnimMotion(workAnimMotion, answerAnimMotion) Then
             Return False
         End If
@@ -57,7 +57,7 @@ Public Class Verifier1_5_3
     ''' duration, the fill and the animated attribute names. Because the path is compared as text,
     ''' moving an endpoint makes it differ.
     ''' </summary>
-    Private Function IsSameAnimMotion(ByVal workAnimMotion As AnimateMotion, ByVal answerAnimMotion As AnimateMotion) As Boolean
+    Private Function IsSameAnimMotion(ByVal workAnimMotion As DocumentFormat.OpenXml.Presentation.AnimateMotion, ByVal answerAnimMotion As DocumentFormat.OpenXml.Presentation.AnimateMotion) As Boolean
 
         '原点チェック
         If Not IsSameVal_OpenXmlSimpleType(workAnimMotion.Origin, answerAnimMotion.Origin, Nothing) Then
@@ -79,8 +79,8 @@ Public Class Verifier1_5_3
             Return False
         End If
 
-        Dim workCBehavior As CommonBehavior = workAnimMotion.CommonBehavior
-        Dim answerCBehavior As CommonBehavior = answerAnimMotion.CommonBehavior
+        Dim workCBehavior As DocumentFormat.OpenXml.Presentation.CommonBehavior = workAnimMotion.CommonBehavior
+        Dim answerCBehavior As DocumentFormat.OpenXml.Presentation.CommonBehavior = answerAnimMotion.CommonBehavior
         ' A work motion without a behavior or a time node fails the check.
         If workCBehavior Is Nothing Then
             Return False

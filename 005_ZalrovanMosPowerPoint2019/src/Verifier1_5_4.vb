@@ -1,5 +1,5 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 Imports DocumentFormat.OpenXml.Presentation
 ''' <summary>
 ''' Checks the stacking order: a later position in the shape tree is drawn in front.
@@ -21,7 +21,7 @@ Public Class Verifier1_5_4
 
         '画像の方が後にあればNG
 
-        Dim workPicFrom = workSlideFrom.ShapeTree.Source.Elements(Of Picture).FirstOrDefault
+        Dim workPicFrom = workSlideFrom.ShapeTree.Source.Elements(Of DocumentFormat.OpenXml.Presentation.Picture).FirstOrDefault
         If workPicFrom Is Nothing Then
             Return False
         End If
@@ -29,7 +29,7 @@ Public Class Verifier1_5_4
         Dim workTitleShape = workSlideFrom.ShapeTree.Source.Elements(Of DocumentFormat.OpenXml.Presentation.Shape). _
             FirstOrDefault(Function(s) s.InnerText.Equals(MeanTitleText))
 
-        If workSlideFrom.ShapeTree.Source.IndexOf(Of DocumentFormat.OpenXml.OpenXmlElement)(workTitleShape) < workSlideFrom.ShapeTree.Source.IndexOf(Of DocumentFormat.OpenXml.OpenXmlElement)(workPicFrom) Then
+        If workSlideFrom.ShapeTree.Source.IndexOf(workTitleShape) < workSlideFrom.ShapeTree.Source.IndexOf(workPicFrom) Then
             Return False
         End If
 

@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 Public Class Verifier1_5_5
     Inherits AbstractPresentationDocumentVerifier
     Protected Overrides Function VerifyInner() As Boolean

@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
 Imports System.Linq
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 
 Public Class Verifier1_6_3

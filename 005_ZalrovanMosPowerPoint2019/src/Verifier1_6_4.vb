@@ -1,8 +1,8 @@
 Imports System.Collections.Generic
 Imports System.Linq
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 
 Public Class Verifier1_6_4
@@ -34,7 +34,7 @@ Public Class Verifier1_6_4
         ' The date text is checked on the whole shape and again as a single paragraph, so the same
         ' words split over two paragraphs fail.
         If MeanDateAndTimeText.Equals(dateTimeShape2.InnerText) = False Then Return False
-        Dim dateAndTimeTextBody As TextBody = dateTimeShape2.TextBody
+        Dim dateAndTimeTextBody As PowerPoint2016Wrapper.Presentation.TextBody = dateTimeShape2.TextBody
         If dateAndTimeTextBody.Paragraphs Is Nothing Then Return False
         If dateAndTimeTextBody.Paragraphs.Count <> 1 Then Return False
         Dim dateAndTimeParagraph As Paragraph = dateAndTimeTextBody.Paragraphs.FirstOrDefault()
@@ -43,7 +43,7 @@ Public Class Verifier1_6_4
         Dim dateTimeShape3 As Shape = workHandoutMaster.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp As Shape) sp.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.Footer)
         If dateTimeShape3 Is Nothing Then Return False
         If dateTimeShape3.TextBody Is Nothing Then Return False
-        Dim footerTextBody As TextBody = dateTimeShape3.TextBody
+        Dim footerTextBody As PowerPoint2016Wrapper.Presentation.TextBody = dateTimeShape3.TextBody
         If footerTextBody.Paragraphs Is Nothing Then Return False
         If footerTextBody.Paragraphs.Count <> 1 Then Return False
         Dim footerParagraph As Paragraph = footerTextBody.Paragraphs.FirstOrDefault()

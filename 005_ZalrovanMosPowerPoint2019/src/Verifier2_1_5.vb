@@ -1,7 +1,7 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
 
 ''' <summary>
 ''' Checks the bullet character and bullet font of every paragraph in the shape that holds

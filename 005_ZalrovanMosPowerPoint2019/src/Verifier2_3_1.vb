@@ -3,10 +3,10 @@ Imports DocumentFormat.OpenXml.Drawing
 Imports DocumentFormat.OpenXml.Linq
 Imports DocumentFormat.OpenXml.Packaging
 Imports DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 Imports DPT=DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 Imports P = DocumentFormat.OpenXml.Presentation
 Imports System.Xml
 ''' <summary>

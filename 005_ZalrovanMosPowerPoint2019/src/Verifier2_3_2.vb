@@ -1,7 +1,7 @@
 Imports DocumentFormat.OpenXml.Linq
 Imports DocumentFormat.OpenXml.Packaging
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 Imports DPT=DocumentFormat.OpenXml.Presentation
 
 ''' <summary>

@@ -4,11 +4,11 @@ Imports System
 Imports System.Collections.Generic
 Imports System.Diagnostics.CodeAnalysis
 Imports System.Linq
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
-Imports Drawing = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
-Imports Presentation = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Diagram = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Diagram
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports Drawing = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
+Imports Presentation = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Diagram = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Diagram
 
 ''' <summary>
 '''プレゼンテーションに「プロセス図」のSmartArtを挿入のVerifierクラス

@@ -1,10 +1,10 @@
 Imports System
 Imports System.Diagnostics.CodeAnalysis
 Imports System.Linq
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
-Imports Presentation = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Drawing = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports Presentation = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Drawing = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
 ''' <summary>
 '''プレゼンテーションに「背景とねらい」行事のスライドを1つの前に挿入のVerifierクラス
 ''' </summary>
@@ -26,8 +26,8 @@ Public Class Verifier2_3_5
         End If
 
         'スライドの一つ目のテキストプレースホルダオブジェクトを選択
-        Dim workDocShape As Presentation.Shape = workDocSlide.ShapeTree.FirstOrDefault(Function(s) s.PlaceHolderType <> Presentation.PlaceholderValues.None)
-        Dim answerDocShape As Presentation.Shape = answerDocSlide.ShapeTree.FirstOrDefault(Function(s) s.PlaceHolderType <> Presentation.PlaceholderValues.None)
+        Dim workDocShape As Presentation.Shape = workDocSlide.ShapeTree.FirstOrDefault(Function(s) s.Source.NonVisualShapeProperties?.ApplicationNonVisualDrawingProperties?.PlaceholderShape IsNot Nothing)
+        Dim answerDocShape As Presentation.Shape = answerDocSlide.ShapeTree.FirstOrDefault(Function(s) s.Source.NonVisualShapeProperties?.ApplicationNonVisualDrawingProperties?.PlaceholderShape IsNot Nothing)
 
         'テキストの段落の数が一致することの確認
         If workDocShape.TextBody.Paragraphs.Count <> answerDocShape.TextBody.Paragraphs.Count Then

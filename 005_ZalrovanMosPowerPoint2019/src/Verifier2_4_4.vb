@@ -1,14 +1,14 @@
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Drawing
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' 図形に含まれている図に、「鮮明化」を「50%」に設定する
 ''' </summary>
 Public Class Verifier2_4_4
-    Inherits Zalrovan.Mos.Mos2019.Core.AbstractPresentationDocumentVerifier
+    Inherits Zalrovan.Mos.Mos2016.Core.AbstractPresentationDocumentVerifier
 
 
     ''' <summary>
@@ -288,8 +288,8 @@ Public Class Verifier2_4_4
         End If
 
         ' The light rig is compared by direction, rig type and, if present, rotation angles.
-        Dim workLightRig As LightRig = workScene3D.LightRig
-        Dim answerLightRig As LightRig = answerScene3D.LightRig
+        Dim workLightRig As DocumentFormat.OpenXml.Drawing.LightRig = workScene3D.LightRig
+        Dim answerLightRig As DocumentFormat.OpenXml.Drawing.LightRig = answerScene3D.LightRig
 
         If (workLightRig Is Nothing Xor answerLightRig Is Nothing) Then
             Return False

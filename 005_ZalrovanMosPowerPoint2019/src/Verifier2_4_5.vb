@@ -1,10 +1,10 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 ''' <summary>
 ''' 表のセル結合を行う。比較元と見た目上同じ結合ならOK
 ''' </summary>
 Public Class Verifier2_4_5
-    Inherits Zalrovan.Mos.Mos2019.Core.AbstractPresentationDocumentVerifier
+    Inherits Zalrovan.Mos.Mos2016.Core.AbstractPresentationDocumentVerifier
 
     ''' <summary>
     ''' The table slide is found by this title in both decks.

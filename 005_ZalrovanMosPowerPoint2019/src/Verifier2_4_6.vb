@@ -1,12 +1,12 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.OpenXml
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.OpenXml
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' すべてのスライドに、画面切り替えのタイミング(自動切り替え12秒、継続時間1.5秒)を設定する
 ''' </summary>
 Public Class Verifier2_4_6
-    Inherits Zalrovan.Mos.Mos2019.Core.AbstractPresentationDocumentVerifier
+    Inherits Zalrovan.Mos.Mos2016.Core.AbstractPresentationDocumentVerifier
 
     Protected Overrides Function VerifyInner() As Boolean
 
@@ -42,7 +42,7 @@ Public Class Verifier2_4_6
 
             ' pp2013: 画面の切り替え -> 効果のオプション -> 選択しない
             ' pp2016以降: 画面切り替え -> 画面の切り替え -> 速度の指定なし
-            If Not choiceTrans.Speed = Presentation.TransitionSpeed.None Then
+            If Not choiceTrans.Source.Speed Is Nothing Then
                 Return False
             End If
 
@@ -61,7 +61,7 @@ Public Class Verifier2_4_6
 
             ' pp2013: 画面の切り替え -> 効果のオプション -> 選択しない
             ' pp2016以降: 画面切り替え -> 画面の切り替え -> 速度の指定なし
-            If Not fallbackTrans.Speed = Presentation.TransitionSpeed.None Then
+            If Not fallbackTrans.Source.Speed Is Nothing Then
                 Return False
             End If
             ' pp2013: 画面の切り替え -> 効果のタイミング -> マウスのワンクリック前

@@ -1,7 +1,7 @@
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Presentation
 Imports DocumentFormat.OpenXml.Drawing
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 ''' <summary>
 ''' Passes only when the work slide's single top-level group holds the same shapes, in the same

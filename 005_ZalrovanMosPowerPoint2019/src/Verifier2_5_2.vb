@@ -1,7 +1,7 @@
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Office2010.PowerPoint
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
 
 Public Class Verifier2_5_2
     Inherits AbstractPresentationDocumentVerifier

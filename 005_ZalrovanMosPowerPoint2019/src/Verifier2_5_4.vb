@@ -1,8 +1,8 @@
 Imports DocumentFormat.OpenXml
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Charts
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.OpenXml.Packaging
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Charts
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.OpenXml.Packaging
 
 ''' <summary>
 ''' Compares the bar chart on the titled slide with the model answer: the style and color-style ids,

@@ -1,6 +1,6 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 Imports DocumentFormat.OpenXml
 ''' <summary>
 ''' Passes only when the work slide has no shape containing MeanShapeText and its last table sits

@@ -1,5 +1,5 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' Checks the animation on the slide titled MeanSlideTitle: the preset and subtype of time node 5,

@@ -1,7 +1,7 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Charts
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.OpenXml.Packaging
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Charts
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.OpenXml.Packaging
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 ''' <summary>
 ''' Checks the chart on the slide titled MeanSlideTitle against the answer: graphic frame count,
 ''' colour override, style and colour style ids, bar direction, and each series' name, categories

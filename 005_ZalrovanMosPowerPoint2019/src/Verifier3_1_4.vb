@@ -1,7 +1,7 @@
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Drawing
 Imports DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 ''' <summary>
 ''' Passes only when the titled slide holds exactly one top-level group whose shapes and

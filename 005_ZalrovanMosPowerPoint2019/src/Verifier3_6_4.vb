@@ -1,9 +1,9 @@
 Imports System.Text
 Imports OpenXmlPresentation = DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Condition = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation.Condition
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Condition = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.Condition
 
 Public Class Verifier3_6_4
     Inherits AbstractPresentationDocumentVerifier

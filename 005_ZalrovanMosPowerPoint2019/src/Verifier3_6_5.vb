@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 
 ''' <summary>
@@ -8,7 +8,7 @@ Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
 ''' </summary>
 Public Class Verifier3_6_5
 
-    Inherits Zalrovan.Mos.Mos2019.Core.AbstractPresentationDocumentVerifier
+    Inherits Zalrovan.Mos.Mos2016.Core.AbstractPresentationDocumentVerifier
 
     ''' <summary>
     ''' Holds the whole OuterXml of one point light's clr, intensity and pos children, so lights can
@@ -36,8 +36,8 @@ Public Class Verifier3_6_5
 
     Protected Overrides Function VerifyInner() As Boolean
 
-        Dim workSlide As Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation.Slide
-        Dim answerSlide As Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation.Slide
+        Dim workSlide As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.Slide
+        Dim answerSlide As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.Slide
 
         ' A trainee file without this slide means the task was not done, so it fails instead of
         ' throwing.

@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 
 ''' <summary>
@@ -6,12 +6,12 @@ Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
 ''' turned off. The answer document is not consulted.
 ''' </summary>
 Public Class Verifier3_6_6
-    Inherits Zalrovan.Mos.Mos2019.Core.AbstractPresentationDocumentVerifier
+    Inherits Zalrovan.Mos.Mos2016.Core.AbstractPresentationDocumentVerifier
 
 
     Protected Overrides Function VerifyInner() As Boolean
 
-        Dim showProperties As Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation.ShowProperties
+        Dim showProperties As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.ShowProperties
         showProperties = Me.WorkDocument.Presentation.PresentationProperties.ShowProperties
 
         If showProperties Is Nothing Then

@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 ''' <summary>
 ''' Slides are paired by index. Each trainee slide must have no slide-number placeholder and a
@@ -7,7 +7,7 @@ Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
 ''' </summary>
 Public Class Verifier4_1_1
 
-    Inherits Zalrovan.Mos.Mos2019.Core.AbstractPresentationDocumentVerifier
+    Inherits Zalrovan.Mos.Mos2016.Core.AbstractPresentationDocumentVerifier
 
     Protected Overrides Function VerifyInner() As Boolean
 

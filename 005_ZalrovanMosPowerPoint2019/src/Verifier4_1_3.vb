@@ -1,9 +1,9 @@
 Imports DocumentFormat.OpenXml.Drawing
 Imports DocumentFormat.OpenXml.Packaging
 Imports DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 Imports Shape = DocumentFormat.OpenXml.Presentation.Shape
-Imports SlideMaster = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation.SlideMaster
+Imports SlideMaster = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.SlideMaster
 
 Public Class Verifier4_1_3
     Inherits AbstractPresentationDocumentVerifier

@@ -1,8 +1,8 @@
 Imports System.Text
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 Public Class Verifier4_1_4
     Inherits AbstractPresentationDocumentVerifier
@@ -20,13 +20,13 @@ Public Class Verifier4_1_4
         If targetShape Is Nothing Then Return False
         If targetShape.TextBody Is Nothing Then Return False
 
-        Dim targetParagraph As Drawing.Paragraph = targetShape.TextBody.Paragraphs.Find(Function(d) d.Text.Contains(MeanText))
+        Dim targetParagraph As PowerPoint2016Wrapper.Drawing.Paragraph = targetShape.TextBody.Paragraphs.Find(Function(d) d.Text.Contains(MeanText))
         
         Dim sb As New StringBuilder
 
         ' Runs that are part of the link text must link to the address; all other runs must carry
         ' no click link.
-        For Each objRun As Drawing.Run In targetParagraph.Runs
+        For Each objRun As PowerPoint2016Wrapper.Drawing.Run In targetParagraph.Runs
             Dim objRunPrpperties As RunProperties = objRun.RunProperties
             ' The run text is looked up inside the link text, so a link split over several runs
             ' passes. If a run's text is empty, Contains returns True, so that run needs the link
@@ -72,8 +72,8 @@ Public Class Verifier4_1_4
         Dim answerShape As Shape = answerSlide.ShapeTree.FirstOrDefault(Function(s) s.Text.Contains(MeanText))
 
 
-        Dim workParagraph As Drawing.Paragraph = targetShape.TextBody.Paragraphs.Find(Function(d) d.Text.Contains(MeanText))
-        Dim answerParagraph As Drawing.Paragraph = answerShape.TextBody.Paragraphs.Find(Function(d) d.Text.Contains(MeanText))
+        Dim workParagraph As PowerPoint2016Wrapper.Drawing.Paragraph = targetShape.TextBody.Paragraphs.Find(Function(d) d.Text.Contains(MeanText))
+        Dim answerParagraph As PowerPoint2016Wrapper.Drawing.Paragraph = answerShape.TextBody.Paragraphs.Find(Function(d) d.Text.Contains(MeanText))
 
         ' A different run split fails even when the visible text is the same.
         If Not workParagraph.Runs.Count = answerParagraph.Runs.Count Then Return False

@@ -1,5 +1,5 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' Passes when the slide titled MeanTitleText has as many graphic frames as the answer, and the
@@ -25,8 +25,8 @@ Public Class Verifier4_3_2
             Return False
         End If
 
-        Dim wShape As Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.OpenXml.Office.Drawing.Shape
-        Dim aShape As Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.OpenXml.Office.Drawing.Shape
+        Dim wShape As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.OpenXml.Office.Drawing.Shape
+        Dim aShape As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.OpenXml.Office.Drawing.Shape
 
         ' Shapes are paired by index, so a reordered but otherwise identical set fails.
         For i As Integer = 0 To wShapeTree.Shapes.Count - 1

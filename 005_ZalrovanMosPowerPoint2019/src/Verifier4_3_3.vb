@@ -1,5 +1,5 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' Checks the recorded print settings: handouts with one slide per page, section index 1 and the
@@ -12,7 +12,7 @@ Public Class Verifier4_3_3
 
         Dim wPrintOptions As PowerPoint16Manager.PrintOptions = Me.WorkOfficeManager.LastStatus.PrintOptions
         '出力タイプが一致しない場合
-        If wPrintOptions.OutputType <> PowerPoint16Manager.PpPrintOutputType.ppPrintOutputHandouts1 Then
+        If wPrintOptions.OutputType <> PowerPoint16Manager.PpPrintOutputType.ppPrintOutputOneSlideHandouts Then
             Return False
         End If
 
@@ -44,9 +44,9 @@ Public Class Verifier4_3_3
             Return False
         End If
 
-        LogUtility.WriteEntry(System.Reflection.MethodInfo.GetCurrentMethod(), "4_3_3-2 出力タイプの確認取得：" & (wPPWStatus.PrintOptions.OutputType = PowerPoint16Manager.PpPrintOutputType.ppPrintOutputHandouts1), TraceEventType.Information)
+        LogUtility.WriteEntry(System.Reflection.MethodInfo.GetCurrentMethod(), "4_3_3-2 出力タイプの確認取得：" & (wPPWStatus.PrintOptions.OutputType = PowerPoint16Manager.PpPrintOutputType.ppPrintOutputOneSlideHandouts), TraceEventType.Information)
         '出力タイプが一致しない場合
-        If wPPWStatus.PrintOptions.OutputType <> PowerPoint16Manager.PpPrintOutputType.ppPrintOutputHandouts1 Then
+        If wPPWStatus.PrintOptions.OutputType <> PowerPoint16Manager.PpPrintOutputType.ppPrintOutputOneSlideHandouts Then
             Return False
         End If
 

@@ -1,6 +1,6 @@
 Imports DocumentFormat.OpenXml
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 Public Class Verifier4_3_5
     Inherits AbstractPresentationDocumentVerifier

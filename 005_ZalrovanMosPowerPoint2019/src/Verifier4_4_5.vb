@@ -1,8 +1,8 @@
 Imports System.Xml
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Drawing
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' Compares the first 3D model on the titled slide with the model answer: frame position and size,

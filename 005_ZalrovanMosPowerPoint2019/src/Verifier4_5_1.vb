@@ -1,6 +1,6 @@
 Imports DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 ''' <summary>
 ''' Checks the slide size type and the position and size of the first graphic frame on the titled
@@ -23,14 +23,14 @@ Public Class Verifier4_5_1
 
 
 		'該当するスライドを取得します。
-		Dim workSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
-		Dim answerSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(SlideTitle)
+		Dim workSlide As PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
+		Dim answerSlide As PowerPoint2016Wrapper.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(SlideTitle)
 
 
-		Dim workTransform As Presentation.Transform =
+		Dim workTransform As PowerPoint2016Wrapper.Presentation.Transform =
 			workSlide.GraphicFrames.FirstOrDefault().Transform
 
-		Dim answerTransform As Presentation.Transform =
+		Dim answerTransform As PowerPoint2016Wrapper.Presentation.Transform =
 			answerSlide.GraphicFrames.FirstOrDefault().Transform
 
 		' Offsets and extents are EMUs and must be equal, so shifting the frame by 1 cm changes X

@@ -1,7 +1,7 @@
 Imports System.Linq
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 Imports DocumentFormat.OpenXml.Presentation
-Imports NotOpenXml = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports NotOpenXml = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 Public Class Verifier4_5_2
     Inherits AbstractPresentationDocumentVerifier

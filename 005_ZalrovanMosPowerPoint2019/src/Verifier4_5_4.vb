@@ -1,7 +1,7 @@
 Imports System.Linq
 Imports DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
-Imports NotOpenXml = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core
+Imports NotOpenXml = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 Public Class Verifier4_5_4
     Inherits AbstractPresentationDocumentVerifier

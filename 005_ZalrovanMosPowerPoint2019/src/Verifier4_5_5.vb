@@ -1,6 +1,6 @@
-Imports Zalrovan.Mos.Mos2019.Core
-Imports P = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports C = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Charts
+Imports Zalrovan.Mos.Mos2016.Core
+Imports P = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports C = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Charts
 
 Public Class Verifier4_5_5
     Inherits AbstractPresentationDocumentVerifier

@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 Public Class Verifier4_6_1
     Inherits AbstractPresentationDocumentVerifier
 

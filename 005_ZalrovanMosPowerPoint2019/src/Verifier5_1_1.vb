@@ -1,7 +1,7 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 Imports DocumentFormat.OpenXml
 Imports P = DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 ''' <summary>
 ''' Passes only when the style references of the shape at index 2 on the slide with this title
 ''' match the answer's shape.

@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Drawing.Charts
 Imports System.Linq
@@ -28,7 +28,7 @@ Public Class Verifier5_1_2
         ElseIf workChart.ChartPart.Chart.Legend Is Nothing Xor answerChart.ChartPart.Chart.Legend Is Nothing Then
             Return False
         ElseIf workChart.ChartPart.Chart.Legend IsNot Nothing AndAlso answerChart.ChartPart.Chart.Legend IsNot Nothing AndAlso _
-        workChart.ChartPart.Chart.Legend.LegendPosition.Val.Value <> answerChart.ChartPart.Chart.Legend.LegendPosition.Val.Value Then
+        workChart.ChartPart.Chart.Legend.LegendPosition.Value <> answerChart.ChartPart.Chart.Legend.LegendPosition.Value Then
             Return False
         ElseIf workChart.Source.Elements(Of MajorGridlines) Is Nothing Then
             Return False

@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 
 ''' <summary>
@@ -47,8 +47,8 @@ Public Class Verifier5_1_4
         ' Ratios are in thousandths of a percent, so 100000 means 100%. The texture must be tiled
         ' unscaled, unoffset, unflipped and anchored top-left.
         If tile Is Nothing _
-            OrElse tile.Alignment <> RectangleAlignmentValue.TopLeft _
-            OrElse tile.Flip <> TileFlipValue.None _
+            OrElse tile.Alignment <> DocumentFormat.OpenXml.Drawing.RectangleAlignmentValues.TopLeft _
+            OrElse tile.Flip <> DocumentFormat.OpenXml.Drawing.TileFlipValues.None _
             OrElse tile.HorizontalOffset <> 0 _
             OrElse tile.HorizontalRatio <> 100000 _
             OrElse tile.VerticalOffset <> 0 _

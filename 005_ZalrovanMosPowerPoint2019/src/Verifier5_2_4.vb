@@ -1,9 +1,9 @@
 Imports DocumentFormat.OpenXml
 Imports Drawing = DocumentFormat.OpenXml.Drawing
-Imports DiagramW = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Diagram
+Imports DiagramW = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Diagram
 Imports DiagramOXS = DocumentFormat.OpenXml.Drawing.Diagrams
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' Compares the first diagram on the titled slide with the answer: the chosen layout first,

@@ -1,7 +1,7 @@
 Imports DocumentFormat.OpenXml
 Imports Pres = DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' The expected animation values are fixed in this class, and the answer document is not read.

@@ -1,6 +1,6 @@
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 Public Class Verifier5_2_6
     Inherits AbstractPresentationDocumentVerifier

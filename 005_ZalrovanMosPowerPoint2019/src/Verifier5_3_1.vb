@@ -1,9 +1,9 @@
 Imports DocumentFormat.OpenXml
 Imports Drawing = DocumentFormat.OpenXml.Drawing
 Imports Pres = DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Drawing
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
 Imports System.Linq
 
 ''' <summary>

@@ -1,6 +1,6 @@
 Imports DocumentFormat.OpenXml
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 ''' <summary>
 ''' Checks the named rounded rectangle on the titled slide against the answer: same text, same

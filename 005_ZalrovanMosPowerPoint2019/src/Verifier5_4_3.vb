@@ -1,8 +1,8 @@
 Imports DocumentFormat.OpenXml
 
 Imports System.Linq
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 ''' <summary>
 ''' Compares the first diagram on the titled slide with the answer's, shape by shape in document

@@ -1,8 +1,8 @@
 Imports System.Linq
 Imports DocumentFormat.OpenXml
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.OpenXml
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.OpenXml
 
 ''' <summary>
 ''' Every slide must keep its title and carry the required transition timings, in the same order

@@ -1,9 +1,9 @@
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Presentation
 Imports System.Linq
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
-Imports PictureWrapper = Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation.Picture
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
+Imports PictureWrapper = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.Picture
 
 ''' <summary>
 ''' Checks the video on the titled slide. Its trim start and end must equal the answer's, and

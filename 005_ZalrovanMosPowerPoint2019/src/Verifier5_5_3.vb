@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 ''' <summary>
 ''' Passes only when the titled slide's shown or hidden state equals that of the same slide in the

@@ -1,4 +1,4 @@
-Imports Zalrovan.Mos.Mos2019.Core
+Imports Zalrovan.Mos.Mos2016.Core
 
 ''' <summary>
 ''' Every slide must carry the prestige transition. A deck with no slides passes because the loop

@@ -1,6 +1,6 @@
 Imports DocumentFormat.OpenXml.Presentation
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 ''' <summary>
 ''' 5.6.1 PowerPoint 2016 のコンテンツを Smart Art に置き換える

@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
-Imports Zalrovan.Mos.Mos2019.Core
-Imports Zalrovan.Mos.Mos2019.Core.PowerPoint2016Wrapper.Presentation
+Imports Zalrovan.Mos.Mos2016.Core
+Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
 ''' 5.6.5 スライド全体にプッシュ・アップの画面切り替えを設定する

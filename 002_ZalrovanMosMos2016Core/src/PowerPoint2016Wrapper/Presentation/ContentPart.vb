@@ -60,5 +60,21 @@ Namespace PowerPoint2016Wrapper.Presentation
                 Return _ink
             End Get
         End Property
+
+        ''' <summary>
+        ''' The ink as an XML document, prefixes kept (so inkml:brushProperty is found by tag name).
+        ''' Nothing whenever Ink is Nothing.
+        ''' </summary>
+        Public ReadOnly Property InkXML As System.Xml.XmlDocument
+            Get
+                If Ink Is Nothing Then
+                    Return Nothing
+                End If
+
+                Dim xml As New System.Xml.XmlDocument()
+                xml.LoadXml(Ink.Source.OuterXml)
+                Return xml
+            End Get
+        End Property
     End Class
 End Namespace

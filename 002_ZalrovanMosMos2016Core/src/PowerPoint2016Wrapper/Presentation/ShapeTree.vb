@@ -130,6 +130,14 @@ Namespace PowerPoint2016Wrapper.Presentation
             Return Pictures.FirstOrDefault(Function(p) AnimationId.Equals(p.AnimationId))
         End Function
 
+        ''' <summary>
+        ''' Wraps each mc:AlternateContent directly under the tree (the way ink drawings are
+        ''' stored), in tree order. Empty when there is none.
+        ''' </summary>
+        Public Function GetAlternateContent() As IEnumerable(Of OpenXml.AlternateContent)
+            Return Source.Elements(Of DocumentFormat.OpenXml.AlternateContent)().Select(Function(ac) New OpenXml.AlternateContent(Document, ac)).ToList()
+        End Function
+
         Private ReadOnly _pictures As List(Of Picture)
         Public ReadOnly Property Pictures As IEnumerable(Of Picture)
             Get
