@@ -30,9 +30,40 @@ Public Class PowerPoint2016Tests
         Using host As New ProgramHost(Project, Exe, prepare:=AddressOf AddSatelliteWithBlankCourseName, uiCulture:=New Globalization.CultureInfo("ja-JP"))
             Assert.True(host.Agent.WaitForForm("MessageBoxForm"), host.Agent.OpenFormNames())
             Assert.Equal("DEBUG:リソースファイルのテキスト定義に不備があります。" & Environment.NewLine & "ResourceText:CourseName is not avaliable." & Environment.NewLine, host.Agent.MessageBoxText())
-            host.Agent.CloseAll()
+            host.Agent.AnswerMessageBox(DialogResult.OK)
             Assert.True(host.HasEnded())
-            Assert.False(host.Agent.WaitForForm("MenuForm", 1))
+            Assert.Equal("", host.Agent.OpenFormNames())
+        End Using
+    End Sub
+
+    ' Practice of chapter 1 of test 1: its first task (1-1-1) asks for the slide order 京都のご案内, 京都について,
+    ' 人気の観光スポットBest5. [採点] marks the saved work file; Retry gives the task again, Stop ends.
+    <Fact>
+    Public Sub PracticeMarksTheSavedWorkFile()
+        Using host As New ProgramHost(Project, Exe)
+            Assert.True(host.Agent.WaitForForm("MenuForm"))
+            host.Agent.ChooseTestMode(1, practice:=True)
+            host.Agent.ClickChapter(1)
+            Assert.True(host.Agent.WaitForTask(), host.Agent.OpenFormNames())
+            Dim work As String = host.Agent.WorkFile()
+            Assert.Equal("p1-1-1.pptx", IO.Path.GetFileName(work))
+
+            WriteDeck(work, "ctrTitle:京都のご案内", "京都について", "人気の観光スポットBest5")
+            host.Agent.Click("CommandForm", "FinishLinkLabel", post:=True)
+            Assert.True(host.Agent.WaitForForm("MarkResultForm"), host.Agent.OpenFormNames())
+            Assert.Equal("正解", host.Agent.MarkVerdict())
+
+            host.Agent.Click("MarkResultForm", "RetryButton", post:=True)
+            Assert.True(host.Agent.WaitForTask(), host.Agent.OpenFormNames())
+            host.Agent.Click("CommandForm", "FinishLinkLabel", post:=True)
+            Assert.True(host.Agent.WaitForForm("MarkResultForm"), host.Agent.OpenFormNames())
+            Assert.Equal("不正解", host.Agent.MarkVerdict())
+
+            host.Agent.Click("MarkResultForm", "StopButton", post:=True)
+            Assert.True(host.Agent.WaitForForm("MessageBoxForm"), host.Agent.OpenFormNames())
+            host.Agent.AnswerMessageBox(DialogResult.Yes)
+            Assert.True(host.Agent.WaitForForm("MenuForm"), host.Agent.OpenFormNames())
+            Assert.False(IO.File.Exists(work))
         End Using
     End Sub
 End Class

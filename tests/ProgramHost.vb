@@ -15,6 +15,8 @@ Public Class ProgramHost
     Public ReadOnly Property Agent As ProgramAgent
     Public ReadOnly Property Folder As String
     Public ReadOnly Property Home As String
+    ' What ended the program's Main, when it did not return.
+    Public ReadOnly Property Failure As Exception
 
     ' The program's build output is copied to a folder of its own, which prepare may change before the start.
     Public Sub New(projectFolder As String, exeName As String, Optional args As String() = Nothing, Optional prepare As Action(Of String) = Nothing, Optional uiCulture As Globalization.CultureInfo = Nothing)
@@ -35,7 +37,13 @@ Public Class ProgramHost
         Dim exe As String = Path.Combine(Folder, exeName)
         Dim commandLine As String() = {exe}.Concat(args).ToArray()
         mono_runtime_set_main_args(commandLine.Length, commandLine)
-        _thread = New Thread(Sub() _domain.ExecuteAssembly(exe, args))
+        _thread = New Thread(Sub()
+                                 Try
+                                     _domain.ExecuteAssembly(exe, args)
+                                 Catch ex As Exception
+                                     _Failure = ex
+                                 End Try
+                             End Sub)
         _thread.SetApartmentState(ApartmentState.STA)
         _thread.IsBackground = True
         Agent = CType(_domain.CreateInstanceFromAndUnwrap(New Uri(GetType(ProgramAgent).Assembly.CodeBase).LocalPath, GetType(ProgramAgent).FullName), ProgramAgent)
