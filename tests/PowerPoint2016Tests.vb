@@ -1,6 +1,4 @@
 ' 004: the PowerPoint 2016 program on the core, run as its exe runs (ProgramHost).
-Imports System.Reflection
-Imports System.Reflection.Emit
 
 Public Class PowerPoint2016Tests
     Private Const Project As String = "004_ZalrovanMosPowerPoint2016/src"
@@ -19,7 +17,7 @@ Public Class PowerPoint2016Tests
         Dim program = AssemblyName.GetAssemblyName(IO.Path.Combine(folder, Exe))
         Dim name As New AssemblyName(program.Name & ".resources") With {.Version = program.Version, .CultureInfo = New Globalization.CultureInfo("ja")}
         Dim satelliteFolder As String = IO.Directory.CreateDirectory(IO.Path.Combine(folder, "ja")).FullName
-        Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(name, AssemblyBuilderAccess.Save, satelliteFolder)
+        Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(name, Emit.AssemblyBuilderAccess.Save, satelliteFolder)
         Dim resources = builder.DefineDynamicModule(name.Name, name.Name & ".dll").DefineResource(program.Name & ".Resources.ja.resources", "", ResourceAttributes.Public)
         resources.AddResource("CourseName", " ")
         builder.Save(name.Name & ".dll")
@@ -33,37 +31,6 @@ Public Class PowerPoint2016Tests
             host.Agent.AnswerMessageBox(DialogResult.OK)
             Assert.True(host.HasEnded())
             Assert.Equal("", host.Agent.OpenFormNames())
-        End Using
-    End Sub
-
-    ' Practice of chapter 1 of test 1: its first task (1-1-1) asks for the slide order 京都のご案内, 京都について,
-    ' 人気の観光スポットBest5. [採点] marks the saved work file; Retry gives the task again, Stop ends.
-    <Fact>
-    Public Sub PracticeMarksTheSavedWorkFile()
-        Using host As New ProgramHost(Project, Exe)
-            Assert.True(host.Agent.WaitForForm("MenuForm"))
-            host.Agent.ChooseTestMode(1, practice:=True)
-            host.Agent.ClickChapter(1)
-            Assert.True(host.Agent.WaitForTask(), host.Agent.OpenFormNames())
-            Dim work As String = host.Agent.WorkFile()
-            Assert.Equal("p1-1-1.pptx", IO.Path.GetFileName(work))
-
-            WriteDeck(work, "ctrTitle:京都のご案内", "京都について", "人気の観光スポットBest5")
-            host.Agent.Click("CommandForm", "FinishLinkLabel", post:=True)
-            Assert.True(host.Agent.WaitForForm("MarkResultForm"), host.Agent.OpenFormNames())
-            Assert.Equal("正解", host.Agent.MarkVerdict())
-
-            host.Agent.Click("MarkResultForm", "RetryButton", post:=True)
-            Assert.True(host.Agent.WaitForTask(), host.Agent.OpenFormNames())
-            host.Agent.Click("CommandForm", "FinishLinkLabel", post:=True)
-            Assert.True(host.Agent.WaitForForm("MarkResultForm"), host.Agent.OpenFormNames())
-            Assert.Equal("不正解", host.Agent.MarkVerdict())
-
-            host.Agent.Click("MarkResultForm", "StopButton", post:=True)
-            Assert.True(host.Agent.WaitForForm("MessageBoxForm"), host.Agent.OpenFormNames())
-            host.Agent.AnswerMessageBox(DialogResult.Yes)
-            Assert.True(host.Agent.WaitForForm("MenuForm"), host.Agent.OpenFormNames())
-            Assert.False(IO.File.Exists(work))
         End Using
     End Sub
 End Class

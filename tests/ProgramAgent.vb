@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports Zalrovan.Mos.Mos2016.Core
-
 ' Lives in the program's AppDomain (see ProgramHost) and works its forms on the UI thread.
 Partial Public Class ProgramAgent
     Inherits MarshalByRefObject
@@ -37,6 +34,8 @@ Partial Public Class ProgramAgent
         If forms.Count = 0 OrElse Not forms(0).IsHandleCreated Then Return Nothing
         If _ui Is Nothing Then
             _ui = CType(forms(0).Invoke(Function() Threading.SynchronizationContext.Current), Threading.SynchronizationContext)
+            ' Before Application.Run the UI thread has no context yet.
+            If _ui Is Nothing Then Return Nothing
         End If
         Dim result As T
         _ui.Send(Sub(state) result = work(), Nothing)

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Threading
-
 ' Runs a test program (004/005) the way its exe runs, but inside this test process: in an AppDomain of its
 ' own whose entry assembly is the program (AppDomain.ExecuteAssembly), so the core reads the program's own
 ' resources, bank and settings, with the process's command line set to the program's (Mono's runtime call),
@@ -19,13 +16,14 @@ Public Class ProgramHost
     Public ReadOnly Property Failure As Exception
 
     ' The program's build output is copied to a folder of its own, which prepare may change before the start.
-    Public Sub New(projectFolder As String, exeName As String, Optional args As String() = Nothing, Optional prepare As Action(Of String) = Nothing, Optional uiCulture As Globalization.CultureInfo = Nothing)
+    ' userHome gives the home of an earlier run (its data and settings), as a restart of the program finds it.
+    Public Sub New(projectFolder As String, exeName As String, Optional args As String() = Nothing, Optional prepare As Action(Of String) = Nothing, Optional uiCulture As Globalization.CultureInfo = Nothing, Optional userHome As String = Nothing)
         args = If(args, {})
         Dim root As String = NewTempFolder().FullName
         Folder = Path.Combine(root, "program")
         CopyFolder(BuildOutput(projectFolder), Folder)
         ' The user's data, logs and settings go to a home of this run, with the Office folder an install leaves.
-        Home = Path.Combine(root, "home")
+        Home = If(userHome, Path.Combine(root, "home"))
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(Home, "data"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Home, "config"))
         Directory.CreateDirectory(Path.Combine(Home, "data", "Microsoft", "Office"))

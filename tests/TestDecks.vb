@@ -1,13 +1,9 @@
-Imports DocumentFormat.OpenXml.Packaging
-Imports P = DocumentFormat.OpenXml.Presentation
-Imports A = DocumentFormat.OpenXml.Drawing
-
 ' Small decks for the tests, made from the program's plain deck: one slide a title.
 Public Module TestDecks
     ' A slide's title; "ctrTitle:" before it makes the slide's title placeholder a centred title.
     Public Sub WriteDeck(path As String, ParamArray titles As String())
         IO.File.Copy(IO.Path.Combine(BuildOutput("004_ZalrovanMosPowerPoint2016/src"), "Files", "Workbook", "Test1", "p1-1-1.pptx"), path, True)
-        Using document = PresentationDocument.Open(path, True)
+        Using document = Packaging.PresentationDocument.Open(path, True)
             Dim presentation = document.PresentationPart
             Dim template = presentation.SlideParts.First()
             Dim slideIds = presentation.Presentation.SlideIdList

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.IO.Compression
-
 ' 001: the update manager closes its parent, applies the downloaded zips beside it and restarts it.
 Public Class UpdateManagerTests
 

@@ -544,6 +544,13 @@ Public Class MenuForm
         Me.Focus()
         Me.BringToFront()
         User32APIUtility.SetForegroundWindow(Me.Handle)
+        ' The style changes above make the windows anew, and remade windows need not keep the
+        ' stacking of their controls, so the panels that overlap are raised again in their order.
+        For Each panel As Control In {Me.MainPanel, Me.MainTestResultDetailPanel}
+            For Each child As Control In panel.Controls.Cast(Of Control)().Reverse().ToList()
+                child.BringToFront()
+            Next
+        Next
     End Sub
 
     ''' <summary>

@@ -703,8 +703,10 @@ Public Class TestManager
 
         Application.DoEvents()
 
-        ' The owner of the command panel is disposed here; ShowWindows makes a new one before
-        ' showing the panel again.
+        ' The owner of the command panel is disposed here, and the panel with it; ShowWindows makes
+        ' new ones before showing the panel again. (Mono only unhooks an owned form, whose window
+        ' is then lost, so the panel is disposed by name.)
+        _command.Dispose()
         _dummyMainForm.Close()
         _dummyMainForm.Dispose()
 

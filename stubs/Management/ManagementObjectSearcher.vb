@@ -1,7 +1,5 @@
 ' Stand-in for System.Management (WMI): answers "SELECT <property> FROM Win32_Process WHERE ProcessId = <pid>"
 ' for ParentProcessId and ExecutablePath from Linux's /proc. Only the members the update manager calls.
-Imports System.IO
-Imports System.Text.RegularExpressions
 
 Namespace System.Management
 

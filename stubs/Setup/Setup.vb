@@ -1,7 +1,8 @@
 ' Stand-in for an Office 2016 install as the programs check it: writes, in Mono's registry, the file
 ' associations Office leaves for .pptx/.xlsx/.docx (HKEY_CLASSES_ROOT\<ext> -> ProgID -> shell\open\command),
 ' pointing at the Office stand-in's file beside this program, and creates the user's Office settings folder
-' (LocalApplicationData\Microsoft\Office). Running it again rewrites the same values.
+' (LocalApplicationData\Microsoft\Office); and, for the answer-movie package installed apart from the programs,
+' its player (the stand-in mos_player2015.exe) where each program looks for it. Running it again rewrites the same.
 Module Setup
 
     ''' <summary>
@@ -11,6 +12,16 @@ Module Setup
         {".pptx", "PowerPoint.Show.12"},
         {".xlsx", "Excel.Sheet.12"},
         {".docx", "Word.Document.12"}
+    }
+
+    ''' <summary>
+    ''' Each test program's folder and course name. The movie package keeps its player in
+    ''' &lt;common Videos&gt;\MOS模擬テスト動画\&lt;course&gt;\Player; Mono's common Videos folder is "", so a program
+    ''' looks there under its working folder, which is its output folder when started the README's way.
+    ''' </summary>
+    Private ReadOnly Programs As String(,) = {
+        {"004_ZalrovanMosPowerPoint2016", "PowerPoint 2016"},
+        {"005_ZalrovanMosPowerPoint2019", "PowerPoint 2019"}
     }
 
     Sub Main()
@@ -37,6 +48,16 @@ Module Setup
         Dim settingsFolder As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "Microsoft", "Office")
         System.IO.Directory.CreateDirectory(settingsFolder)
         Console.WriteLine("Office settings folder: {0}", settingsFolder)
+
+        ' This program runs from stubs/Setup/bin/<configuration>; the programs' output folders have the same configuration.
+        Dim setupFolder As New System.IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Dim root As String = setupFolder.Parent.Parent.Parent.Parent.FullName
+        For i As Integer = 0 To Programs.GetUpperBound(0)
+            Dim playerFolder As String = System.IO.Path.Combine(root, Programs(i, 0), "src", "bin", setupFolder.Name, "MOS模擬テスト動画", Programs(i, 1), "Player")
+            System.IO.Directory.CreateDirectory(playerFolder)
+            System.IO.File.Copy(System.IO.Path.Combine(setupFolder.FullName, "mos_player2015.exe"), System.IO.Path.Combine(playerFolder, "mos_player2015.exe"), True)
+            Console.WriteLine("Movie player: {0}", playerFolder)
+        Next
     End Sub
 
 End Module
