@@ -224,7 +224,11 @@ Public Class AssemblyUtility
         Return worker
     End Function
 
-    Private Shared Function NewEntryAssemblyInstance(ByVal name As String) As Object
+    ''' <summary>
+    ''' エントリ アセンブリの "{ルート名前空間}.{name}" のインスタンスを生成します。
+    ''' </summary>
+    ''' <returns>型が無い場合 Nothing</returns>
+    Friend Shared Function NewEntryAssemblyInstance(ByVal name As String) As Object
         Dim asm = GetTargetAssembly(Nothing)
         Dim workerType = asm.GetType(String.Format("{0}.{1}", GetNamespace(asm), name), False)
         If workerType Is Nothing Then

@@ -449,7 +449,7 @@ Public Class DataSetUtility
         Return returnValue
     End Function
 
-    Private Shared Function NewTestResultSectionSummary(testresult As MosDataSet.TestResultRow, dataSource As MosDataSet) As DataTable
+    Friend Shared Function NewTestResultSectionSummary(testresult As MosDataSet.TestResultRow, dataSource As MosDataSet) As DataTable
         Dim test As MosDataSet.TestRow = testresult.TestRow
         Dim taskResultDictionary As New Dictionary(Of MosDataSet.TaskRow, Boolean)
         For Each taskResult In testresult.GetTaskResultRows.OrderBy(Function(r) r.Number)

@@ -40,11 +40,8 @@ Public Class SectionPanel
             Return _dataSource
         End Get
         Set(value As MosDataSet)
+            ' Only stored: SectionResultPanel sets TestResultId right after, which binds.
             _dataSource = value
-            ' Binds only once an id has been set, so the two properties can be set in either order.
-            If TestResultId <> 0 Then
-                BindDataSource(_dataSource, TestResultId)
-            End If
         End Set
     End Property
 
@@ -91,14 +88,12 @@ Public Class SectionPanel
 
         SectionFlowLayoutPanel.SuspendLayout()
         ' The summary rows come in ascending section Number.
-        Using report As MosDataSet = DataSetUtility.NewReportDataSet(dataSource, testResult, SettingUtility.Instance.UserName)
-            For Each summary As DataRow In report.Tables("TestResultSectionSummary").Rows
-                Dim number = CInt(summary("SectionNumber"))
-                Dim section = dataSource.Section.FirstOrDefault(Function(s) s.Number = number)
-                If section Is Nothing Then Continue For
-                SectionFlowLayoutPanel.Controls.Add(NewSectionRow(section, CBool(summary("IsValid")), CInt(summary("Width"))))
-            Next
-        End Using
+        For Each summary As DataRow In DataSetUtility.NewTestResultSectionSummary(testResult, dataSource).Rows
+            Dim number = CInt(summary("SectionNumber"))
+            Dim section = dataSource.Section.FirstOrDefault(Function(s) s.Number = number)
+            If section Is Nothing Then Continue For
+            SectionFlowLayoutPanel.Controls.Add(NewSectionRow(section, CBool(summary("IsValid")), CInt(summary("Width"))))
+        Next
         SectionFlowLayoutPanel.ResumeLayout()
     End Sub
 

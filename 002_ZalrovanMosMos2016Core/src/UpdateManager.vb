@@ -212,7 +212,7 @@ Public Class UpdateManager
         ' absolute address stays as it is.
         arguments.AddRange(rows.Select(Function(r) New Uri(source, r.FileName).AbsoluteUri))
 
-        Dim fileName As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), UpdateManagerFileName)
+        Dim fileName As String = FileUtility.GetFileInfo(UpdateManagerFileName).FullName
         Try
             FileUtility.RunElevated(fileName, String.Join(" ", arguments.Select(Function(a) """" & a & """")), Nothing, False)
         Catch ex As Exception

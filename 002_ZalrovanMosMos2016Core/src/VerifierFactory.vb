@@ -11,13 +11,7 @@ Public Class VerifierFactory
     Public Shared Function GetVerifier(ByVal task As MosDataSet.TaskRow) As AbstractVerifier
         ' For example test 1, project 1, task 2 of Zalrovan.Mos.PowerPoint2016 gives
         ' Zalrovan.Mos.PowerPoint2016.Verifier1_1_2.
-        Dim typeName As String = $"{AssemblyUtility.GetNamespace(Nothing)}.Verifier{task.ProjectRow.TestRow.Number}_{task.ProjectRow.Number}_{task.Number}"
-        Dim verifierType As Type = Reflection.Assembly.GetEntryAssembly().GetType(typeName)
-        If verifierType Is Nothing Then
-            Return Nothing
-        End If
-
-        Return DirectCast(Activator.CreateInstance(verifierType, True), AbstractVerifier)
+        Return DirectCast(AssemblyUtility.NewEntryAssemblyInstance($"Verifier{task.ProjectRow.TestRow.Number}_{task.ProjectRow.Number}_{task.Number}"), AbstractVerifier)
     End Function
 
 End Class

@@ -1140,6 +1140,13 @@ Public Class Word16Manager
 
     End Sub
 
+    ''' <summary>
+    ''' 既定ステータス (WordStartupWorker が変更履歴の表示をこの値にします)
+    ''' </summary>
+    Friend Function GetDefaultStatus() As Word15Status
+        Return DirectCast(NewDefaultStatus(), Word15Status)
+    End Function
+
     Protected Overrides Function NewDefaultStatus() As AbstractStatus
 
         ' Only the zoom is set by this constructor. The integers below are stored raw and

@@ -11,16 +11,17 @@ Public Class WordStartupWorker
     Private _userStatus As Word16Manager.Word15Status
 
     ''' <summary>
-    ''' 現在の設定を保持し、変更履歴の表示に関する設定を既定値 (Word16Manager の既定ステータスと同じ値) にする
+    ''' 現在の設定を保持し、変更履歴の表示に関する設定を Word16Manager の既定ステータスの値にする
     ''' </summary>
     Public Overrides Sub InitializeStartup()
         Dim manager = DirectCast(OfficeManager, Word16Manager)
         _userStatus = New Word16Manager.Word15Status(manager, False)
+        Dim defaults = manager.GetDefaultStatus()
         With manager.Application.Options
-            .MoveFromTextMark = 1
-            .MoveToTextMark = 4
-            .RevisedPropertiesMark = 0
-            .RevisedPropertiesColor = Microsoft.Office.Interop.Word.WdColorIndex.wdByAuthor
+            .MoveFromTextMark = defaults.MoveFromTextMark
+            .MoveToTextMark = defaults.MoveToTextMark
+            .RevisedPropertiesMark = defaults.RevisedPropertiesMark
+            .RevisedPropertiesColor = defaults.RevisedPropertiesColor
         End With
     End Sub
 
