@@ -18,7 +18,7 @@ Namespace System.Management
             Dim pid As Integer = Integer.Parse(m.Groups(2).Value)
             Dim items As New List(Of ManagementBaseObject)
             If Directory.Exists("/proc/" & pid) Then
-                items.Add(New ManagementBaseObject(pid, m.Groups(1).Value))
+                items.Add(New ManagementBaseObject(pid))
             End If
             Return New ManagementObjectCollection(items)
         End Function
@@ -66,11 +66,9 @@ Namespace System.Management
 
     Public Class ManagementBaseObject
         Private ReadOnly _pid As Integer
-        Private ReadOnly _propertyName As String
 
-        Friend Sub New(pid As Integer, propertyName As String)
+        Friend Sub New(pid As Integer)
             _pid = pid
-            _propertyName = propertyName
         End Sub
 
         Default Public ReadOnly Property Item(propertyName As String) As Object

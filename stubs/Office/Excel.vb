@@ -1,7 +1,8 @@
 ' Stand-in for Microsoft Excel 2016's interop types (Microsoft.Office.Interop.Excel): the members
 ' Excel16Manager calls. It opens no window and computes nothing: it keeps the workbooks it was given, their
 ' sheet names as the files list them, and every setting made through it. What only Excel's engine knows
-' (drawing objects, charts, allow-edit ranges, tracer arrows, the cell selection) it does not answer.
+' (drawing objects, charts, allow-edit ranges, cell ranges and their tracer arrows, the cell selection) it
+' does not answer.
 Namespace Microsoft.Office.Interop.Excel
 
     Public Enum XlWindowState
@@ -42,18 +43,13 @@ Namespace Microsoft.Office.Interop.Excel
         Public Event WorkbookBeforeClose As AppEvents_WorkbookBeforeCloseEventHandler
         Public Event WorkbookBeforeSave As AppEvents_WorkbookBeforeSaveEventHandler
 
-        Private ReadOnly _workbooks As Workbooks
         Private _isRaisingBeforeSave As Boolean
 
         Public Sub New()
-            _workbooks = New Workbooks(Me)
+            Workbooks = New Workbooks(Me)
         End Sub
 
         Public ReadOnly Property Workbooks As Workbooks
-            Get
-                Return _workbooks
-            End Get
-        End Property
 
         Public Property Top As Double
         Public Property Left As Double
@@ -88,7 +84,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' </summary>
         Public ReadOnly Property ActiveWorkbook As Workbook
             Get
-                Return _workbooks.Active
+                Return Workbooks.Active
             End Get
         End Property
 
@@ -143,10 +139,10 @@ Namespace Microsoft.Office.Interop.Excel
         ''' Closes every workbook (each raises WorkbookBeforeClose); Excel stays when a handler cancels.
         ''' </summary>
         Public Sub Quit()
-            For Each workbook As Workbook In _workbooks.Cast(Of Workbook)().ToList()
+            For Each workbook As Workbook In Workbooks.Cast(Of Workbook)().ToList()
                 workbook.Close()
             Next
-            If _workbooks.Active Is Nothing Then
+            If Workbooks.Active Is Nothing Then
                 Visible = False
             End If
         End Sub
@@ -184,7 +180,6 @@ Namespace Microsoft.Office.Interop.Excel
 
         Private ReadOnly _application As Application
         Private ReadOnly _items As New List(Of Workbook)
-        Private _active As Workbook
 
         Friend Sub New(application As Application)
             _application = application
@@ -200,7 +195,7 @@ Namespace Microsoft.Office.Interop.Excel
             End If
             Dim workbook As New Workbook(_application, System.IO.Path.GetFullPath(Filename))
             _items.Add(workbook)
-            _active = workbook
+            Active = workbook
             Return workbook
         End Function
 
@@ -211,18 +206,11 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Friend Property Active As Workbook
-            Get
-                Return _active
-            End Get
-            Set(value As Workbook)
-                _active = value
-            End Set
-        End Property
 
         Friend Sub Remove(workbook As Workbook)
             _items.Remove(workbook)
-            If _active Is workbook Then
-                _active = _items.LastOrDefault()
+            If Active Is workbook Then
+                Active = _items.LastOrDefault()
             End If
         End Sub
 
@@ -283,7 +271,6 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Public Property Final As Boolean
-        Public Property Saved As Boolean = True
         Public ReadOnly Property ProtectStructure As Boolean
         Public ReadOnly Property ProtectWindows As Boolean
         Friend ReadOnly Property Window As New Window()
@@ -329,13 +316,11 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         ''' <summary>
-        ''' Saves in place unless a WorkbookBeforeSave handler cancels. The file already holds the
-        ''' learner's edits (they reach it from outside), so it is left as it is on disk.
+        ''' Saves in place: raises WorkbookBeforeSave and, whether a handler cancels or not, leaves the
+        ''' file as it is on disk, as it already holds the learner's edits (they reach it from outside).
         ''' </summary>
         Public Sub Save()
-            If Not _application.OnWorkbookBeforeSave(Me) Then
-                Saved = True
-            End If
+            _application.OnWorkbookBeforeSave(Me)
         End Sub
 
         ''' <summary>
@@ -351,7 +336,6 @@ Namespace Microsoft.Office.Interop.Excel
             If TypeOf FileFormat Is XlFileFormat OrElse TypeOf FileFormat Is Integer Then
                 _fileFormat = CType(FileFormat, XlFileFormat)
             End If
-            Saved = True
         End Sub
 
         ''' <summary>
@@ -479,15 +463,11 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         ''' <summary>
-        ''' A range by A1 address ("D4" or "A1:B3"); Cell2, when given, is the opposite corner.
+        ''' A range of cells, which the stand-in does not address: it holds no cells.
         ''' </summary>
         Public ReadOnly Property Range(Cell1 As Object, Optional Cell2 As Object = Nothing) As Range
             Get
-                Dim address = CStr(Cell1)
-                If TypeOf Cell2 Is String Then
-                    address &= ":" & CStr(Cell2)
-                End If
-                Return Excel.Range.Parse(address)
+                Throw New NotSupportedException("The Excel stand-in does not address cells.")
             End Get
         End Property
 
@@ -513,62 +493,14 @@ Namespace Microsoft.Office.Interop.Excel
     ''' <summary>
     ''' A rectangular block of cells.
     ''' </summary>
-    Public Class Range
-        Private ReadOnly _rowCount As Integer
-        Private ReadOnly _columnCount As Integer
-        Private ReadOnly _count As Integer
-
-        Private Sub New(row As Integer, column As Integer, rowCount As Integer, columnCount As Integer, count As Integer)
-            Me.Row = row
-            Me.Column = column
-            _rowCount = rowCount
-            _columnCount = columnCount
-            _count = count
-        End Sub
-
-        Friend Shared Function Parse(address As String) As Range
-            Dim corners = address.Replace("$", "").Split(":"c).Select(Function(cell) System.Text.RegularExpressions.Regex.Match(cell.Trim().ToUpperInvariant(), "^([A-Z]+)([0-9]+)$")).ToList()
-            If corners.Any(Function(m) Not m.Success) Then
-                Throw New System.Runtime.InteropServices.COMException("Method 'Range' of object '_Worksheet' failed.", Application.ExcelError)
-            End If
-            Dim rows = corners.Select(Function(m) CInt(m.Groups(2).Value)).ToList()
-            Dim columns = corners.Select(Function(m) m.Groups(1).Value.Aggregate(0, Function(n, c) n * 26 + (AscW(c) - AscW("A"c) + 1))).ToList()
-            Dim rowCount = rows.Max() - rows.Min() + 1
-            Dim columnCount = columns.Max() - columns.Min() + 1
-            Return New Range(rows.Min(), columns.Min(), rowCount, columnCount, rowCount * columnCount)
-        End Function
-
-        Public ReadOnly Property Row As Integer
-        Public ReadOnly Property Column As Integer
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _count
-            End Get
-        End Property
-
-        ''' <summary>The same cells counted by rows.</summary>
-        Public ReadOnly Property Rows As Range
-            Get
-                Return New Range(Row, Column, _rowCount, _columnCount, _rowCount)
-            End Get
-        End Property
-
-        ''' <summary>The same cells counted by columns.</summary>
-        Public ReadOnly Property Columns As Range
-            Get
-                Return New Range(Row, Column, _rowCount, _columnCount, _columnCount)
-            End Get
-        End Property
-
-        ''' <summary>
-        ''' Follows a tracer arrow. Tracer arrows are shown from Excel's user interface, which the
-        ''' stand-in has not, so none is shown and Excel's error for that is raised.
-        ''' </summary>
-        Public Function NavigateArrow(Optional TowardPrecedent As Object = Nothing, Optional ArrowNumber As Object = Nothing, Optional LinkNumber As Object = Nothing) As Object
-            Throw New System.Runtime.InteropServices.COMException("NavigateArrow method of Range class failed", Application.ExcelError)
-        End Function
-    End Class
+    Public Interface Range
+        ReadOnly Property Row As Integer
+        ReadOnly Property Column As Integer
+        ReadOnly Property Count As Integer
+        ReadOnly Property Rows As Range
+        ReadOnly Property Columns As Range
+        Function NavigateArrow(Optional TowardPrecedent As Object = Nothing, Optional ArrowNumber As Object = Nothing, Optional LinkNumber As Object = Nothing) As Object
+    End Interface
 
     ''' <summary>
     ''' A sheet's drawing objects.

@@ -100,18 +100,13 @@ Namespace Microsoft.Office.Interop.PowerPoint
         Public Event SlideShowBegin As EApplication_SlideShowBeginEventHandler
         Public Event SlideShowEnd As EApplication_SlideShowEndEventHandler
 
-        Private ReadOnly _presentations As Presentations
         Private ReadOnly _slideShowWindows As New SlideShowWindows()
 
         Public Sub New()
-            _presentations = New Presentations(Me)
+            Presentations = New Presentations(Me)
         End Sub
 
         Public ReadOnly Property Presentations As Presentations Implements _Application.Presentations
-            Get
-                Return _presentations
-            End Get
-        End Property
 
         Public Property Top As Single Implements _Application.Top
         Public Property Left As Single Implements _Application.Left
@@ -146,7 +141,7 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ''' </summary>
         Public ReadOnly Property ActivePresentation As Presentation Implements _Application.ActivePresentation
             Get
-                Dim active = _presentations.Active
+                Dim active = Presentations.Active
                 If active Is Nothing Then
                     Throw New System.Runtime.InteropServices.COMException("Application.ActivePresentation : Invalid request.  There is no active presentation.", InvalidRequest)
                 End If
@@ -165,10 +160,10 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ''' a handler cancels a close, as PowerPoint does.
         ''' </summary>
         Public Sub Quit() Implements _Application.Quit
-            For Each presentation As Presentation In _presentations.Cast(Of Presentation)().ToList()
+            For Each presentation As Presentation In Presentations.Cast(Of Presentation)().ToList()
                 presentation.Close()
             Next
-            If Not _presentations.Cast(Of Presentation)().Any() Then
+            If Not Presentations.Cast(Of Presentation)().Any() Then
                 Visible = Core.MsoTriState.msoFalse
             End If
         End Sub
@@ -282,7 +277,6 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ''' it is left as it is on disk.
         ''' </summary>
         Public Sub Save()
-            Saved = Core.MsoTriState.msoTrue
         End Sub
 
         ''' <summary>
@@ -291,7 +285,6 @@ Namespace Microsoft.Office.Interop.PowerPoint
         ''' </summary>
         Public Sub SaveAs(FileName As String, Optional FileFormat As PpSaveAsFileType = PpSaveAsFileType.ppSaveAsDefault, Optional EmbedTrueTypeFonts As Core.MsoTriState = Core.MsoTriState.msoTriStateMixed)
             _fullName = Core.DocumentFile.CopyAs(_fullName, FileName)
-            Saved = Core.MsoTriState.msoTrue
         End Sub
 
         ''' <summary>
@@ -390,20 +383,18 @@ Namespace Microsoft.Office.Interop.PowerPoint
     End Interface
 
     ''' <summary>
-    ''' The running slide shows (1-based).
+    ''' The running slide shows (1-based): none, as nothing in the stand-in starts one.
     ''' </summary>
     Public Class SlideShowWindows
-        Private ReadOnly _items As New List(Of SlideShowWindow)
-
         Public ReadOnly Property Count As Integer
             Get
-                Return _items.Count
+                Return 0
             End Get
         End Property
 
         Default Public ReadOnly Property Item(index As Integer) As SlideShowWindow
             Get
-                Return _items(index - 1)
+                Throw New ArgumentOutOfRangeException(NameOf(index))
             End Get
         End Property
     End Class

@@ -57,17 +57,11 @@ Namespace Microsoft.Office.Interop.Word
         Public Event DocumentBeforeClose As ApplicationEvents4_DocumentBeforeCloseEventHandler
         Public Event DocumentOpen As ApplicationEvents4_DocumentOpenEventHandler
 
-        Private ReadOnly _documents As Documents
-
         Public Sub New()
-            _documents = New Documents(Me)
+            Documents = New Documents(Me)
         End Sub
 
         Public ReadOnly Property Documents As Documents
-            Get
-                Return _documents
-            End Get
-        End Property
 
         Public Property Top As Integer
         Public Property Left As Integer
@@ -89,11 +83,7 @@ Namespace Microsoft.Office.Interop.Word
         ''' </summary>
         Public ReadOnly Property ActiveDocument As Document
             Get
-                Dim active = _documents.Active
-                If active Is Nothing Then
-                    Throw New System.Runtime.InteropServices.COMException("This command is not available because no document is open.", NoDocumentOpen)
-                End If
-                Return active
+                Return OpenDocument()
             End Get
         End Property
 
@@ -117,21 +107,28 @@ Namespace Microsoft.Office.Interop.Word
         ''' insertion point stays; like Word it needs an open document.
         ''' </summary>
         Public Sub GoBack()
-            If _documents.Active IsNot Nothing Then
-                Return
-            End If
-            Throw New System.Runtime.InteropServices.COMException("This command is not available because no document is open.", NoDocumentOpen)
+            OpenDocument()
         End Sub
 
         ''' <summary>
-        ''' Closes every document (each raises DocumentBeforeClose), saving them unless SaveChanges is
-        ''' wdDoNotSaveChanges; Word stays when a handler cancels.
+        ''' The active document; Word's error when no document is open.
+        ''' </summary>
+        Private Function OpenDocument() As Document
+            Dim active = Documents.Active
+            If active Is Nothing Then
+                Throw New System.Runtime.InteropServices.COMException("This command is not available because no document is open.", NoDocumentOpen)
+            End If
+            Return active
+        End Function
+
+        ''' <summary>
+        ''' Closes every document (each raises DocumentBeforeClose); Word stays when a handler cancels.
         ''' </summary>
         Public Sub Quit(Optional ByRef SaveChanges As Object = Nothing, Optional ByRef OriginalFormat As Object = Nothing, Optional ByRef RouteDocument As Object = Nothing)
-            For Each document As Document In _documents.Cast(Of Document)().ToList()
+            For Each document As Document In Documents.Cast(Of Document)().ToList()
                 document.Close(SaveChanges)
             Next
-            If _documents.Active Is Nothing Then
+            If Documents.Active Is Nothing Then
                 Visible = False
             End If
         End Sub
@@ -212,7 +209,6 @@ Namespace Microsoft.Office.Interop.Word
 
         Public ReadOnly Property ActiveWindow As Window
         Public Property Final As Boolean
-        Public Property Saved As Boolean = True
         Public ReadOnly Property Subdocuments As New Subdocuments()
 
         Public ReadOnly Property HasVBProject As Boolean
@@ -235,7 +231,6 @@ Namespace Microsoft.Office.Interop.Word
         ''' it is left as it is on disk.
         ''' </summary>
         Public Sub Save()
-            Saved = True
         End Sub
 
         ''' <summary>
@@ -244,19 +239,15 @@ Namespace Microsoft.Office.Interop.Word
         ''' </summary>
         Public Sub SaveAs2(Optional ByRef FileName As Object = Nothing, Optional ByRef FileFormat As Object = Nothing)
             _fullName = Core.DocumentFile.CopyAs(_fullName, CStr(FileName))
-            Saved = True
         End Sub
 
         ''' <summary>
-        ''' Closes the document unless a DocumentBeforeClose handler cancels; it is saved first unless
-        ''' SaveChanges is missing or wdDoNotSaveChanges.
+        ''' Closes the document unless a DocumentBeforeClose handler cancels. A save first, which
+        ''' SaveChanges may ask for, would leave the file as it is (see Save).
         ''' </summary>
         Public Sub Close(Optional ByRef SaveChanges As Object = Nothing, Optional ByRef OriginalFormat As Object = Nothing, Optional ByRef RouteDocument As Object = Nothing)
             If _application.OnDocumentBeforeClose(Me) Then
                 Return
-            End If
-            If SaveChanges IsNot Nothing AndAlso Not TypeOf SaveChanges Is System.Reflection.Missing AndAlso CInt(SaveChanges) <> WdSaveOptions.wdDoNotSaveChanges Then
-                Save()
             End If
             _application.Documents.Remove(Me)
         End Sub
@@ -303,7 +294,7 @@ Namespace Microsoft.Office.Interop.Word
         Private ReadOnly _items As New List(Of Pane)
 
         Friend Sub New()
-            _items.Add(New Pane(Me))
+            _items.Add(New Pane())
         End Sub
 
         Default Public ReadOnly Property Item(Index As Integer) As Pane
@@ -311,23 +302,19 @@ Namespace Microsoft.Office.Interop.Word
                 Return _items(Index - 1)
             End Get
         End Property
-
-        Friend Sub Remove(pane As Pane)
-            _items.Remove(pane)
-        End Sub
     End Class
 
+    ''' <summary>
+    ''' A pane of a window. A window here is never split (View.SplitSpecial stays 0), so its one pane is
+    ''' never closed and Close does nothing.
+    ''' </summary>
     Public Class Pane
-        Private ReadOnly _panes As Panes
-
-        Friend Sub New(panes As Panes)
-            _panes = panes
+        Friend Sub New()
         End Sub
 
         Public ReadOnly Property View As New View()
 
         Public Sub Close()
-            _panes.Remove(Me)
         End Sub
     End Class
 
@@ -372,15 +359,13 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     ''' <summary>
-    ''' The loaded templates.
+    ''' The loaded templates: none (see Application.Templates).
     ''' </summary>
     Public Class Templates
         Implements IEnumerable
 
-        Private ReadOnly _items As New List(Of Template)
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return _items.GetEnumerator()
+            Return Enumerable.Empty(Of Template)().GetEnumerator()
         End Function
     End Class
 

@@ -53,9 +53,8 @@ Namespace Shell32
         End Function
 
         ''' <summary>
-        ''' With vItem Nothing, the header of column iColumn; otherwise the item's value in that column, empty when
-        ''' the file carries none or is no media file TagLibSharp reads. Past the last column both are empty. The
-        ''' bit rate reads as Windows shows it, a left-to-right mark (U+200E), the kilobits per second, "kbps".
+        ''' With vItem Nothing, the header of column iColumn; otherwise the item's value in that column (see
+        ''' FolderItem.Details). Past the last column both are empty.
         ''' </summary>
         Public Function GetDetailsOf(vItem As Object, iColumn As Integer) As String
             If iColumn < 0 OrElse iColumn >= Columns.Length Then
@@ -64,19 +63,7 @@ Namespace Shell32
             If vItem Is Nothing Then
                 Return Columns(iColumn)
             End If
-            Try
-                Using media As TagLib.File = TagLib.File.Create(CType(vItem, FolderItem).Path)
-                    If iColumn = 0 Then
-                        Return If(media.Tag.Title, String.Empty)
-                    End If
-                    Dim kbps As Integer = media.Properties.AudioBitrate
-                    Return If(kbps = 0, String.Empty, ChrW(&H200E) & kbps.ToString() & "kbps")
-                End Using
-            Catch ex As TagLib.UnsupportedFormatException
-                Return String.Empty
-            Catch ex As TagLib.CorruptFileException
-                Return String.Empty
-            End Try
+            Return CType(vItem, FolderItem).Details(iColumn)
         End Function
     End Class
 
@@ -84,6 +71,8 @@ Namespace Shell32
     ''' A file in a folder.
     ''' </summary>
     Public Class FolderItem
+
+        Private _details As String()
 
         Friend Sub New(path As String)
             Me.Path = path
@@ -93,6 +82,33 @@ Namespace Shell32
         ''' The full path of the file.
         ''' </summary>
         Public ReadOnly Property Path As String
+
+        ''' <summary>
+        ''' The file's title and bit rate, in the folder's column order, read once when first asked for. Each
+        ''' is empty when the file carries none or is no media file TagLibSharp reads. The bit rate reads as
+        ''' Windows shows it, a left-to-right mark (U+200E), the kilobits per second, "kbps".
+        ''' </summary>
+        Friend ReadOnly Property Details As String()
+            Get
+                If _details Is Nothing Then
+                    _details = ReadDetails()
+                End If
+                Return _details
+            End Get
+        End Property
+
+        Private Function ReadDetails() As String()
+            Try
+                Using media As TagLib.File = TagLib.File.Create(Path)
+                    Dim kbps As Integer = media.Properties.AudioBitrate
+                    Return {If(media.Tag.Title, String.Empty), If(kbps = 0, String.Empty, ChrW(&H200E) & kbps.ToString() & "kbps")}
+                End Using
+            Catch ex As TagLib.UnsupportedFormatException
+                Return {String.Empty, String.Empty}
+            Catch ex As TagLib.CorruptFileException
+                Return {String.Empty, String.Empty}
+            End Try
+        End Function
     End Class
 
 End Namespace

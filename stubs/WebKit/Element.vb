@@ -15,9 +15,6 @@ Namespace Mono.WebKit
         ''' </summary>
         Private Shared ReadOnly BooleanAttributes As String() = {"checked", "selected", "disabled", "readonly", "multiple"}
 
-        Private _scrollLeft As Integer
-        Private _scrollTop As Integer
-
         Friend Sub New(doc As Document, source As HtmlAgilityPack.HtmlNode)
             MyBase.New(doc, source)
         End Sub
@@ -164,22 +161,7 @@ Namespace Mono.WebKit
         ''' Where the element is scrolled to; kept as set (the window's ScrollTo sets the body's).
         ''' </summary>
         Public Property ScrollLeft As Integer Implements IElement.ScrollLeft
-            Get
-                Return _scrollLeft
-            End Get
-            Set(value As Integer)
-                _scrollLeft = value
-            End Set
-        End Property
-
         Public Property ScrollTop As Integer Implements IElement.ScrollTop
-            Get
-                Return _scrollTop
-            End Get
-            Set(value As Integer)
-                _scrollTop = value
-            End Set
-        End Property
 
         Public Sub ScrollIntoView(alignWithTop As Boolean) Implements IElement.ScrollIntoView
         End Sub

@@ -1,9 +1,10 @@
 ' Stand-in for the browser engine behind Mono's WinForms WebBrowser (what Mono.WebBrowser.IWebBrowser asks of
-' one; reached through the proxy in WebBrowser.vb). A page file, about:blank or given markup is parsed by
-' HtmlAgilityPack into a DOM and the load events are raised, so WinForms' Document and DocumentCompleted work.
-' Nothing is drawn, no script runs and nothing is fetched from the network; members the core never reaches
-' return defaults; calls that would do nothing and return nothing (the events never raised, focus, resizing,
-' ExecuteScript) are left out, and the proxy answers them by doing nothing.
+' one; reached through the proxy in WebBrowser.vb). A page file or about:blank is parsed by HtmlAgilityPack
+' into a DOM and the load events are raised, so WinForms' Document and DocumentCompleted work. Nothing is
+' drawn, no script runs and nothing is fetched from the network; members the core never reaches return
+' defaults; calls that would do nothing and return nothing (the events never raised, focus, resizing,
+' ExecuteScript) are left out, and the proxy answers them by doing nothing. So is Render, which WinForms
+' calls only to show a DocumentStream, which the core never sets.
 Namespace Mono.WebKit
 
     ''' <summary>
@@ -20,7 +21,6 @@ Namespace Mono.WebKit
         Private _context As System.Threading.SynchronizationContext
         Private _document As Mono.WebKit.Document
         Private _url As String = "about:blank"
-        Private _initialized As Boolean
         Private _isShutDown As Boolean
 
 #Region "Engine"
@@ -30,7 +30,7 @@ Namespace Mono.WebKit
         ''' </summary>
         Public Function Load(handle As IntPtr, width As Integer, height As Integer) As Boolean
             _context = System.Threading.SynchronizationContext.Current
-            _initialized = True
+            _Initialized = True
             Return True
         End Function
 
@@ -39,10 +39,6 @@ Namespace Mono.WebKit
         End Sub
 
         Public ReadOnly Property Initialized As Boolean
-            Get
-                Return _initialized
-            End Get
-        End Property
 
         Public ReadOnly Property Document As IDocument
             Get
@@ -62,30 +58,13 @@ Namespace Mono.WebKit
             End Get
         End Property
 
-        ''' <summary>
-        ''' Shows the markup (WebBrowser.DocumentStream gives its bytes here once about:blank has loaded).
-        ''' </summary>
-        Public Sub Render(data As Byte())
-            Using reader As New IO.StreamReader(New IO.MemoryStream(data), System.Text.Encoding.UTF8, True)
-                BeginLoad("about:blank", reader.ReadToEnd())
-            End Using
-        End Sub
-
-        Public Sub Render(html As String)
-            BeginLoad("about:blank", html)
-        End Sub
-
-        Public Sub Render(html As String, uri As String, contentType As String)
-            BeginLoad(uri, html)
-        End Sub
-
 #End Region
 
 #Region "Navigation"
 
         Public Sub Go(url As String) Implements INavigation.Go
             _url = url
-            BeginLoad(url, Nothing)
+            BeginLoad(url)
         End Sub
 
         Public Sub Go(url As String, flags As LoadFlags) Implements INavigation.Go
@@ -93,7 +72,7 @@ Namespace Mono.WebKit
         End Sub
 
         Public Sub Reload() Implements INavigation.Reload
-            BeginLoad(_url, Nothing)
+            BeginLoad(_url)
         End Sub
 
         Public Sub Reload(reloadOption As ReloadOption) Implements INavigation.Reload
@@ -108,20 +87,20 @@ Namespace Mono.WebKit
 
 #Region "Loading"
 
-        Private Sub BeginLoad(url As String, html As String)
+        Private Sub BeginLoad(url As String)
             If _context Is Nothing Then
-                LoadPage(url, html)
+                LoadPage(url)
             Else
-                _context.Post(Sub(state) LoadPage(url, html), Nothing)
+                _context.Post(Sub(state) LoadPage(url), Nothing)
             End If
         End Sub
 
         ''' <summary>
-        ''' Loads the page at url (a file; anything else is an empty page), or the given markup, and raises
+        ''' Loads the page at url (a file; anything else is an empty page) and raises
         ''' LoadStarted, LoadCommited, ProgressChanged, the window's Load, the document's LoadStopped and
         ''' LoadFinished (which WinForms turns into Navigating, Navigated and DocumentCompleted).
         ''' </summary>
-        Private Sub LoadPage(url As String, html As String)
+        Private Sub LoadPage(url As String)
             If _isShutDown Then Return
             Dim location As New Uri(url)
             Dim address As String = location.AbsoluteUri
@@ -130,14 +109,12 @@ Namespace Mono.WebKit
             If started.Cancel Then Return
 
             Dim charset As String = "utf-8"
-            If html Is Nothing Then
-                html = String.Empty
-                If location.IsFile AndAlso IO.File.Exists(location.LocalPath) Then
-                    Using reader As New IO.StreamReader(location.LocalPath, System.Text.Encoding.UTF8, True)
-                        html = reader.ReadToEnd()
-                        charset = reader.CurrentEncoding.WebName
-                    End Using
-                End If
+            Dim html As String = String.Empty
+            If location.IsFile AndAlso IO.File.Exists(location.LocalPath) Then
+                Using reader As New IO.StreamReader(location.LocalPath, System.Text.Encoding.UTF8, True)
+                    html = reader.ReadToEnd()
+                    charset = reader.CurrentEncoding.WebName
+                End Using
             End If
             If _document IsNot Nothing Then DirectCast(_document.Window, Mono.WebKit.Window).RaiseUnload()
             _document = Mono.WebKit.Document.Parse(html, address, charset)

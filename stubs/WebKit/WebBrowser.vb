@@ -28,7 +28,8 @@ Namespace Mono.WebKit
 
     ''' <summary>
     ''' Passes each call to the engine's public member of the same name and signature. Calls the engine has no
-    ''' member for return nothing: they are all Subs (handlers of events never raised, focus, resizing, scripts).
+    ''' member for return nothing: they are all Subs (handlers of events never raised, focus, resizing, scripts,
+    ''' Render).
     ''' </summary>
     Friend NotInheritable Class EngineProxy
         Inherits System.Runtime.Remoting.Proxies.RealProxy

@@ -1,9 +1,9 @@
 /*
- * Stand-in for the Windows API entry points the core declares (user32, ntdll RtlGetVersion,
- * wininet InternetGetConnectedState, shell32 SHGetStockIconInfo), mapped onto this library by
- * Mono dllmap entries. It answers as Windows would for this process's own windows: the Office
- * stand-in runs inside this process, so every window belongs to it; moving, ordering and
- * foregrounding succeed and change nothing; no window is found by title.
+ * Stand-in for the Windows API entry points the core calls (user32, ntdll RtlGetVersion,
+ * wininet InternetGetConnectedState), mapped onto this library by Mono dllmap entries. It
+ * answers as Windows would for this process's own windows: the Office stand-in runs inside this
+ * process, so every window belongs to it; moving, ordering and foregrounding succeed and change
+ * nothing; no window is found by title.
  * Strings: Mono marshals CharSet.Auto and Ansi as UTF-8 char strings on Linux.
  */
 #include <stdint.h>
@@ -25,7 +25,6 @@ int32_t GetWindowThreadProcessId(HWND hwnd, int32_t *processId)
 }
 
 BOOL SetForegroundWindow(HWND hwnd) { return 1; }
-BOOL BringWindowToTop(HWND hwnd) { return 1; }
 BOOL SetWindowPos(HWND hwnd, HWND after, int32_t x, int32_t y, int32_t cx, int32_t cy, int32_t flags) { return 1; }
 BOOL IsWindowEnabled(HWND hwnd) { return 1; }
 
@@ -34,10 +33,8 @@ intptr_t SendMessage(HWND hwnd, uint32_t msg, intptr_t wParam, intptr_t lParam) 
 
 /* No window is known by title or relation. */
 HWND FindWindow(const char *className, const char *windowName) { return NULL; }
-HWND FindWindowA(const char *className, const char *windowName) { return NULL; }
 HWND FindWindowEx(HWND parent, HWND childAfter, const char *className, const char *windowName) { return NULL; }
 HWND GetWindow(HWND hwnd, uint32_t cmd) { return NULL; }
-HWND GetTopWindow(HWND hwnd) { return NULL; }
 
 /* Windows here carry no title text. */
 int32_t GetWindowTextLength(HWND hwnd) { return 0; }
@@ -48,31 +45,9 @@ int32_t GetWindowText(HWND hwnd, char *text, int32_t maxCount)
     return 0;
 }
 
-/* A window's system menu is named by the window; bRevert restores it and returns NULL. */
-HWND GetSystemMenu(HWND hwnd, BOOL revert) { return revert ? NULL : hwnd; }
-BOOL DeleteMenu(HWND menu, uint32_t position, uint32_t flags) { return menu != NULL; }
-BOOL DrawMenuBar(HWND hwnd) { return 1; }
-
-/* Window longs are kept per window and index; setting one returns the value it replaces. */
-static struct { HWND hwnd; int32_t index; intptr_t value; } longs[64];
-static int longCount;
-static intptr_t replaceLong(HWND hwnd, int32_t index, intptr_t value)
-{
-    for (int i = 0; i < longCount; i++)
-        if (longs[i].hwnd == hwnd && longs[i].index == index) {
-            intptr_t previous = longs[i].value;
-            longs[i].value = value;
-            return previous;
-        }
-    if (longCount < 64) {
-        longs[longCount].hwnd = hwnd;
-        longs[longCount].index = index;
-        longs[longCount++].value = value;
-    }
-    return 0;
-}
-int32_t SetWindowLong(HWND hwnd, int32_t index, int32_t value) { return (int32_t)replaceLong(hwnd, index, value); }
-intptr_t SetWindowLongPtr(HWND hwnd, int32_t index, intptr_t value) { return replaceLong(hwnd, index, value); }
+/* Setting a window long keeps nothing (nothing reads one back) and returns 0, no previous value. */
+int32_t SetWindowLong(HWND hwnd, int32_t index, int32_t value) { return 0; }
+intptr_t SetWindowLongPtr(HWND hwnd, int32_t index, intptr_t value) { return 0; }
 
 /* The running kernel's version (uname), in the header of RTL_OSVERSIONINFO(EX)W. */
 int32_t RtlGetVersion(uint32_t *info)
@@ -96,6 +71,3 @@ BOOL InternetGetConnectedState(int32_t *flags, int32_t reserved)
         *flags = 0x02;
     return 1;
 }
-
-/* There are no shell stock icons here: E_NOTIMPL, no icon handle. */
-int32_t SHGetStockIconInfo(uint32_t siid, uint32_t flags, void *info) { return (int32_t)0x80004001; }
