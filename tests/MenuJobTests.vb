@@ -15,8 +15,8 @@ Public Class MenuJobTests
     Public Sub SettingsSaveTheNameAndMoveTheResultsToTheChosenFolder()
         Using host As New ProgramHost(Project, Exe)
             Assert.True(host.Agent.WaitForForm("MenuForm"))
-            Dim dataFolder As String = Path.Combine(host.Home, "data", "Zalrovan", "Zalrovan MOS 模擬テスト PowerPoint 2016")
-            File.WriteAllText(Path.Combine(dataFolder, "Zalrovan.Mos.PowerPoint2016.Result.dat"), "results")
+            Dim dataFolder As String = Path.GetDirectoryName(ResultsFile(host.Home))
+            File.WriteAllText(ResultsFile(host.Home), "results")
             Dim chosen As String = Directory.CreateDirectory(Path.Combine(host.Home, "results")).FullName
 
             host.Agent.Click("MenuForm", "SettingsButton", post:=True)
@@ -30,7 +30,7 @@ Public Class MenuJobTests
 
             Assert.Equal({"Zalrovan.Mos.PowerPoint2016.Result.dat"}, Directory.GetFiles(chosen).Select(AddressOf Path.GetFileName))
             Assert.Equal("results", File.ReadAllText(Path.Combine(chosen, "Zalrovan.Mos.PowerPoint2016.Result.dat")))
-            Assert.False(File.Exists(Path.Combine(dataFolder, "Zalrovan.Mos.PowerPoint2016.Result.dat")))
+            Assert.False(File.Exists(ResultsFile(host.Home)))
             Assert.Equal(chosen, SavedSetting(host.Home, "ResultDatSavePath"))
             Assert.Equal("山田 花子", SavedSetting(host.Home, "UserName"))
         End Using
@@ -70,12 +70,7 @@ Public Class MenuJobTests
     End Class
 
     Private Shared Function UpdateRow(version As String, releaseDate As String, file As String) As XElement
-        Dim ns As XNamespace = "http://tempuri.org/MosDataSet.xsd"
-        Return New XElement(ns + "UpdateInfo",
-                            New XElement(ns + "Version", version),
-                            New XElement(ns + "ReleaseDate", releaseDate),
-                            New XElement(ns + "ReleaseNote", "更新 " & version),
-                            New XElement(ns + "FileName", file))
+        Return Row("UpdateInfo", ("Version", version), ("ReleaseDate", releaseDate), ("ReleaseNote", "更新 " & version), ("FileName", file))
     End Function
 
     ' The program restarted by the update manager with "/uv 5.02.3000.00" stores that version. Its menu then offers
@@ -84,8 +79,7 @@ Public Class MenuJobTests
     ' of its arguments stands in for UpdateManager.exe: the real one would close its parent, this test process.)
     <Fact>
     Public Sub UpdateOffersTheNewerVersionsAndHandsThemToTheUpdateManager()
-        Dim ns As XNamespace = "http://tempuri.org/MosDataSet.xsd"
-        Using site As New SupportSite(New XDocument(New XElement(ns + "MosDataSet",
+        Using site As New SupportSite(New XDocument(New XElement(Data + "MosDataSet",
                                                                  UpdateRow("5.00.1000.00", "2024-01-10", "update500.zip"),
                                                                  UpdateRow("5.10.0000.00", "2024-06-01", "update510.zip"),
                                                                  UpdateRow("5.02.3000.00", "2024-02-01", "update502.zip"),
@@ -108,7 +102,7 @@ Public Class MenuJobTests
                 Assert.True(WaitFor(Function() File.Exists(arguments)), host.Agent.OpenFormNames())
                 Assert.Equal("5.10.0000.00 http://127.0.0.1:8080/update503.zip http://127.0.0.1:8080/update510.zip", File.ReadAllText(arguments))
                 Assert.False(host.HasEnded(1))
-                Assert.True(host.Agent.WaitForForm("MenuForm", 1), host.Agent.OpenFormNames())
+                Assert.True(host.Agent.IsFormShown("MenuForm"), host.Agent.OpenFormNames())
             End Using
         End Using
     End Sub

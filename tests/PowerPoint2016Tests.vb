@@ -13,22 +13,10 @@ Public Class PowerPoint2016Tests
     End Sub
 
     ' A Japanese resource file of the program that leaves CourseName blank: the start stops at the text check.
-    Private Shared Sub AddSatelliteWithBlankCourseName(folder As String)
-        Dim program = AssemblyName.GetAssemblyName(IO.Path.Combine(folder, Exe))
-        Dim name As New AssemblyName(program.Name & ".resources") With {.Version = program.Version, .CultureInfo = New Globalization.CultureInfo("ja")}
-        Dim satelliteFolder As String = IO.Directory.CreateDirectory(IO.Path.Combine(folder, "ja")).FullName
-        Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(name, Emit.AssemblyBuilderAccess.Save, satelliteFolder)
-        Dim resources = builder.DefineDynamicModule(name.Name, name.Name & ".dll").DefineResource(program.Name & ".Resources.ja.resources", "", ResourceAttributes.Public)
-        resources.AddResource("CourseName", " ")
-        builder.Save(name.Name & ".dll")
-    End Sub
-
     <Fact>
     Public Sub ABlankResourceTextStopsTheStartWithTheErrorText()
-        Using host As New ProgramHost(Project, Exe, prepare:=AddressOf AddSatelliteWithBlankCourseName, uiCulture:=New Globalization.CultureInfo("ja-JP"))
-            Assert.True(host.Agent.WaitForForm("MessageBoxForm"), host.Agent.OpenFormNames())
-            Assert.Equal("DEBUG:リソースファイルのテキスト定義に不備があります。" & Environment.NewLine & "ResourceText:CourseName is not avaliable." & Environment.NewLine, host.Agent.MessageBoxText())
-            host.Agent.AnswerMessageBox(DialogResult.OK)
+        Using host As New ProgramHost(Project, Exe, prepare:=WithJapaneseText(Exe, "CourseName", " "), uiCulture:=New Globalization.CultureInfo("ja-JP"))
+            Assert.Equal("DEBUG:リソースファイルのテキスト定義に不備があります。" & Environment.NewLine & "ResourceText:CourseName is not avaliable." & Environment.NewLine, host.Agent.AnswerMessageBox(DialogResult.OK))
             Assert.True(host.HasEnded())
             Assert.Equal("", host.Agent.OpenFormNames())
         End Using

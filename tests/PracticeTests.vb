@@ -10,25 +10,17 @@ Public Class PracticeTests
     Public Sub PracticeMarksTheSavedWorkFile()
         Using host As New ProgramHost(Project, Exe)
             Assert.True(host.Agent.WaitForForm("MenuForm"))
-            host.Agent.ChooseTestMode(1, practice:=True)
-            host.Agent.ClickChapter(1)
-            Assert.True(host.Agent.WaitForTask(), host.Agent.OpenFormNames())
-            Dim work As String = host.Agent.WorkFile()
+            Dim work As String = host.Agent.PracticeChapter(1, 1)
             Assert.Equal("p1-1-1.pptx", IO.Path.GetFileName(work))
 
             WriteDeck(work, "ctrTitle:京都のご案内", "京都について", "人気の観光スポットBest5")
-            host.Agent.Click("CommandForm", "FinishLinkLabel", post:=True)
-            Assert.True(host.Agent.WaitForForm("MarkResultForm"), host.Agent.OpenFormNames())
-            Assert.Equal("正解", host.Agent.MarkVerdict())
+            Assert.Equal("正解", host.Agent.Mark())
 
             host.Agent.Click("MarkResultForm", "RetryButton", post:=True)
             Assert.True(host.Agent.WaitForTask(), host.Agent.OpenFormNames())
-            host.Agent.Click("CommandForm", "FinishLinkLabel", post:=True)
-            Assert.True(host.Agent.WaitForForm("MarkResultForm"), host.Agent.OpenFormNames())
-            Assert.Equal("不正解", host.Agent.MarkVerdict())
+            Assert.Equal("不正解", host.Agent.Mark())
 
             host.Agent.Click("MarkResultForm", "StopButton", post:=True)
-            Assert.True(host.Agent.WaitForForm("MessageBoxForm"), host.Agent.OpenFormNames())
             host.Agent.AnswerMessageBox(DialogResult.Yes)
             Assert.True(host.Agent.WaitForForm("MenuForm"), host.Agent.OpenFormNames())
             Assert.False(IO.File.Exists(work))
@@ -47,9 +39,7 @@ Public Class PracticeTests
             Try
                 host.Agent.ChooseTestMode(1, practice:=True)
                 host.Agent.Click("MenuForm", "TryImageButtonLabel", post:=True)
-                Assert.True(host.Agent.WaitForForm("MessageBoxForm"), host.Agent.OpenFormNames())
-                Assert.Equal("実行するタスクにチェックをしてから実行してください。", host.Agent.MessageBoxText())
-                host.Agent.AnswerMessageBox(DialogResult.OK)
+                Assert.Equal("実行するタスクにチェックをしてから実行してください。", host.Agent.AnswerMessageBox(DialogResult.OK))
 
                 host.Agent.TickTask(2, 4)
                 host.Agent.TickTask(2, 5)
@@ -76,7 +66,6 @@ Public Class PracticeTests
                 Assert.True(host.Agent.WaitForTask(), host.Agent.OpenFormNames())
 
                 host.Agent.Click("CommandForm", "AbortTestLinkLabel", post:=True)
-                Assert.True(host.Agent.WaitForForm("MessageBoxForm"), host.Agent.OpenFormNames())
                 host.Agent.AnswerMessageBox(DialogResult.Yes)
                 Assert.True(host.Agent.WaitForForm("MenuForm"), host.Agent.OpenFormNames())
                 Assert.Equal("Item 1=*C:\slides.pptx", host.Agent.UserRegistryValues(mruKey))
@@ -96,20 +85,16 @@ Public Class PracticeTests
         Try
             Using host As New ProgramHost(Project, Exe, prepare:=Sub(folder) Environment.CurrentDirectory = folder)
                 Assert.True(host.Agent.WaitForForm("MenuForm"))
-                host.Agent.ChooseTestMode(1, practice:=True)
-                host.Agent.ClickChapter(1)
-                Assert.True(host.Agent.WaitForTask(), host.Agent.OpenFormNames())
+                host.Agent.PracticeChapter(1, 1)
                 host.Agent.Click("CommandForm", "ViewMovieAnswerLinkLabel", post:=True)
-                Assert.True(host.Agent.WaitForForm("MessageBoxForm"), host.Agent.OpenFormNames())
-                Assert.Equal("この問題の動画解答が見つかりません。" & vbCrLf & "動画解答がインストールされているかご確認ください。", host.Agent.MessageBoxText())
-                host.Agent.AnswerMessageBox(DialogResult.OK)
+                Assert.Equal("この問題の動画解答が見つかりません。" & vbCrLf & "動画解答がインストールされているかご確認ください。", host.Agent.AnswerMessageBox(DialogResult.OK))
 
                 ' The player is where stubs/Setup put it (in the program's folder, copied by the host); the movie is added.
                 Assert.True(IO.File.Exists(IO.Path.Combine(host.Folder, "MOS模擬テスト動画", "PowerPoint 2016", "Player", "mos_player2015.exe")))
                 IO.File.WriteAllText(IO.Path.Combine(host.Folder, "MOS模擬テスト動画", "PowerPoint 2016", "01-01-01.mp4"), "")
                 host.Agent.Click("CommandForm", "ViewMovieAnswerLinkLabel", post:=True)
                 ClickWindow("mos_player2015 - 01-01-01.mp4", 52, 24)
-                Assert.True(WaitFor(Function() RunToEnd("xdotool", "search --onlyvisible --name mos_player2015").Trim() = ""))
+                Assert.True(WaitFor(Function() VisibleWindows("mos_player2015").Length = 0))
                 Assert.True(host.Agent.IsOnScreen("CommandForm"))
             End Using
         Finally

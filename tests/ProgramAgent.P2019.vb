@@ -5,20 +5,6 @@ Partial Public Class ProgramAgent
         Return OnUi(Function() FindForm(formType).Text)
     End Function
 
-    ' Starts the practice of a chapter of a test from the menu and gives the file of its first task, once the
-    ' task is given (Nothing when none is).
-    Public Function PracticeChapter(testNumber As Integer, chapter As Integer) As String
-        ChooseTestMode(testNumber, practice:=True)
-        ClickChapter(chapter)
-        Return If(WaitForTask(), WorkFile(), Nothing)
-    End Function
-
-    ' Clicks [採点] on the command bar and gives the verdict of the marking result (Nothing when none shows).
-    Public Function Mark() As String
-        Click("CommandForm", "FinishLinkLabel", post:=True)
-        Return If(WaitForForm("MarkResultForm"), MarkVerdict(), Nothing)
-    End Function
-
     ' The chapter buttons of the menu's practice panel, in their order.
     Public Function ChapterNames() As String()
         Return OnUi(Function() FindControl(Of Control)("MenuForm", "SectionFlowLayoutPanel").Controls.OfType(Of ImageButtonLabel)().Select(Function(b) b.ButtonText).ToArray())

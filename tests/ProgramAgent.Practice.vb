@@ -2,6 +2,22 @@
 ' registry as the program sees it (Mono keeps HKCU in files, with a cache per AppDomain, so it is read here).
 Partial Public Class ProgramAgent
 
+    ' Starts the practice of a chapter of a test from the menu, waits until its first task is given and
+    ' gives that task's file.
+    Public Function PracticeChapter(testNumber As Integer, chapter As Integer) As String
+        ChooseTestMode(testNumber, practice:=True)
+        ClickChapter(chapter)
+        Assert.True(WaitForTask(), OpenFormNames())
+        Return WorkFile()
+    End Function
+
+    ' Clicks [採点] on the command bar, waits for the marking result and gives its verdict.
+    Public Function Mark() As String
+        Click("CommandForm", "FinishLinkLabel", post:=True)
+        Assert.True(WaitForForm("MarkResultForm"), OpenFormNames())
+        Return MarkVerdict()
+    End Function
+
     ' Ticks the box of a task of the chosen test in the practice panel's task list, as a click on it would.
     Public Sub TickTask(project As Integer, task As Integer)
         OnUi(Function()
@@ -38,7 +54,7 @@ Partial Public Class ProgramAgent
     ' Whether a form's window is on the screen as X shows it (mapped and viewable), not only Visible to WinForms.
     Public Function IsOnScreen(formType As String) As Boolean
         Dim window As String = OnUi(Function() FindForm(formType)?.Handle.ToString())
-        Return window IsNot Nothing AndAlso RunToEnd("xdotool", "search --onlyvisible --name """"").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Contains(window)
+        Return window IsNot Nothing AndAlso VisibleWindows().Contains(window)
     End Function
 
     ' Closes a form as its close box would.

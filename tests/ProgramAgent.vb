@@ -15,8 +15,13 @@ Partial Public Class ProgramAgent
         Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
     End Function
 
+    ' Whether a form of the type is shown now.
+    Public Function IsFormShown(typeName As String) As Boolean
+        Return OnUi(Function() FindForm(typeName) IsNot Nothing)
+    End Function
+
     Public Function WaitForForm(typeName As String, Optional seconds As Integer = 60) As Boolean
-        Return WaitFor(Function() OnUi(Function() FindForm(typeName) IsNot Nothing), seconds)
+        Return WaitFor(Function() IsFormShown(typeName), seconds)
     End Function
 
     ' The program's UI thread, taken from its first form. Forms are no good to invoke on: the menu's handle is
@@ -95,7 +100,7 @@ Partial Public Class ProgramAgent
     End Sub
 
     ' Starts the practice of a chapter from the practice panel (does not wait for it).
-    Public Sub ClickChapter(number As Integer)
+    Private Sub ClickChapter(number As Integer)
         Click("MenuForm", $"Section{number}Button", post:=True)
     End Sub
 
@@ -121,12 +126,12 @@ Partial Public Class ProgramAgent
     End Function
 
     ' The verdict MarkResultForm shows (正解 or 不正解).
-    Public Function MarkVerdict() As String
+    Private Shared Function MarkVerdict() As String
         Return OnUi(Function() FindForm("MarkResultForm").Controls.Find("MarkResultDetailFlowLayoutPanel", True)(0).Controls.OfType(Of MarkResultDetailControl)().Single().Controls.Find("TextLabel", True)(0).Text)
     End Function
 
     ' The text of the message box the program shows (Mono's MessageBox is a form holding its text).
-    Public Function MessageBoxText() As String
+    Private Shared Function MessageBoxText() As String
         Return OnUi(Function()
                         Dim box = FindForm("MessageBoxForm")
                         Return CStr(box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box))
@@ -138,13 +143,17 @@ Partial Public Class ProgramAgent
         Return String.Join(", ", Application.OpenForms.Cast(Of Form)().ToList().Select(Function(f) f.GetType().Name & If(f.Visible, "", " (hidden)")))
     End Function
 
-    ' Answers the message box the program shows, as a click on that button would.
-    Public Sub AnswerMessageBox(answer As DialogResult)
+    ' Waits for the message box the program shows and answers it, as a click on that button would; gives
+    ' the text it showed.
+    Public Function AnswerMessageBox(answer As DialogResult) As String
+        Assert.True(WaitForForm("MessageBoxForm"), OpenFormNames())
+        Dim text As String = MessageBoxText()
         OnUi(Function()
                  FindForm("MessageBoxForm").DialogResult = answer
                  Return True
              End Function)
-    End Sub
+        Return text
+    End Function
 
     ' Closes the open forms, newest first, until none is left, without waiting on the UI thread (a close
     ' that comes before a dialog's own loop runs is repeated).

@@ -12,8 +12,6 @@ Public Class ProgramHost
     Public ReadOnly Property Agent As ProgramAgent
     Public ReadOnly Property Folder As String
     Public ReadOnly Property Home As String
-    ' What ended the program's Main, when it did not return.
-    Public ReadOnly Property Failure As Exception
 
     ' The program's build output is copied to a folder of its own, which prepare may change before the start.
     ' userHome gives the home of an earlier run (its data and settings), as a restart of the program finds it.
@@ -39,7 +37,9 @@ Public Class ProgramHost
                                  Try
                                      _domain.ExecuteAssembly(exe, args)
                                  Catch ex As Exception
-                                     _Failure = ex
+                                     ' A Main that ends by throwing (or is cut off by the domain's unload) must not
+                                     ' end the test process with an unhandled exception on this thread; the test
+                                     ' sees what the program did through its forms and files.
                                  End Try
                              End Sub)
         _thread.SetApartmentState(ApartmentState.STA)

@@ -4,7 +4,6 @@
 Public Class RealModeTests
     Private Const Project As String = "004_ZalrovanMosPowerPoint2016/src"
     Private Const Exe As String = "Zalrovan.Mos.PowerPoint2016.exe"
-    Private Shared ReadOnly Data As XNamespace = "http://tempuri.org/MosDataSet.xsd"
     Private Const Failed As String = "不合格です。次回がんばってください。"
 
     ' Takes test 1's exam from the menu: the work on the first project, then [次のプロジェクト] on each of its
@@ -21,7 +20,6 @@ Public Class RealModeTests
         Next
         Assert.True(agent.WaitForForm("TaskListForm"), agent.OpenFormNames())
         agent.Click("TaskListForm", "MarkImageButtonLabel", post:=True)
-        Assert.True(agent.WaitForForm("MessageBoxForm"), agent.OpenFormNames())
         agent.AnswerMessageBox(DialogResult.Yes)
         Assert.True(agent.WaitForForm("MenuForm"), agent.OpenFormNames())
     End Sub
@@ -31,21 +29,13 @@ Public Class RealModeTests
         Return XDocument.Load(file).Root.Elements(Data + table).Select(Function(row) row.Elements().ToDictionary(Function(c) c.Name.LocalName, Function(c) c.Value)).ToList()
     End Function
 
-    ' Starts the program on a home whose results file holds the given rows (a first start of the program
-    ' tells where it keeps that file).
+    ' Starts the program on a home whose results file holds the given rows.
     Private Shared Function StartWithResults(rows As IEnumerable(Of XElement), Optional prepare As Action(Of String) = Nothing, Optional uiCulture As Globalization.CultureInfo = Nothing) As ProgramHost
-        Dim home, results As String
-        Using host As New ProgramHost(Project, Exe)
-            Assert.True(host.Agent.WaitForForm("MenuForm"))
-            home = host.Home
-            results = host.Agent.ResultFilePath()
-        End Using
+        Dim home As String = NewTempFolder().FullName
+        Dim results As String = ResultsFile(home)
+        Directory.CreateDirectory(Path.GetDirectoryName(results))
         Call New XDocument(New XElement(Data + "MosDataSet", rows)).Save(results)
         Return New ProgramHost(Project, Exe, prepare:=prepare, uiCulture:=uiCulture, userHome:=home)
-    End Function
-
-    Private Shared Function Row(table As String, ParamArray columns As (Name As String, Value As Object)()) As XElement
-        Return New XElement(Data + table, columns.Select(Function(c) New XElement(Data + c.Name, c.Value)))
     End Function
 
     ' A result of test 1 as the results file keeps it: its project 1 with a work file and that project's 6
@@ -54,23 +44,6 @@ Public Class RealModeTests
         Return {Row("TestResult", ("Id", id), ("TestId", 1), ("IsSuccess", False), ("TestDate", taken), ("Point", 167), ("RequiredTime", "PT30M")),
                 Row("ProjectResult", ("Id", id), ("TestResultId", id), ("ProjectId", 1), ("WorkFile", Convert.ToBase64String(workFile)), ("WorkFileName", "p1-1_bp.pptx"))}.
             Concat(Enumerable.Range(1, 6).Select(Function(task) Row("TaskResult", ("Id", -id * 10 + task), ("TestResultId", id), ("ProjectResultId", id), ("TaskId", task), ("Number", task), ("IsSuccess", task = 1))))
-    End Function
-
-    ' A Japanese resource file of the program with one text of its own.
-    Private Shared Function WithJapaneseText(name As String, value As String) As Action(Of String)
-        Return Sub(folder)
-                   Dim program = AssemblyName.GetAssemblyName(Path.Combine(folder, Exe))
-                   Dim satellite As New AssemblyName(program.Name & ".resources") With {.Version = program.Version, .CultureInfo = New Globalization.CultureInfo("ja")}
-                   Dim builder = AppDomain.CurrentDomain.DefineDynamicAssembly(satellite, Emit.AssemblyBuilderAccess.Save, Directory.CreateDirectory(Path.Combine(folder, "ja")).FullName)
-                   builder.DefineDynamicModule(satellite.Name, satellite.Name & ".dll").DefineResource(program.Name & ".Resources.ja.resources", "", ResourceAttributes.Public).AddResource(name, value)
-                   builder.Save(satellite.Name & ".dll")
-               End Sub
-    End Function
-
-    Private Shared Function SlideTitles(deck As Byte()) As String()
-        Using document = Packaging.PresentationDocument.Open(New MemoryStream(deck), False)
-            Return document.PresentationPart.Presentation.SlideIdList.Elements(Of DocumentFormat.OpenXml.Presentation.SlideId)().Select(Function(id) CType(document.PresentationPart.GetPartById(id.RelationshipId), SlidePart).Slide.Descendants(Of DocumentFormat.OpenXml.Drawing.Text)().First().Text).ToArray()
-        End Using
     End Function
 
     ' Task 1-1-1 asks for the slides 京都のご案内 (centred title), 京都について and 人気の観光スポットBest5. Of test 1's
@@ -143,12 +116,10 @@ Public Class RealModeTests
 
             WriteDeck(work, "京都について")
             agent.Click("CommandForm", "ResetLinkLabel", post:=True)
-            Assert.True(agent.WaitForForm("MessageBoxForm"), agent.OpenFormNames())
             agent.AnswerMessageBox(DialogResult.Yes)
             Assert.True(WaitFor(Function() File.Exists(work) AndAlso File.ReadAllBytes(work).SequenceEqual(given)) AndAlso agent.WaitForTask(), agent.OpenFormNames())
 
             agent.Click("CommandForm", "AbortTestLinkLabel", post:=True)
-            Assert.True(agent.WaitForForm("MessageBoxForm"), agent.OpenFormNames())
             agent.AnswerMessageBox(DialogResult.Yes)
             Assert.True(agent.WaitForForm("MenuForm"), agent.OpenFormNames())
             Assert.False(File.Exists(work))
@@ -161,7 +132,7 @@ Public Class RealModeTests
     <Fact>
     Public Sub AnExamPassesAtThePassMarkAndTheOldestOfTooManyResultsGoes()
         Dim kept = Enumerable.Range(1, 20).SelectMany(Function(n) Result(-n, #2026-01-01#.AddDays(n), {}))
-        Using host = StartWithResults(kept, prepare:=WithJapaneseText("SuccessPoint", "133"), uiCulture:=New Globalization.CultureInfo("ja-JP"))
+        Using host = StartWithResults(kept, prepare:=WithJapaneseText(Exe, "SuccessPoint", "133"), uiCulture:=New Globalization.CultureInfo("ja-JP"))
             Dim agent = host.Agent
             Assert.True(agent.WaitForForm("MenuForm"))
             TakeTest1(agent)
@@ -207,22 +178,22 @@ Public Class RealModeTests
             ' The project's work file is open in Office until the learner closes it there.
             agent.OpenWorkFileOfProject(1)
             Assert.True(agent.WaitForForm("ResultImagesForm"), agent.OpenFormNames())
-            Assert.Equal({"京都のご案内", "京都について"}, SlideTitles(File.ReadAllBytes(agent.ReviewedFiles().Single())))
+            Using reviewed As New Zalrovan.Mos.Mos2016.Core.PresentationDocument(New FileInfo(agent.ReviewedFiles().Single()))
+                Assert.Equal({"京都のご案内", "京都について"}, reviewed.GetSlideTitleList())
+            End Using
             agent.CloseReviewedFiles()
-            Assert.True(WaitFor(Function() Not agent.WaitForForm("ResultImagesForm", 0)), agent.OpenFormNames())
+            Assert.True(WaitFor(Function() Not agent.IsFormShown("ResultImagesForm")), agent.OpenFormNames())
 
             ' Retry gives the failed tasks, from 1-1-2 on, in practice.
             agent.ClickIn("MenuForm", "MainTestResultHeader", "RetryImageButtonLabel", post:=True)
             Assert.True(agent.WaitForTask(), agent.OpenFormNames())
             Assert.Equal("p1-1-2.pptx", Path.GetFileName(agent.WorkFile()))
             agent.Click("CommandForm", "AbortTestLinkLabel", post:=True)
-            Assert.True(agent.WaitForForm("MessageBoxForm"), agent.OpenFormNames())
             agent.AnswerMessageBox(DialogResult.Yes)
             Assert.True(agent.WaitForForm("MenuForm"), agent.OpenFormNames())
 
             agent.Click("MenuForm", "ResultHistoryButton")
             agent.ClickResultRow(0, "DeleteButtonColumn")
-            Assert.True(agent.WaitForForm("MessageBoxForm"), agent.OpenFormNames())
             agent.AnswerMessageBox(DialogResult.OK)
             Assert.True(WaitFor(Function() agent.ResultListRows().Length = 1))
             Assert.Equal({"-1"}, Rows(agent.ResultFilePath(), "TestResult").Select(Function(r) r("Id")))

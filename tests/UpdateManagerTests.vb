@@ -19,6 +19,16 @@ Public Class UpdateManagerTests
         Return config.Exists AndAlso config.GetFiles("*.log", SearchOption.AllDirectories).Any(Function(f) File.ReadAllText(f.FullName).Contains(text))
     End Function
 
+    ' Waits until the update manager has logged its last step, clicks its [OK] as a user would and waits
+    ' for the parent it restarts to record its arguments; gives the file they are in.
+    Private Shared Function ConfirmAndWaitForRestart(folder As DirectoryInfo, app As DirectoryInfo, lastStep As String) As String
+        Assert.True(WaitFor(Function() LogHas(folder, lastStep)))
+        ClickWindow("更新プログラムの適用中", 101, 30)
+        Dim restarted As String = Path.Combine(app.FullName, "restarted.txt")
+        Assert.True(WaitFor(Function() File.Exists(restarted)))
+        Return restarted
+    End Function
+
     <Fact>
     Public Sub AppliesTheZipBesideTheParentAndRestartsItWithTheVersion()
         Dim folder As DirectoryInfo = NewTempFolder()
@@ -33,11 +43,7 @@ Public Class UpdateManagerTests
         End Using
 
         Dim app As DirectoryInfo = StartUpdate(New Uri(zipPath).AbsoluteUri, folder)
-        Assert.True(WaitFor(Function() LogHas(folder, "UpdateTemp を削除しました")))
-        ClickWindow("更新プログラムの適用中", 101, 30)
-
-        Dim restarted As String = Path.Combine(app.FullName, "restarted.txt")
-        Assert.True(WaitFor(Function() File.Exists(restarted)))
+        Dim restarted As String = ConfirmAndWaitForRestart(folder, app, "UpdateTemp を削除しました")
         Assert.Equal("new", File.ReadAllText(Path.Combine(app.FullName, "Files", "new.txt")))
         Assert.Equal("1.2.3", File.ReadAllText(Path.Combine(app.FullName, "Version")))
         Assert.Equal("/uv 1.2.3", File.ReadAllText(restarted))
@@ -48,11 +54,7 @@ Public Class UpdateManagerTests
     Public Sub AFailedDownloadAppliesNothingAndRestartsWithoutVersion()
         Dim folder As DirectoryInfo = NewTempFolder()
         Dim app As DirectoryInfo = StartUpdate(New Uri(Path.Combine(folder.FullName, "missing.zip")).AbsoluteUri, folder)
-        Assert.True(WaitFor(Function() LogHas(folder, "ダウンロードに失敗しました")))
-        ClickWindow("更新プログラムの適用中", 101, 30)
-
-        Dim restarted As String = Path.Combine(app.FullName, "restarted.txt")
-        Assert.True(WaitFor(Function() File.Exists(restarted)))
+        Dim restarted As String = ConfirmAndWaitForRestart(folder, app, "ダウンロードに失敗しました")
         Assert.Equal("", File.ReadAllText(restarted))
         Assert.Equal({"UpdateParent.exe", "restarted.txt"}, app.GetFiles().Select(Function(f) f.Name).OrderBy(Function(n) n, StringComparer.Ordinal))
         Assert.Empty(app.GetDirectories())
