@@ -39,6 +39,11 @@ Namespace Mono.WebKit
 
         Public Sub New(serverType As Type)
             MyBase.New(serverType)
+            ' Mono skips Invoke and calls the proxy itself ("Method has no body") when a context-bound proxy's
+            ' target context is the calling thread's. Both are unset on the finalizer thread, where a WebBrowser
+            ' left undisposed calls Shutdown; a context of the proxy's own, which no thread is in, sends every
+            ' call here.
+            GetType(System.Runtime.Remoting.Proxies.RealProxy).GetField("_targetContext", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(Me, New System.Runtime.Remoting.Contexts.Context())
         End Sub
 
         Public Overrides Function Invoke(msg As System.Runtime.Remoting.Messaging.IMessage) As System.Runtime.Remoting.Messaging.IMessage
