@@ -107,6 +107,23 @@ Public Class MenuJobTests
         End Using
     End Sub
 
+    ' With nothing serving the support site, the update check's thread writes the log first: its warning is in the
+    ' log file while the program runs, with its timestamp, as Main.Run sets up the one log of every thread.
+    <Fact>
+    Public Sub TheUpdateChecksWarningIsLoggedAtOnceWithItsTimestamp()
+        Using host As New ProgramHost(Project, Exe)
+            Assert.True(host.Agent.WaitForForm("MenuForm"))
+            Dim logText = Function()
+                              Dim log As String = Directory.GetFiles(host.Home, "Zalrovan.Mos.PowerPoint2016.log", SearchOption.AllDirectories).SingleOrDefault()
+                              If log Is Nothing Then Return ""
+                              Using reader As New StreamReader(New FileStream(log, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                                  Return reader.ReadToEnd()
+                              End Using
+                          End Function
+            Assert.True(WaitFor(Function() Text.RegularExpressions.Regex.IsMatch(logText(), "ReloadUpdateInfoBySupportSite http://127\.0\.0\.1:8080/UpdateInfo\.xml[^\t]*\t\d{4}-\d\d-\d\d \d\d:\d\d:\d\dZ\t\d+\n"), 30), logText())
+        End Using
+    End Sub
+
     ' [動作がおかしいと思ったら] shows Files\Attention\Attention.html; without that page the menu has no such button.
     <Theory>
     <InlineData(True)>

@@ -7,9 +7,10 @@ Public Class LogUtility
 
     ''' <summary>
     ''' One log for every thread: My.Application is one object per thread, and each one's Log opens the
-    ''' log file for itself, so under Mono a second thread's write failed on the file already open.
+    ''' log file for itself, so under Mono a second thread's write failed on the file already open. Main.Run
+    ''' sets this one up, whichever thread writes first.
     ''' </summary>
-    Private Shared ReadOnly _log As Microsoft.VisualBasic.Logging.Log = My.Application.Log
+    Friend Shared ReadOnly Property Log As Microsoft.VisualBasic.Logging.Log = My.Application.Log
 
     ''' <summary>
     ''' ログにメッセージを出力します.
@@ -17,7 +18,7 @@ Public Class LogUtility
     Public Shared Sub WriteEntry(source As System.Reflection.MethodBase, comment As String, eventType As System.Diagnostics.TraceEventType)
         ' Prefixes the message as Type.Method, so source must not be Nothing and must have a
         ' DeclaringType.
-        _log.WriteEntry(String.Format("{0}.{1} : {2}", source.DeclaringType.Name, source.Name, comment), eventType)
+        Log.WriteEntry(String.Format("{0}.{1} : {2}", source.DeclaringType.Name, source.Name, comment), eventType)
     End Sub
 
     ''' <summary>
@@ -26,7 +27,7 @@ Public Class LogUtility
     Public Shared Sub WriteException(ex As Exception, eventType As System.Diagnostics.TraceEventType, additionalInfo As String)
         ' ex.ToString is appended after additionalInfo, so the full exception text also appears in
         ' the extra information.
-        _log.WriteException(ex, eventType, additionalInfo & vbNewLine & ex.ToString)
+        Log.WriteException(ex, eventType, additionalInfo & vbNewLine & ex.ToString)
     End Sub
 
 #End Region

@@ -56,7 +56,7 @@ Public Class Main
             Exit Sub
         End If
 
-        With My.Application.Log.DefaultFileLogWriter
+        With LogUtility.Log.DefaultFileLogWriter
             Debug.WriteLine(String.Format("LogFile:{0}", .FullLogFileName))
             ' AutoFlush writes each entry at once, so entries already written are kept if the
             ' process ends abruptly; each entry carries date and timestamp.
