@@ -107,13 +107,15 @@ Public Class AboutForm
                         End If
                     End While
                     ' Needs a listener named "FileLog" of type FileLogTraceListener; otherwise
-                    ' this throws and ends in the Catch without any message.
+                    ' this throws and ends in the Catch, which shows the error message.
                     Dim logFilePath As String = DirectCast(My.Application.Log.TraceSource.Listeners.Item("FileLog"), Logging.FileLogTraceListener).FullLogFileName
                     Dim logFileInfo As New System.IO.FileInfo(logFilePath)
                     ' 強制上書き
                     logFileInfo.CopyTo(System.IO.Path.Combine(destDirectory, logFileInfo.Name), True)
                     MessageBox.Show(Nothing, String.Format(My.Resources.MessageOutputLogComplete, logFileInfo.Name), AssemblyUtility.GetApplicationName(Nothing), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                 Catch ex As Exception
+                    Me.Cursor = Cursors.Default
+                    MessageBox.Show(Nothing, ex.Message, AssemblyUtility.GetApplicationName(Nothing), MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 Finally
                     Me.Cursor = Cursors.Default
                 End Try
