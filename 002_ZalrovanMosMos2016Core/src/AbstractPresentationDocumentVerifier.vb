@@ -145,7 +145,9 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
         Dim xmlDoc As New XmlDocument
         ' With no resolver, loading the part never fetches external DTDs or entities.
         xmlDoc.XmlResolver = Nothing
-        xmlDoc.Load(openXmlPart.GetStream)
+        Using partStream As Stream = openXmlPart.GetStream
+            xmlDoc.Load(partStream)
+        End Using
 
         Dim elements As New List(Of T)
 
@@ -180,7 +182,9 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
         'XMLへロード
         Dim xmlDoc As New XmlDocument
         xmlDoc.XmlResolver = Nothing
-        xmlDoc.Load(openXmlPart.GetStream)
+        Using partStream As Stream = openXmlPart.GetStream
+            xmlDoc.Load(partStream)
+        End Using
 
         'XMLノードリストを取得
         Return xmlDoc.GetElementsByTagName(tagName)
