@@ -89,8 +89,10 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
             Dim workTableColumn = workTableColumns.FirstOrDefault(Function(c) c.Name.Value = colName)
             Dim answerTableColumn = answerTableColumns.FirstOrDefault(Function(c) c.Name.Value = colName)
             ' 対象のタイトル行(=カラム)についてのFilterColumn要素を算出する
-            Dim workFilterColumn = workFilterColumns.FirstOrDefault(Function(c) c.ColumnId = workTableColumn.Id)
-            Dim answerFilterColumn = answerFilterColumns.FirstOrDefault(Function(c) c.ColumnId = answerTableColumn.Id)
+            Dim workColumnIndex = workTableColumns.ToList().IndexOf(workTableColumn)
+            Dim answerColumnIndex = answerTableColumns.ToList().IndexOf(answerTableColumn)
+            Dim workFilterColumn = workFilterColumns.FirstOrDefault(Function(c) c.ColumnId.Value = workColumnIndex)
+            Dim answerFilterColumn = answerFilterColumns.FirstOrDefault(Function(c) c.ColumnId.Value = answerColumnIndex)
             If workFilterColumn Is Nothing AndAlso answerFilterColumn Is Nothing Then
                 ' フィルター・ボタンが設定されていないタイトルに関しては何もしない.
                 Continue For
