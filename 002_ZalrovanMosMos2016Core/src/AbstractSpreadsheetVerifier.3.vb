@@ -77,12 +77,26 @@ Optional ByVal expectedExpressionList As List(Of String) = Nothing) As Boolean
                         End If
 
                         ' Ω΅―μγ·
-                        Dim w_conid As X14.Id = w.Descendants(Of ConditionalFormattingRuleExtension)().FirstOrDefault().Elements(Of X14.Id)().FirstOrDefault()
-                        Dim a_conid As X14.Id = a.Descendants(Of ConditionalFormattingRuleExtension)().FirstOrDefault().Elements(Of X14.Id)().FirstOrDefault()
+                        Dim w_ext As ConditionalFormattingRuleExtension = w.Descendants(Of ConditionalFormattingRuleExtension)().FirstOrDefault()
+                        Dim a_ext As ConditionalFormattingRuleExtension = a.Descendants(Of ConditionalFormattingRuleExtension)().FirstOrDefault()
+                        Dim w_conid As X14.Id = If(w_ext Is Nothing, Nothing, w_ext.Elements(Of X14.Id)().FirstOrDefault())
+                        Dim a_conid As X14.Id = If(a_ext Is Nothing, Nothing, a_ext.Elements(Of X14.Id)().FirstOrDefault())
+                        If w_conid Is Nothing Xor a_conid Is Nothing Then
+                            Return False
+                        End If
+                        If w_conid Is Nothing Then
+                            Exit Select
+                        End If
 
                         ' Ω΅―μγ·
-                        Dim wcfNewRule As X14.ConditionalFormattingRule = wcfNew.Elements(Of X14.ConditionalFormattingRule)().FirstOrDefault(Function(cfr) cfr.Id.Value = w_conid.Text)
-                        Dim acfNewRule As X14.ConditionalFormattingRule = acfNew.Elements(Of X14.ConditionalFormattingRule)().FirstOrDefault(Function(cfr) cfr.Id.Value = a_conid.Text)
+                        Dim wcfNewRule As X14.ConditionalFormattingRule = If(wcfNew Is Nothing, Nothing, wcfNew.Elements(Of X14.ConditionalFormattingRule)().FirstOrDefault(Function(cfr) cfr.Id.Value = w_conid.Text))
+                        Dim acfNewRule As X14.ConditionalFormattingRule = If(acfNew Is Nothing, Nothing, acfNew.Elements(Of X14.ConditionalFormattingRule)().FirstOrDefault(Function(cfr) cfr.Id.Value = a_conid.Text))
+                        If wcfNewRule Is Nothing Xor acfNewRule Is Nothing Then
+                            Return False
+                        End If
+                        If wcfNewRule Is Nothing Then
+                            Exit Select
+                        End If
 
                         '   βͺ«²β
                         Dim w_dataBarNew As X14.DataBar = wcfNewRule.Elements(Of X14.DataBar)().FirstOrDefault()
@@ -264,6 +278,9 @@ Optional ByVal expectedExpressionList As List(Of String) = Nothing) As Boolean
                         ' differential format. If it has none, whatever format the trainee
                         ' applied is ignored.
                         If a.FormatId IsNot Nothing Then
+                            If w.FormatId Is Nothing Then
+                                Return False
+                            End If
                             ' Each FormatId is resolved in its own workbook, because the same
                             ' dxf index can mean different formats in the two files.
                             Dim w_difFormat As DifferentialFormat = WorkDocument.GetDifferentialFormat(w.FormatId.Value)
@@ -327,6 +344,9 @@ Optional ByVal expectedExpressionList As List(Of String) = Nothing) As Boolean
                         ' Same rule as for expression rules: formatting counts only when the
                         ' answer rule has a format. Each id is resolved in its own workbook.
                         If a.FormatId IsNot Nothing Then
+                            If w.FormatId Is Nothing Then
+                                Return False
+                            End If
                             Dim w_difFormat As DifferentialFormat = WorkDocument.GetDifferentialFormat(w.FormatId.Value)
                             Dim a_difFormat As DifferentialFormat = AnswerDocument.GetDifferentialFormat(a.FormatId.Value)
 
@@ -378,6 +398,9 @@ Optional ByVal expectedExpressionList As List(Of String) = Nothing) As Boolean
                         ' Same rule as for expression rules: formatting counts only when the
                         ' answer rule has a format. Each id is resolved in its own workbook.
                         If a.FormatId IsNot Nothing Then
+                            If w.FormatId Is Nothing Then
+                                Return False
+                            End If
                             Dim w_difFormat As DifferentialFormat = WorkDocument.GetDifferentialFormat(w.FormatId.Value)
                             Dim a_difFormat As DifferentialFormat = AnswerDocument.GetDifferentialFormat(a.FormatId.Value)
 
@@ -429,6 +452,9 @@ Optional ByVal expectedExpressionList As List(Of String) = Nothing) As Boolean
                         ' Same rule as for expression rules: formatting counts only when the
                         ' answer rule has a format. Each id is resolved in its own workbook.
                         If a.FormatId IsNot Nothing Then
+                            If w.FormatId Is Nothing Then
+                                Return False
+                            End If
                             Dim w_difFormat As DifferentialFormat = WorkDocument.GetDifferentialFormat(w.FormatId.Value)
                             Dim a_difFormat As DifferentialFormat = AnswerDocument.GetDifferentialFormat(a.FormatId.Value)
 
