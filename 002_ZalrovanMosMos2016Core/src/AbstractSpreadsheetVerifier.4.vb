@@ -351,10 +351,9 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
         Dim workProperty As SheetProperties = workSheet.SheetProperties
         Dim answerProperty As SheetProperties = answerSheet.SheetProperties
 
-        ' A sheet without SheetProperties counts as a mismatch, even when neither sheet would have
-        ' a tab colour.
+        ' A sheet without SheetProperties has no tab colour, so it matches only an uncoloured tab.
         If workProperty Is Nothing OrElse answerProperty Is Nothing Then
-            Return False
+            Return (workProperty Is Nothing OrElse workProperty.TabColor Is Nothing) AndAlso (answerProperty Is Nothing OrElse answerProperty.TabColor Is Nothing)
         End If
 
         ' Exactly one side has a tab colour, so the colours differ.
