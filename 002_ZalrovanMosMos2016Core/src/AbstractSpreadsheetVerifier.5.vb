@@ -77,6 +77,7 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
         Dim workProtectedRanges As DocumentFormat.OpenXml.Spreadsheet.ProtectedRanges = WorkDocument.GetWorkSheet(workSheetIndex).Descendants(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRanges)().FirstOrDefault()
         Dim answerProtectedRanges As DocumentFormat.OpenXml.Spreadsheet.ProtectedRanges = AnswerDocument.GetWorkSheet(answerSheetIndex).Descendants(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRanges)().FirstOrDefault()
         If IsExistEither(workProtectedRanges, answerProtectedRanges) Then Return False
+        If workProtectedRanges Is Nothing AndAlso answerProtectedRanges Is Nothing Then Return True
         If Not IsSameProtectedRange(workProtectedRanges, answerProtectedRanges) Then Return False
         Return True
     End Function
