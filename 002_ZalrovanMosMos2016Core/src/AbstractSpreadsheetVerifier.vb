@@ -686,6 +686,9 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
 		If workTableStyleInfo Is Nothing AndAlso answerTableStyleInfo Is Nothing Then
 			Return True
 		End If
+		If workTableStyleInfo Is Nothing OrElse answerTableStyleInfo Is Nothing Then
+			Return False
+		End If
 		' Values are passed answer first and work second throughout this method.
 		If Not Me.IsSameVal_OpenXmlSimpleType(answerTableStyleInfo.Name, workTableStyleInfo.Name, Nothing) Then
 			Return False
@@ -721,6 +724,9 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
 			End If
 			If workTableColumn Is Nothing AndAlso answerTableColumn.TotalsRowFunction IsNot Nothing Then
 				Return False
+			End If
+			If workTableColumn Is Nothing Then
+				Continue For
 			End If
 
 			If Not Me.IsSameVal_OpenXmlSimpleType(answerTableColumn.TotalsRowLabel, workTableColumn.TotalsRowLabel, Nothing) Then
