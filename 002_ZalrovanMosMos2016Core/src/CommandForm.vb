@@ -409,6 +409,7 @@ Public Class CommandForm
             Me.ButtonsFlowLayoutPanel.Enabled = False
             TestManager.Instance.StopTimer()
             If Not TestManager.Instance.CheckOfficeApplicationDialog(False) Then
+                TestManager.Instance.StartTimer()
                 Return
             End If
             Dim result = MessageBox.Show(My.Resources.MessageAbortTest, Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
@@ -466,6 +467,7 @@ Public Class CommandForm
     Private Sub TileLinkLabel_Click(sender As Object, e As EventArgs) Handles TileLinkLabel.Click
         TestManager.Instance.StopTimer()
         If Not TestManager.Instance.CheckOfficeApplicationDialog(False) Then
+            TestManager.Instance.StartTimer()
             Return
         End If
         RaiseEvent TileClicked(Me, e)
