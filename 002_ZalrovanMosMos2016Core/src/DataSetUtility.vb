@@ -23,7 +23,7 @@ Public Class DataSetUtility
             Catch ex As System.Data.ConstraintException
                 file.Delete()
                 Return New MosDataSet
-            Catch ex As Exception
+            Catch ex As Exception When Not (TypeOf ex Is IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException)
                 file.Delete()
                 Return New MosDataSet
             End Try
