@@ -661,13 +661,17 @@ Partial Public Class Excel16Manager
                 End If
             Next
 
-            ' Alerts are turned back on only when every workbook saved. On the catch paths
-            ' they stay off.
+            ' Alerts are turned back on when every workbook saved, and before a COM error is
+            ' rethrown.
             Application.DisplayAlerts = True
 
             Return fileInfoList
         Catch ex As COMException
-            Return fileInfoList
+            If ex.HResult = RPC_NOT_FOUND OrElse ex.HResult = RPC_E_CALL_REJECTED Then
+                Return fileInfoList
+            End If
+            Application.DisplayAlerts = True
+            Throw
         Catch ex As Exception
             If ex.HResult = RPC_NOT_FOUND Then
                 Return fileInfoList
@@ -843,7 +847,7 @@ Partial Public Class Excel16Manager
 
         Dim index As Integer = 0
         Dim path As String = splitEx(index)
-        Do While path.StartsWith("""")
+        Do While path.StartsWith("""") AndAlso Not (path.Length > 1 AndAlso path.EndsWith(""""))
             index = index + 1
             If splitEx.Length < index + 1 Then
                 Return False
@@ -1006,7 +1010,8 @@ Partial Public Class Excel16Manager
 
                         ' Lines outside any procedure, such as module-level declarations, give
                         ' an empty name and are skipped.
-                        Dim declarationText As String = codeModule.ProcOfLine(lineIndex, Nothing)
+                        Dim procKind As Microsoft.Vbe.Interop.vbext_ProcKind = Microsoft.Vbe.Interop.vbext_ProcKind.vbext_pk_Proc
+                        Dim declarationText As String = codeModule.ProcOfLine(lineIndex, procKind)
 
                         If String.IsNullOrEmpty(declarationText) Then
                             Continue For
@@ -1021,11 +1026,11 @@ Partial Public Class Excel16Manager
 
                         'プロシージャ名からプロシージャが記述されている行数を取得
                         'そこからプロシージャを取得
-                        Dim procCountLines As Integer = codeModule.ProcCountLines(declarationText, Nothing)
+                        Dim procCountLines As Integer = codeModule.ProcCountLines(declarationText, procKind)
                         ' The start line and line count come from the code module, so the
                         ' stored body covers whatever lines the module attributes to the
                         ' procedure, not only the declaration onward.
-                        Dim procStartLine As Integer = codeModule.ProcStartLine(declarationText, Nothing)
+                        Dim procStartLine As Integer = codeModule.ProcStartLine(declarationText, procKind)
                         excel16Status.MacroNamesAndBody.Add(declarationText, codeModule.Lines(procStartLine, procCountLines))
 
 
@@ -1235,7 +1240,7 @@ Partial Public Class Excel16Manager
             Try
                 'パスワードではなく編集の保護そのものが削除された場合、とりあえず編集保護を開放して編集保護を復旧する
                 workBook.Unprotect()
-                If (Not setStructureFlg AndAlso setWindowsFlg) Then
+                If (setStructureFlg OrElse setWindowsFlg) Then
                     workBook.Protect(Missing.Value, setStructureFlg, setWindowsFlg)
                 End If
 
@@ -1306,26 +1311,27 @@ Partial Public Class Excel16Manager
                               AllowSorting:=Missing.Value, _
                               AllowFiltering:=Missing.Value, _
                               AllowUsingPivotTables:=Missing.Value)
-
-            ' The check passes only with exactly one allow-edit range whose password unlocks.
-            ' A wrong password throws and leads to False through the outer catch.
-            If workSheet.Protection.AllowEditRanges.Count <> 1 Then
-                Return False
-            End If
-
-            Dim ae As Excel.AllowEditRanges = workSheet.Protection.AllowEditRanges
-            Dim aer As Excel.AllowEditRange = ae.Item(1)
-
-
-            If Application.DisplayAlerts Then
-                Application.DisplayAlerts = False
-                bCheck = True
-            End If
-
-            'パスワードつき：編集可能範囲の変更（色が変わるなど）
-            aer.Unprotect("admin")
             Try
+
+                ' The check passes only with exactly one allow-edit range whose password unlocks.
+                ' A wrong password throws and leads to False.
+                If workSheet.Protection.AllowEditRanges.Count <> 1 Then
+                    Return False
+                End If
+
+                Dim ae As Excel.AllowEditRanges = workSheet.Protection.AllowEditRanges
+                Dim aer As Excel.AllowEditRange = ae.Item(1)
+
+
+                If Application.DisplayAlerts Then
+                    Application.DisplayAlerts = False
+                    bCheck = True
+                End If
+
+                'パスワードつき：編集可能範囲の変更（色が変わるなど）
+                aer.Unprotect("admin")
             Catch ex As Exception
+                Return False
             Finally
                 workSheet.Unprotect()
 
@@ -1384,7 +1390,7 @@ Partial Public Class Excel16Manager
                     ' 6), and F4's first arrow reaches H4 (column 8). Each call also moves the
                     ' selection.
                     firstLinkedrange = firstLink.NavigateArrow(1, 1, 1)
-                    secondLinkedrange = firstLink.NavigateArrow(2, 1, 1)
+                    secondLinkedrange = firstLink.NavigateArrow(1, 2, 1)
 
                     If secondLinkedrange IsNot Nothing Then
                         thirdLinkedrange = secondLinkedrange.NavigateArrow(1, 1, 1)
