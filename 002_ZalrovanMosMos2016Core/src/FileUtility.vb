@@ -264,12 +264,13 @@ Public Class FileUtility
         End If
 
         Try
-            Dim process As Process = Process.Start(psi)
-            If waitExit Then
-                ' When waitExit is True, the calling thread blocks until the started program
-                ' exits.
-                process.WaitForExit()
-            End If
+            Using process As Process = Process.Start(psi)
+                If waitExit Then
+                    ' When waitExit is True, the calling thread blocks until the started program
+                    ' exits.
+                    process.WaitForExit()
+                End If
+            End Using
         Catch ex As Win32Exception
             Return False
         End Try
@@ -575,7 +576,7 @@ Public Class FileUtility
     Public Shared Function GetCurrentVersion() As String
         Dim version As String = String.Empty
         Try
-            version = GetVersionFileInfo.OpenText.ReadToEnd
+            version = File.ReadAllText(GetVersionFileInfo.FullName)
         Catch ex As Exception
             Return "5.00.1000.00"
         End Try
@@ -746,7 +747,7 @@ Public Class FileUtility
         Dim fileName As String = Path.GetFileNameWithoutExtension(project.RealModeFileName)
         If String.IsNullOrEmpty(fileName) Then
             'リアルモードファイル名を取得します。
-            fileName = GetFileInfoPriorityOne(New FileInfo(project.Name & "_bp")).Name
+            fileName = Path.GetFileNameWithoutExtension(GetFileInfoPriorityOne(New FileInfo(project.Name & "_bp")).Name)
         End If
 
         Dim questionFormats() As String
@@ -1066,8 +1067,9 @@ Public Class FileUtility
         'fileNameFormat
         Dim fileNameFormat As String = String.Format(".*{0}-{1}-f$", testIndex, projectIndex)
         For Each file As FileInfo In directory.GetFiles
+            If Not Regex.IsMatch(Path.GetFileNameWithoutExtension(file.Name), fileNameFormat) Then Continue For
             If lastFile Is Nothing Then
-                ' The first file listed seeds the result whether or not it matches the pattern,
+                ' The first listed file that matches the pattern seeds the result,
                 ' and is returned if no later file replaces it.
                 lastFile = file
                 Continue For
@@ -1493,7 +1495,7 @@ Public Class FileUtility
         Dim toResultDataSetFile As New FileInfo(Path.Combine([to].FullName, resultDataSetFileName))
         ' Moving onto itself is skipped. Without this check, the delete below would remove the
         ' only copy.
-        If fromResultDataSetFile.Exists AndAlso Not fromResultDataSetFile.FullName.Equals(toResultDataSetFile.FullName) Then
+        If fromResultDataSetFile.Exists AndAlso Not fromResultDataSetFile.FullName.Equals(toResultDataSetFile.FullName, StringComparison.OrdinalIgnoreCase) Then
             If toResultDataSetFile.Exists Then
                 ' MoveTo cannot overwrite, so an existing destination file is deleted first.
                 ' Failures here are not caught and reach the caller.
