@@ -6,9 +6,9 @@ Public Class FlatMenu
 
     Public Shadows Sub Show(ByVal control As Control, ByVal pos As Point)
 
-        Dim loc As Point = control.Location
+        Dim loc As Point = New Point(control.Left + pos.X, control.Top + pos.Y)
 
-        ' Moves this menu onto the given control's location, then shows it above its siblings.
+        ' Moves this menu to the requested position relative to the given control, then shows it above its siblings.
         Me.Location = loc
 
         MyBase.Show()
