@@ -66,7 +66,7 @@ Public Class Main
 
         ' 起動時に渡された更新バージョンを設定する
         '   起動コマンド: >ribbon.exe /uv 3.1.0.0 /log xxx
-        If commandLineArgs.Contains("/uv") Then
+        If commandLineArgs.Contains("/uv") AndAlso commandLineArgs.IndexOf("/uv") + 1 < commandLineArgs.Count Then
             Dim updateVersionArgIndex As Integer = commandLineArgs.IndexOf("/uv") + 1
             Dim updateVersion As String = commandLineArgs.Item(updateVersionArgIndex)
             With SettingUtility.Instance
