@@ -6,7 +6,7 @@ Public Class MarkResultDetailControl
     ''' The icon and text change only through this setter; until it runs they keep the designer
     ''' values.
     ''' </summary>
-    Private _isValid As Boolean
+    Private _isValid As Boolean = True
     <DefaultValue(True)>
     <Browsable(True)>
     <EditorBrowsable(EditorBrowsableState.Always)>
@@ -49,6 +49,11 @@ Public Class MarkResultDetailControl
     Private _image As Image
 
     Private _description As String
+
+    Public Sub New()
+        InitializeComponent()
+        IsValid = _isValid
+    End Sub
 
     ''' <summary>
     ''' スタンダードスタイルの MarkResultDetailControl を生成し、
