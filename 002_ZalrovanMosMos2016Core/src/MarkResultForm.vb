@@ -190,7 +190,11 @@ Partial Public Class MarkResultForm
 
         Dim answerDialog As AnswerForm
         answerDialog = AnswerForm.Instance
-        answerDialog.DataSource = Me.TestContent.CurrentTask
+        If Me.TestContent Is Nothing Then
+            answerDialog.DataSource = Me.TaskResult.TaskRow
+        Else
+            answerDialog.DataSource = Me.TestContent.CurrentTask
+        End If
         answerDialog.ShowDialog(Me)
         answerDialog.BringToFront()
 
@@ -207,7 +211,11 @@ Partial Public Class MarkResultForm
         ' The form stays disabled until PlayMovie returns, blocking clicks during playback.
         Me.Enabled = False
 
-        MovieUtility.PlayMovie(Me.TestContent.CurrentTask)
+        If Me.TestContent Is Nothing Then
+            MovieUtility.PlayMovie(Me.TaskResult.TaskRow)
+        Else
+            MovieUtility.PlayMovie(Me.TestContent.CurrentTask)
+        End If
 
         Me.Enabled = True
 
