@@ -197,7 +197,7 @@ Public Class MenuForm
     Private Sub UpdateManager_UpdateInfoChanged(sender As Object, e As EventArgs)
 
         If UpdateManager.Instance.UpdateInfo Is Nothing Then
-            UpdateButton.Text = "更新プログラムの確認"
+            SetUpdateButtonText("更新プログラムの確認")
             Return
         End If
 
