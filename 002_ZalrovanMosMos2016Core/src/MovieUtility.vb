@@ -26,9 +26,10 @@ Public Class MovieUtility
         psi.Arguments = """" & movie.FullName & """"
 
         'ファイルを開く
-        Dim p As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
-        'プレーヤーが終了するまで待機する
-        p.WaitForExit()
+        Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
+            'プレーヤーが終了するまで待機する
+            p.WaitForExit()
+        End Using
 
         Return
     End Sub
