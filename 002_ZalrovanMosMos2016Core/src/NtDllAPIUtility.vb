@@ -5,7 +5,7 @@ Public Class NtDllAPIUtility
     ''' <summary>
     ''' Declared as a class so it is passed by reference and In/Out copies the results back.
     ''' </summary>
-    <StructLayout(LayoutKind.Sequential)> _
+    <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)> _
     Public Class RTL_OSVERSIONINFOEXW
         Public dwOSVersionInfoSize As UInteger
         Public dwMajorVersion As UInteger
