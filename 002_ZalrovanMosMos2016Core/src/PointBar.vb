@@ -163,11 +163,13 @@ Public Class PointBar
         Me.Width = thisWidth
 
         ' Reaching ValidPoint exactly passes, e.g. 70 of 100 with the default mark.
+        Dim oldImage As Image = BarPictureBox.BackgroundImage
         If Value < ValidPoint Then
             BarPictureBox.BackgroundImage = My.Resources.InValidBar
         Else
             BarPictureBox.BackgroundImage = My.Resources.ValidBar
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
     End Sub
 
 End Class
