@@ -413,28 +413,30 @@ Partial Public Class PowerPoint16Manager
 				Dim fileLabel As String = Path.GetFileNameWithoutExtension(presentation.FullName)
 				Dim extension As String = ".pptm"
 				Dim savePath As String = Path.Combine(directoryName, String.Concat(fileLabel, extension))
-				' Every exception from SaveAs ends in this Catch. The HResult test only leaves
-				' early, so nothing from SaveAs reaches the outer handler.
+				' Only the listed HResult from SaveAs is ignored here. Any other exception goes on
+				' to the outer handler.
 				Try
 					presentation.SaveAs(savePath, PowerPoint.PpSaveAsFileType.ppSaveAsOpenXMLPresentationMacroEnabled)
 				Catch ex As Exception
 					If ex.HResult = CAN_NOT_OVERWRITE_SAVE_OR_ACTIVE_PRESENTATION_NOT_FOUND Then
 						Exit Try
 					End If
+					Throw
 				End Try
 			Else
-				' As with SaveAs, every exception from Save stops here.
+				' As with SaveAs, only that HResult from Save stops here.
 				Try
 					presentation.Save()
 				Catch ex As Exception
 					If ex.HResult = CAN_NOT_OVERWRITE_SAVE_OR_ACTIVE_PRESENTATION_NOT_FOUND Then
 						Exit Try
 					End If
+					Throw
 				End Try
 			End If
 		Catch e As Exception
-			' Only errors from the Escape step or from reading HasVBProject and FullName reach
-			' here. The listed codes end the save silently. Anything else is shown to the user and
+			' Errors from the Escape step, from reading HasVBProject and FullName, or from saving
+			' reach here. The listed codes end the save silently. Anything else is shown to the user and
 			' rethrown.
 			If e.HResult = RPC_NOT_FOUND Then
 				ForceKill()
@@ -539,7 +541,7 @@ Partial Public Class PowerPoint16Manager
 	End Sub
 
 	Public Sub ActivateSlideShow()
-		If (1 < CType(Application, PowerPoint._Application).SlideShowWindows.Count) Then
+		If (0 < CType(Application, PowerPoint._Application).SlideShowWindows.Count) Then
 			CType(Application, PowerPoint._Application).SlideShowWindows(1).Activate()
 		End If
 	End Sub
@@ -647,7 +649,7 @@ Partial Public Class PowerPoint16Manager
 		Dim replaceFrom As Integer = 0
 		Dim replaceExePath = split(replaceFrom)
 		Do
-			If (replaceExePath.StartsWith("""")) Then
+			If (replaceExePath.StartsWith("""") AndAlso Not (replaceExePath.Length > 1 AndAlso replaceExePath.EndsWith(""""))) Then
 				replaceFrom = replaceFrom + 1
 				If (split.Length < (replaceFrom + 1)) Then
 					Return False
@@ -823,10 +825,11 @@ Partial Public Class PowerPoint16Manager
 			If (Not String.IsNullOrEmpty(myStatus.PrintOptions.SlideShowName)) Then
 				CType(Application, PowerPoint._Application).ActivePresentation.PrintOptions.SlideShowName() = myStatus.PrintOptions.SlideShowName
 			End If
-			' Ranges are added to those the presentation already holds. Nothing here clears them
-			' first.
+			' Ranges the presentation already holds are cleared before the saved ones are
+			' added.
 			If (myStatus.PrintOptions.PrintRanges.Count <> 0) Then
 				CType(Application, PowerPoint._Application).ActivePresentation.PrintOptions.RangeType = PowerPoint.PpPrintRangeType.ppPrintSlideRange
+				CType(Application, PowerPoint._Application).ActivePresentation.PrintOptions.Ranges.ClearAll()
 				For Each var In myStatus.PrintOptions.PrintRanges
 					CType(Application, PowerPoint._Application).ActivePresentation.PrintOptions.Ranges.Add(
 					 var.Start,

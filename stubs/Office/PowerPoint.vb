@@ -360,6 +360,10 @@ Namespace Microsoft.Office.Interop.PowerPoint
             Return range
         End Function
 
+        Public Sub ClearAll()
+            _items.Clear()
+        End Sub
+
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return _items.GetEnumerator()
         End Function
