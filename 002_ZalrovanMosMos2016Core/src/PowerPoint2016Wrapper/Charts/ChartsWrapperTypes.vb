@@ -17,7 +17,7 @@ Namespace PowerPoint2016Wrapper.Charts
         Public ReadOnly Property Id As UInt32
             Get
                 ' An id attribute without a value reads as 0.
-                Return If(Source.Id.HasValue, Source.Id.Value, 0UI)
+                Return If(Source.Id IsNot Nothing AndAlso Source.Id.HasValue, Source.Id.Value, 0UI)
             End Get
         End Property
 
@@ -36,7 +36,7 @@ Namespace PowerPoint2016Wrapper.Charts
         Public ReadOnly Property Id As UInt32
             Get
                 ' An id attribute without a value reads as 0.
-                Return If(Source.Id.HasValue, Source.Id.Value, 0UI)
+                Return If(Source.Id IsNot Nothing AndAlso Source.Id.HasValue, Source.Id.Value, 0UI)
             End Get
         End Property
 
@@ -245,8 +245,8 @@ Namespace PowerPoint2016Wrapper.Charts
 
         Public ReadOnly Property Value As LegendPositionValues
             Get
-                ' A legend position without a val attribute reads as Top.
-                Return If(Source.Val Is Nothing, LegendPositionValues.Top, Source.Val.Value)
+                ' A legend position without a val attribute reads as Right.
+                Return If(Source.Val Is Nothing, LegendPositionValues.Right, Source.Val.Value)
             End Get
         End Property
     End Class
