@@ -17,9 +17,9 @@ Public Class Connection
     Private ReadOnly _sourceId As String
     Private ReadOnly _sourcePosition As UInteger
     ''' <summary>
-    ''' When the type attribute is absent, the type reads as UnknownRelationship.
+    ''' When the type attribute is absent, the type reads as ParentOf, the schema default.
     ''' </summary>
-    Private ReadOnly _type As DocumentFormat.OpenXml.Drawing.Diagrams.ConnectionValues = DocumentFormat.OpenXml.Drawing.Diagrams.ConnectionValues.UnknownRelationship
+    Private ReadOnly _type As DocumentFormat.OpenXml.Drawing.Diagrams.ConnectionValues = DocumentFormat.OpenXml.Drawing.Diagrams.ConnectionValues.ParentOf
 
     Public Sub New(document As PresentationDocument, source As DocumentFormat.OpenXml.Drawing.Diagrams.Connection)
         MyBase.New(document, source)
