@@ -25,6 +25,10 @@ Public Class Bevel
 
     Public ReadOnly Property Preset As DocumentFormat.OpenXml.Drawing.BevelPresetValues
         Get
+            ' An absent preset means the default circle bevel applies.
+            If Source.Preset Is Nothing Then
+                Return DocumentFormat.OpenXml.Drawing.BevelPresetValues.Circle
+            End If
             Return Source.Preset.Value
         End Get
     End Property
