@@ -293,6 +293,7 @@ Namespace PowerPoint2016Wrapper.Drawing
 
                 If _hyperlink Is Nothing Then
                     Dim slide As DocumentFormat.OpenXml.Presentation.Slide = Source.Ancestors(Of DocumentFormat.OpenXml.Presentation.Slide)().FirstOrDefault
+                    If slide Is Nothing Then Return Nothing
 
                     For Each x In slide.SlidePart.HyperlinkRelationships
                         If Me.Id.Equals(x.Id) Then
