@@ -24,6 +24,7 @@ Namespace PowerPoint2016Wrapper.Drawing
     ''' <returns>PresetPatternValues</returns>
     Public ReadOnly Property Preset As DocumentFormat.OpenXml.Drawing.PresetPatternValues
       Get
+        If Source.Preset Is Nothing Then Return Nothing
         Return Source.Preset
       End Get
     End Property
