@@ -13,7 +13,8 @@ Namespace PowerPoint2016Wrapper.Drawing
         ''' </summary>
         Public Sub New(ByVal document As PresentationDocument, source As OpenXmlDrawing.Run)
             MyBase.New(document, source)
-            _runProperties = New RunProperties(document, source.RunProperties)
+            ' A run without rPr reads as an empty one, which is not added to the document.
+            _runProperties = New RunProperties(document, If(source.RunProperties, New OpenXmlDrawing.RunProperties()))
             _text = New Text(document, source.Text)
         End Sub
 
