@@ -99,7 +99,7 @@ Namespace PowerPoint2016Wrapper.Drawing
         ''' </summary>
         Public ReadOnly Property TableStyle As TableStyleEntry
             Get
-                If _tableStyleEntry Is Nothing Then
+                If _tableStyleEntry Is Nothing AndAlso TableStyleId IsNot Nothing Then
                     For Each style In Document.Presentation.TableStyleList
                         If style.StyleId.Equals(TableStyleId.InnerText) Then
                             _tableStyleEntry = style
