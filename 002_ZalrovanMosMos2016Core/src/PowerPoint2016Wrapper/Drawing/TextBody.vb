@@ -52,14 +52,16 @@ Namespace PowerPoint2016Wrapper.Drawing
 
                 Dim builder As StringBuilder = New StringBuilder()
 
-                For Each paragraph In Paragraphs
-                    builder.Append(paragraph.Text)
+                If Paragraphs IsNot Nothing Then
+                    For Each paragraph In Paragraphs
+                        builder.Append(paragraph.Text)
 
-                    ' A paragraph is treated as last when it equals the final item.
-                    If Not paragraph.Equals(Paragraphs.LastOrDefault) Then
-                        builder.AppendLine()
-                    End If
-                Next
+                        ' A paragraph is treated as last when it equals the final item.
+                        If Not paragraph.Equals(Paragraphs.LastOrDefault) Then
+                            builder.AppendLine()
+                        End If
+                    Next
+                End If
 
                 _text = builder.ToString()
 
