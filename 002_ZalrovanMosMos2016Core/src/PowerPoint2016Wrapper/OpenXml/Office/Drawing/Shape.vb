@@ -73,6 +73,10 @@ Namespace PowerPoint2016Wrapper.OpenXml.Office.Drawing
             Get
                 Dim builder = New StringBuilder
 
+                If Source.TextBody Is Nothing Then
+                    Return String.Empty
+                End If
+
                 For Each run In Source.TextBody.Descendants(Of DocumentFormat.OpenXml.Drawing.Run)()
                     ' Only the first text element of a run is taken. A run without one is skipped.
                     Dim textElement = run.Elements(Of DocumentFormat.OpenXml.Drawing.Text).FirstOrDefault
