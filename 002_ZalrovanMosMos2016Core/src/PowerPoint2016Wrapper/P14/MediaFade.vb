@@ -17,13 +17,13 @@ Namespace PowerPoint2016Wrapper.P14
 			Get
 				' Both durations are returned as the stored attribute text, read from the element
 				' on each call, with no parsing.
-				Return Source.InDuration.Value
+				Return Source.InDuration?.Value
 			End Get
 		End Property
 
 		Public ReadOnly Property OutDuration As String
 			Get
-				Return Source.OutDuration.Value
+				Return Source.OutDuration?.Value
 			End Get
 		End Property
 	End Class
