@@ -36,13 +36,19 @@ Namespace PowerPoint2016Wrapper.Presentation
 		''' </summary>
 		Public ReadOnly Property CalculationMode As AnimateBehaviorCalculateModeValues
 			Get
-				Return Source.CalculationMode
+				If Source.CalculationMode Is Nothing OrElse Not Source.CalculationMode.HasValue Then
+					Return Nothing
+				End If
+				Return Source.CalculationMode.Value
 			End Get
 		End Property
 
 		Public ReadOnly Property ValueType As AnimateBehaviorValues
 			Get
-				Return Source.ValueType
+				If Source.ValueType Is Nothing OrElse Not Source.ValueType.HasValue Then
+					Return Nothing
+				End If
+				Return Source.ValueType.Value
 			End Get
 		End Property
 	End Class
