@@ -187,7 +187,7 @@ Namespace PowerPoint2016Wrapper.Presentation
         End Property
 
         ''' <summary>
-        ''' Collects only P.Animate elements that are direct children of this node. ToList runs
+        ''' Collects only P.Animate elements that are direct children of this node's child time-node list. ToList runs
         ''' once, so the result is cached even when it is empty. A node with no such children gives
         ''' an empty list, never Nothing.
         ''' </summary>
@@ -199,7 +199,7 @@ Namespace PowerPoint2016Wrapper.Presentation
 
                 If _animateList Is Nothing Then
                     _animateList =
-                        (From anim In Source.Elements(Of P.Animate)()
+                        (From anim In If(Source.ChildTimeNodeList Is Nothing, Enumerable.Empty(Of P.Animate)(), Source.ChildTimeNodeList.Elements(Of P.Animate)())
                          Select (New Animate(Document, anim))).ToList()
                 End If
 
