@@ -74,13 +74,15 @@ Namespace PowerPoint2016Wrapper.Presentation
                 If _slideIdList Is Nothing Then
                     _slideIdList = New Dictionary(Of String, UInt32)()
 
-                    For Each slideId In Base.SlideIdList.Elements(Of DocumentFormat.OpenXml.Presentation.SlideId)()
+                    If Base.SlideIdList IsNot Nothing Then
+                        For Each slideId In Base.SlideIdList.Elements(Of DocumentFormat.OpenXml.Presentation.SlideId)()
 
-                        Dim relationshipId As String = slideId.RelationshipId.Value
-                        Dim slideUri As String = _parent.Document.PresentationPart.Parts.Where(Function(p) p.RelationshipId.Equals(relationshipId)).FirstOrDefault().OpenXmlPart.Uri.ToString()
-                        ' Dictionary.Add throws if two slide entries resolve to the same part URI.
-                        _slideIdList.Add(slideUri, slideId.Id.Value)
-                    Next
+                            Dim relationshipId As String = slideId.RelationshipId.Value
+                            Dim slideUri As String = _parent.Document.PresentationPart.Parts.Where(Function(p) p.RelationshipId.Equals(relationshipId)).FirstOrDefault().OpenXmlPart.Uri.ToString()
+                            ' Dictionary.Add throws if two slide entries resolve to the same part URI.
+                            _slideIdList.Add(slideUri, slideId.Id.Value)
+                        Next
+                    End If
                 End If
 
                 Return _slideIdList
