@@ -169,9 +169,9 @@ Namespace PowerPoint2016Wrapper.Presentation
         Public ReadOnly Property RunTexts As List(Of String)
             Get
                 Dim res = New List(Of String)()
-                ' Only runs that are direct children of the shape element are collected, in
+                ' All runs within the shape element are collected, in
                 ' document order. Each entry holds one run's inner text.
-                For Each run In Source.Elements(Of DocumentFormat.OpenXml.Drawing.Run)()
+                For Each run In Source.Descendants(Of DocumentFormat.OpenXml.Drawing.Run)()
                     res.Add(CType(run, DocumentFormat.OpenXml.Drawing.Run).InnerText)
                 Next
                 Return res
