@@ -10,9 +10,9 @@ Namespace PowerPoint2016Wrapper.Presentation
 
         Public ReadOnly Property Name As String
             Get
-                ' Expects the layout's p:cSld to carry a name attribute. Value is read without a
-                ' Nothing check.
-                Return Source.CommonSlideData.Name.Value
+                ' The layout's p:cSld may omit the name attribute. Returns Nothing when it is
+                ' absent.
+                Return Source.CommonSlideData.Name?.Value
             End Get
         End Property
     End Class
