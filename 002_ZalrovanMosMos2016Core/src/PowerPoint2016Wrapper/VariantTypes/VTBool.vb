@@ -11,8 +11,8 @@ Namespace PowerPoint2016Wrapper.VariantTypes
 
     Public ReadOnly Property Value As Boolean
       Get
-        ' Case-insensitive match on "true" only. "1", "false" or any other text yields False.
-        Return "true".Equals(Source.Text.ToLower())
+        ' Case-insensitive match on "true", or "1". "false" or any other text yields False.
+        Return "true".Equals(Source.Text.ToLower()) OrElse "1".Equals(Source.Text)
       End Get
     End Property
   End Class
