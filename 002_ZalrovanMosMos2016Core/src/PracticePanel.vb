@@ -95,7 +95,11 @@ Public Class PracticePanel
 
         ' The chapter buttons are rebuilt on every bind, which replaces the designer's placeholder
         ' chapter button.
+        Dim oldControls = SectionFlowLayoutPanel.Controls.Cast(Of Control)().ToArray()
         SectionFlowLayoutPanel.Controls.Clear()
+        For Each oldControl In oldControls
+            oldControl.Dispose()
+        Next
         SectionFlowLayoutPanel.Controls.Add(NewSectionLabel())
         For Each s In sourceDataSet.Section.OrderBy(Function(row) row.Number)
             Dim button As New SectionButton(s)
