@@ -28,7 +28,7 @@ Public Class PreviewButton
             Return _text
         End Get
         Set(value As String)
-            If value.Equals(_text) Then
+            If String.Equals(value, _text) Then
                 Return
             End If
             _text = value
@@ -131,8 +131,8 @@ Public Class PreviewButton
             Case Windows.Forms.MouseButtons.Left
                 If Me.ContextMenuStrip IsNot Nothing Then
                     Me.ContextMenuStrip.Show(Me, New Point(0, Me.Height))
+                    Me.Control_MouseEnter(sender, e)
                 End If
-                Me.Control_MouseEnter(sender, e)
             Case Windows.Forms.MouseButtons.Right
 
         End Select
