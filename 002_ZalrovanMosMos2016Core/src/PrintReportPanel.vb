@@ -31,6 +31,7 @@ Public Class PrintReportPanel
         If SaveNameCheckBox.Checked Then
             SettingUtility.Instance.UserName = NameTextBox.Text
         End If
+        RaiseEvent ReportPrinted(Me, EventArgs.Empty)
     End Sub
 
     Private Sub DocumentWebBrowser_Navigated(sender As Object, e As WebBrowserNavigatedEventArgs) Handles DocumentWebBrowser.Navigated
