@@ -26,6 +26,10 @@ Public Class Shell32APIUtility
     Private Shared Function SHGetStockIconInfo(ByVal siid As UInt32, ByVal uFlags As UInt32, ByRef sii As SHSTOCKICONINFO) As Integer
     End Function
 
+    <System.Runtime.InteropServices.DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
 
     ''' <summary>
     ''' Returns the value of the first details column whose header equals propertyName exactly
@@ -98,9 +102,11 @@ Public Class Shell32APIUtility
             System.Runtime.InteropServices.Marshal.ThrowExceptionForHR(hr)
         End If
 
-        ' Icon.FromHandle does not take ownership, so disposing the Icon leaves the icon handle
-        ' open.
-        Return System.Drawing.Icon.FromHandle(sii.hIcon)
+        ' Icon.FromHandle does not take ownership, so an owning copy is returned and the stock
+        ' icon handle is destroyed.
+        Dim icon As System.Drawing.Icon = CType(System.Drawing.Icon.FromHandle(sii.hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(sii.hIcon)
+        Return icon
     End Function
 
 
