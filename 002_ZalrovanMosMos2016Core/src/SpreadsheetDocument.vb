@@ -155,17 +155,11 @@ Public Class SpreadsheetDocument
         ' -1 is what GetSheetIndex returns for an unknown name, so the name overload of
         ' GetWorkSheet comes back with Nothing.
         If Document Is Nothing OrElse index = -1 Then Return Nothing
-        Dim wbPart As WorkbookPart = Document.WorkbookPart
-        ' Index 0 maps to /xl/worksheets/sheet1.xml. The match is by part name, not by the
-        ' sheet's relationship id as in GetWorkSheetPart. The two agree only when the
-        ' worksheet files are numbered in tab order.
-        Dim partUriString As String = String.Format("/xl/worksheets/sheet{0}.xml", index + 1)
-        For Each wsPart As WorksheetPart In wbPart.WorksheetParts
-            If wsPart.Uri.ToString.Equals(partUriString) Then
-                Return wsPart.Worksheet
-            End If
-        Next
-        Return Nothing
+        ' Index 0 is the first sheet in tab order. The part is resolved through the sheet's
+        ' relationship id, as in GetWorkSheetPart; a chart sheet gives Nothing.
+        Dim wsPart As WorksheetPart = TryCast(Me.GetOpenXmlPart(index), WorksheetPart)
+        If wsPart Is Nothing Then Return Nothing
+        Return wsPart.Worksheet
     End Function
 
     ''' <summary>
@@ -861,6 +855,7 @@ Public Class SpreadsheetDocument
         Dim wbPart As WorkbookPart = Document.WorkbookPart
         ' Only the first external workbook part is read.
         Dim extPart As ExternalWorkbookPart = wbPart.ExternalWorkbookParts.FirstOrDefault
+        If extPart Is Nothing Then Return Nothing
         Return extPart.ExternalLink
     End Function
 
@@ -911,6 +906,7 @@ Public Class SpreadsheetDocument
     ''' <remarks></remarks>
     Public Function IsWatchedCell(ByVal sheetIndex As Integer, ByVal row As Integer, ByVal col As Integer) As Boolean
         Dim ws As Worksheet = Me.GetWorkSheet(sheetIndex)
+        If ws Is Nothing Then Return False
         Dim cw As CellWatches = ws.GetFirstChild(Of CellWatches)()
         ' Built as, for example, C5 with no $, to match the r attribute of cellWatch.
         Dim cellAddress As String = String.Concat(GetColumnLetterFromNumber(col), row)
@@ -1473,6 +1469,7 @@ Public Class SpreadsheetDocument
                 Dim cellAddress As String = c.CellReference.InnerText
                 Dim f As CellFormula = GetCellFormulaNoChain(sheetIndex, cellAddress)
                 If String.IsNullOrEmpty(f.InnerText) Then Continue For
+                If f.Reference Is Nothing Then Continue For
                 Dim ref As String = f.Reference.Value
 
                 If Me.IsContainsReference(ref, cellAddress) Then
@@ -1569,8 +1566,8 @@ Public Class SpreadsheetDocument
             Dim c2 As Integer = GetColumnNumberFromLetter(rangeTo.Letter)
             Dim argCol As Integer = GetColumnNumberFromLetter(arg.Letter)
 
-            If c1 > argCol AndAlso argCol <= c2 Then Return False
-            If rangeFrom.Number > arg.Number AndAlso arg.Number <= rangeTo.Number Then Return False
+            If argCol < c1 OrElse argCol > c2 Then Return False
+            If arg.Number < rangeFrom.Number OrElse arg.Number > rangeTo.Number Then Return False
 
             Return True
         End Function
@@ -1812,7 +1809,7 @@ Public Class SpreadsheetDocument
         ' kept when its formula starts with the sheet name, quoted or unquoted.
         Return Document.WorkbookPart.Workbook.DefinedNames _
                .Descendants(Of DocumentFormat.OpenXml.Spreadsheet.DefinedName) _
-               .Where(Function(c) c.InnerText.StartsWith(String.Format("'{0}'", sh.Name.InnerText)) OrElse c.InnerText.StartsWith(sh.Name.InnerText))
+               .Where(Function(c) c.InnerText.StartsWith(String.Format("'{0}'!", sh.Name.InnerText)) OrElse c.InnerText.StartsWith(String.Concat(sh.Name.InnerText, "!")))
     End Function
 #End Region
 
@@ -2133,6 +2130,7 @@ Public Class SpreadsheetDocument
         If hls Is Nothing Then Return Nothing
         Dim h As Hyperlink = hls.Elements(Of Hyperlink)().FirstOrDefault(Function(h2) h2.Reference.Value.Equals(String.Format("{0}{1}", GetColumnLetterFromNumber(column), row)))
         If h Is Nothing Then Return Nothing
+        If h.Id Is Nothing Then Return Nothing
         ' The target lives in a hyperlink relationship found by the link's r:id. A link
         ' without such a relationship gives Nothing.
         Dim hr As HyperlinkRelationship = wp.HyperlinkRelationships.FirstOrDefault(Function(hr2) hr2.Id.Equals(h.Id.Value))
@@ -2154,6 +2152,7 @@ Public Class SpreadsheetDocument
         If hls Is Nothing Then Return Nothing
         Dim h As Hyperlink = hls.Elements(Of Hyperlink)().FirstOrDefault(Function(h2) h2.Reference.Value.Equals(mergeCell))
         If h Is Nothing Then Return Nothing
+        If h.Id Is Nothing Then Return Nothing
         ' Same relationship lookup as the single-cell version.
         Dim hr As HyperlinkRelationship = wp.HyperlinkRelationships.FirstOrDefault(Function(hr2) hr2.Id.Equals(h.Id.Value))
         If hr Is Nothing Then Return Nothing
