@@ -82,7 +82,9 @@ Public Class TaskListForm
         If m.Msg = 132 Then
             MyBase.WndProc(m)
             If m.Result.ToInt32 = 1 Then
-                Dim p1 As Point = New Point(m.LParam.ToInt32)
+                Dim lp As Long = m.LParam.ToInt64
+                Dim p1 As Point = New Point(CInt(((lp And &HFFFFL) Xor &H8000L) - &H8000L),
+                                            CInt((((lp >> 16) And &HFFFFL) Xor &H8000L) - &H8000L))
                 Dim p2 As Point = PointToClient(p1)
                 If p2.Y <= TaskListForm.WindowGripSize Then
                     If p2.X <= TaskListForm.WindowGripSize Then
