@@ -46,10 +46,9 @@ Public Class RealModeTests
             Concat(Enumerable.Range(1, 6).Select(Function(task) Row("TaskResult", ("Id", -id * 10 + task), ("TestResultId", id), ("ProjectResultId", id), ("TaskId", task), ("Number", task), ("IsSuccess", task = 1))))
     End Function
 
-    ' Task 1-1-1 asks for the slides 京都のご案内 (centred title), 京都について and 人気の観光スポットBest5. Of test 1's
-    ' 33 tasks the verifiers of 1-1-2, 1-1-3 and 1-5-5 (tasks 2, 3 and 25) throw on the plain decks and are left
-    ' out, so the score counts 30 tasks, of which 4 pass (1-1-1 and three that the plain decks fulfil):
-    ' 4 / 30 * 1000 = 133, below the pass mark 700.
+    ' Task 1-1-1 asks for the slides 京都のご案内 (centred title), 京都について and 人気の観光スポットBest5. The score
+    ' counts all of test 1's 33 tasks, a task whose verifier throws on the plain decks as failed; 4 pass (1-1-1 and
+    ' three that the plain decks fulfil): 4 / 33 * 1000 = 121, below the pass mark 700.
     <Fact>
     Public Sub AnExamMarksEveryProjectAndItsResultIsKeptOverARestart()
         Dim home As String
@@ -66,7 +65,7 @@ Public Class RealModeTests
                                  ' Task 1 ticked complete on the instructions page, which [次のプロジェクト] takes in.
                                  agent.TickInstructionsInput("task_iscomplete_1")
                              End Sub)
-            Assert.True(WaitFor(Function() agent.Text("MenuForm", "ResultPointLabel") = "133"), agent.Text("MenuForm", "ResultPointLabel"))
+            Assert.True(WaitFor(Function() agent.Text("MenuForm", "ResultPointLabel") = "121"), agent.Text("MenuForm", "ResultPointLabel"))
             Assert.Equal(Failed, agent.Text("MenuForm", "ResultTextLabel"))
             Assert.Equal("MainReportPanel", agent.ShownResultPage())
             Assert.Equal("True/False/False", agent.TaskStatusOf(1))
@@ -74,12 +73,12 @@ Public Class RealModeTests
 
             Dim results As String = agent.ResultFilePath()
             Dim testResult = Rows(results, "TestResult").Single()
-            Assert.Equal({"1", "133", "false"}, {testResult("TestId"), testResult("Point"), testResult("IsSuccess")})
+            Assert.Equal({"1", "121", "false"}, {testResult("TestId"), testResult("Point"), testResult("IsSuccess")})
             Dim projectResults = Rows(results, "ProjectResult")
             Assert.Equal(Enumerable.Range(1, 7).Select(Function(n) $"p1-{n}_bp.pptx"), projectResults.Select(Function(p) p("WorkFileName")))
             Assert.Equal(deck, Convert.FromBase64String(projectResults(0)("WorkFile")))
             Dim taskResults = Rows(results, "TaskResult")
-            Assert.Equal(Enumerable.Range(1, 33).Except({2, 3, 25}), taskResults.Select(Function(t) CInt(t("TaskId"))))
+            Assert.Equal(Enumerable.Range(1, 33), taskResults.Select(Function(t) CInt(t("TaskId"))))
             Assert.Equal({1, 11, 28, 31}, taskResults.Where(Function(t) t("IsSuccess") = "true").Select(Function(t) CInt(t("TaskId"))))
         End Using
 
@@ -87,9 +86,9 @@ Public Class RealModeTests
             Dim agent = host.Agent
             Assert.True(agent.WaitForForm("MenuForm"))
             agent.Click("MenuForm", "ResultHistoryButton")
-            Assert.Contains("|133 点|", agent.ResultListRows().Single())
+            Assert.Contains("|121 点|", agent.ResultListRows().Single())
             agent.ClickResultRow(0, "PointColumn")
-            Assert.True(WaitFor(Function() agent.Text("MenuForm", "ResultPointLabel") = "133"))
+            Assert.True(WaitFor(Function() agent.Text("MenuForm", "ResultPointLabel") = "121"))
             Assert.Contains("タスク1○", agent.PageText("MenuForm", "MainWebBrowser"))
         End Using
     End Sub
@@ -127,12 +126,12 @@ Public Class RealModeTests
         End Using
     End Sub
 
-    ' With a pass mark of 133 (a Japanese resource of the program) an untouched exam of test 1 (4 of 30 tasks,
-    ' 133) passes, and of 21 results the oldest goes with its project and task results.
+    ' With a pass mark of 121 (a Japanese resource of the program) an untouched exam of test 1 (4 of 33 tasks,
+    ' 121) passes, and of 21 results the oldest goes with its project and task results.
     <Fact>
     Public Sub AnExamPassesAtThePassMarkAndTheOldestOfTooManyResultsGoes()
         Dim kept = Enumerable.Range(1, 20).SelectMany(Function(n) Result(-n, #2026-01-01#.AddDays(n), {}))
-        Using host = StartWithResults(kept, prepare:=WithJapaneseText(Exe, "SuccessPoint", "133"), uiCulture:=New Globalization.CultureInfo("ja-JP"))
+        Using host = StartWithResults(kept, prepare:=WithJapaneseText(Exe, "SuccessPoint", "121"), uiCulture:=New Globalization.CultureInfo("ja-JP"))
             Dim agent = host.Agent
             Assert.True(agent.WaitForForm("MenuForm"))
             TakeTest1(agent)
@@ -141,7 +140,7 @@ Public Class RealModeTests
             Dim results As String = agent.ResultFilePath()
             Dim testResults = Rows(results, "TestResult")
             Assert.Equal(Enumerable.Range(2, 20).Select(Function(n) CStr(-n)), testResults.Select(Function(r) r("Id")).OrderByDescending(Function(id) CInt(id)))
-            Assert.Equal({"133", "true"}, {testResults.Single(Function(r) r("Id") = "-21")("Point"), testResults.Single(Function(r) r("Id") = "-21")("IsSuccess")})
+            Assert.Equal({"121", "true"}, {testResults.Single(Function(r) r("Id") = "-21")("Point"), testResults.Single(Function(r) r("Id") = "-21")("IsSuccess")})
             Assert.DoesNotContain(Rows(results, "ProjectResult").Concat(Rows(results, "TaskResult")), Function(r) r("TestResultId") = "-1")
         End Using
     End Sub

@@ -120,7 +120,7 @@ Public Class VerifierRuleTests
         Assert.False(Verify("3-2-5", "p3-2-f.pptx", answer, Sub(path) WriteSlides(path, Slide(Title("ビデオ教材（例）") & Picture("video")))))
     End Sub
 
-    ' IsSuccess lets a verifier's exception through: real mode's marking leaves such a task out of the score,
+    ' IsSuccess lets a verifier's exception through: real mode's marking counts such a task as failed,
     ' practice mode ends the practice (TestManager).
     <Fact>
     Public Sub AWorkFileThatIsNoDeckThrows()

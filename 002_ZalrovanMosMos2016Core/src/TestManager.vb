@@ -448,6 +448,8 @@ Public Class TestManager
                 courseSettingsWorker = New ExcelSettingsWorker()
             Case ApplicationType.Word2016
                 courseSettingsWorker = New WordSettingsWorker()
+            Case ApplicationType.PowerPoint2016
+                courseSettingsWorker = New PowerPointSettingsWorker()
         End Select
 
         If courseSettingsWorker IsNot Nothing Then
@@ -565,24 +567,27 @@ Public Class TestManager
     Private Sub RemoveResourceFilesFromMyDocument()
         Dim resourceFiles As FileInfo() = FileUtility.ResourcePath.GetFiles()
         For Each resourceFile In resourceFiles
-            Try
-                ' The file open in Office as the target is left in place.
-                If _currentOfficeManager.TargetFile IsNot Nothing _
-                    AndAlso FileUtility.ResourceFileInDocument(resourceFile).FullName.Equals(_currentOfficeManager.TargetFile.FullName) Then
-                    Continue For
-                End If
+            Do
+                Try
+                    ' The file open in Office as the target is left in place.
+                    If _currentOfficeManager.TargetFile IsNot Nothing _
+                        AndAlso FileUtility.ResourceFileInDocument(resourceFile).FullName.Equals(_currentOfficeManager.TargetFile.FullName) Then
+                        Continue For
+                    End If
 
-                FileUtility.SameNameFileRemoveFromMyDocument(resourceFile)
-            Catch ex As Exception
-                ' Cancel stops removing the remaining files.
-                If MessageBox.Show(AssemblyUtility.GetMessageText(MessageTypes.MessageTestFileUsed),
-                                    AssemblyUtility.GetResourceText(ResourceNames.MenuForm_Text),
-                                    MessageBoxButtons.RetryCancel,
-                                    MessageBoxIcon.Exclamation,
-                                    MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Cancel Then
-                    Return
-                End If
-            End Try
+                    FileUtility.SameNameFileRemoveFromMyDocument(resourceFile)
+                    Exit Do
+                Catch ex As Exception
+                    ' Cancel stops removing the remaining files.
+                    If MessageBox.Show(AssemblyUtility.GetMessageText(MessageTypes.MessageTestFileUsed),
+                                        AssemblyUtility.GetResourceText(ResourceNames.MenuForm_Text),
+                                        MessageBoxButtons.RetryCancel,
+                                        MessageBoxIcon.Exclamation,
+                                        MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Cancel Then
+                        Return
+                    End If
+                End Try
+            Loop
         Next
     End Sub
 
@@ -598,6 +603,10 @@ Public Class TestManager
         End If
         ' A new Timer replaces the old one. Because the field is WithEvents, the Tick handler
         ' moves to the new instance. In practice mode this method does nothing.
+        If _realModeTimer IsNot Nothing Then
+            _realModeTimer.Stop()
+            _realModeTimer.Dispose()
+        End If
         _realModeTimer = New System.Windows.Forms.Timer
         _realModeTimer.Interval = 100
         ' A fresh stopwatch starts from zero, so elapsed time restarts only here; StopTimer and
@@ -878,6 +887,7 @@ Public Class TestManager
                 For Each task In project.GetTaskRows()
                     FinalizeSettings(task, False)
                 Next
+                CurrentRealTestContent.WasExecuteSettingWorkers(project) = False
             End If
             ' Clearing the saved window state makes the project open fresh.
             If CurrentRealTestContent.LastStatuses(project) IsNot Nothing Then
@@ -1148,7 +1158,7 @@ Public Class TestManager
         OutputAnswerMethodHtml(tasks)
 
         Dim questionFile = FileUtility.GetQuestionFileInfo(task)
-        If _hasDebugFile Then
+        If _hasDebugFile AndAlso _debugFilePath IsNot Nothing Then
             ' The debug file is renamed to the question file's name so the rest of the flow finds
             ' it as the question.
             Dim chuckName = questionFile.Name
@@ -1716,8 +1726,8 @@ Public Class TestManager
                 For Each project In CType(_currentTestContent, RealTestContent).Projects.OrderBy(Function(p) p.Number)
                     Dim questionFile = FileUtility.CopyTestFilesFromWork(project)
                     For Each task In project.GetTaskRows().OrderBy(Function(p) p.Number)
-                        ' A task whose verification throws gets no result row, so it is left out
-                        ' of the score's task count.
+                        ' A task whose verification throws gets a failed result row, so it still
+                        ' counts in the score's task count.
                         Try
                             RestoreFromWorkSettings(task)
                             Dim taskResult = Verify(task)
@@ -1727,6 +1737,12 @@ Public Class TestManager
                             taskResult.Number = i
                             taskResults.Add(taskResult)
                         Catch ex As Exception
+                            Dim failedResult = DataSource.TaskResult.NewTaskResultRow()
+                            failedResult.TaskId = task.Id
+                            i += 1
+                            failedResult.Number = i
+                            failedResult.IsSuccess = False
+                            taskResults.Add(failedResult)
                         End Try
                     Next
                     Try
@@ -1779,18 +1795,20 @@ Public Class TestManager
         Dim prepareThread = New Thread(AddressOf ShowProgress)
         _progressText = "レビューページに切り替えています..."
         prepareThread.Start()
-        HideWindows()
-        BackupWorkSettings(Me.CurrentRealTestContent.CurrentProject)
-        FileUtility.HouseProjectFiles(Me.CurrentRealTestContent.CurrentProject)
-        MakeTaskList()
-        _taskList.Show()
-        _taskList.ShowFront()
-        _taskList.Activate()
-        Application.DoEvents()
-        ' Time keeps running while the review page is shown.
-        StartTimer()
-
-        _isProgresVisible = False
+        Try
+            HideWindows()
+            BackupWorkSettings(Me.CurrentRealTestContent.CurrentProject)
+            FileUtility.HouseProjectFiles(Me.CurrentRealTestContent.CurrentProject)
+            MakeTaskList()
+            _taskList.Show()
+            _taskList.ShowFront()
+            _taskList.Activate()
+            Application.DoEvents()
+            ' Time keeps running while the review page is shown.
+            StartTimer()
+        Finally
+            _isProgresVisible = False
+        End Try
     End Sub
 
     ''' <summary>
