@@ -194,6 +194,7 @@ Public Class TestResultPanel
         ' The hit test only checks that a cell was clicked. The row that is deleted is the one
         ' currently selected.
         Dim ht As DataGridView.HitTestInfo = dataGridView.HitTest(e.X, e.Y)
+        Dim deleted As Boolean = False
         Do
             Try
                 ' A missing drive or lack of space is turned into an IOException so it reaches the
@@ -202,7 +203,7 @@ Public Class TestResultPanel
                     Throw New IOException("空き容量が不足しているか、ドライブ未準備、または読み取り専用状態。")
                 End If
                 ' クリックしたセル情報から、対象データを消去する
-                If ht.Type = DataGridViewHitTestType.Cell Then
+                If ht.Type = DataGridViewHitTestType.Cell AndAlso Not deleted Then
                     If Not Me.SelectedTestResult Is Nothing Then
                         ' The task and project results under the selected test result are deleted
                         ' before the test result row itself.
@@ -215,12 +216,13 @@ Public Class TestResultPanel
                             projectResultRow.Delete()
                         Next
                         Me.SelectedTestResult.Delete()
+                        deleted = True
                     End If
                 End If
 
                 ' 今回のテスト成績に紐づかない成績プロジェクトは削除
                 For Each projectResult As MosDataSet.ProjectResultRow In Me.DataSource.ProjectResult
-                    If projectResult.TestResultRow Is Nothing Then
+                    If projectResult.RowState <> DataRowState.Deleted AndAlso projectResult.TestResultRow Is Nothing Then
                         projectResult.Delete()
                     End If
                 Next
@@ -368,8 +370,9 @@ Public Class TestResultPanel
             Dim sz As Size = New Size(cellBounds.Size.Width - 16 - 5, cellBounds.Size.Height - 16)
 
             Dim r As Rectangle = New Rectangle(p, sz)
-            Dim font As Font = New Font("Meiryo UI", 10.0F)
-            ButtonRenderer.DrawButton(graphics, r, "削除", font, False, PushButtonState.Default)
+            Using font As Font = New Font("Meiryo UI", 10.0F)
+                ButtonRenderer.DrawButton(graphics, r, "削除", font, False, PushButtonState.Default)
+            End Using
 
         End Sub
     End Class
