@@ -68,6 +68,7 @@ Public Class UpdatePanel
             updates.Namespace = String.Empty
             Me.Navigate(updates, My.Resources.UpdateInfo, FileUtility.GetUpdateInfoFileInfo())
         Catch ex As Exception
+            Me.DescriptionLabel.Text = "更新プログラム情報を表示できませんでした。" & vbCrLf & ex.Message
         End Try
     End Sub
 
