@@ -82,6 +82,7 @@ Public Class Word16Manager
     ''' </summary>
     Private _isApplicationVisible As Boolean
     Private _isApplicationQuiting As Boolean = False
+    Private _isClosingDocument As Boolean = False
     Private _top As Integer
     Private _left As Integer
     Private _width As Integer
@@ -263,6 +264,9 @@ Public Class Word16Manager
 
                 'キャプションを元に戻す
                 Application.Caption = caption
+                If foundHwnd = IntPtr.Zero Then
+                    Return -1
+                End If
                 Return foundHwnd.ToInt32
             Catch ex As Exception
                 Return -1
@@ -498,7 +502,12 @@ Public Class Word16Manager
 
         ChangeNormalView(file)
 
-        file.Close()
+        _isClosingDocument = True
+        Try
+            file.Close()
+        Finally
+            _isClosingDocument = False
+        End Try
         ' The entry is removed only after Close returns. If Close throws, the entry stays in
         ' _files.
         _files.Remove(fileName)
@@ -584,8 +593,8 @@ Public Class Word16Manager
 
                 Dim filePath As Object = System.IO.Path.Combine(dir, fileName2 + filenEXT)
 
-                ' Whatever its HResult, a SaveAs2 failure ends inside this block and never
-                ' reaches the outer handler.
+                ' A SaveAs2 failure other than CAN_NOT_OVERWRITE_SAVE is passed on to the
+                ' outer handler.
                 Try
 
                     file.SaveAs2(filePath, FileFormat:=word.WdSaveFormat.wdFormatXMLDocumentMacroEnabled)
@@ -596,6 +605,7 @@ Public Class Word16Manager
                     If ex.HResult = CAN_NOT_OVERWRITE_SAVE Then
                         Exit Try
                     End If
+                    Throw
                 End Try
 
 
@@ -603,7 +613,8 @@ Public Class Word16Manager
 
                 Try
                     ' Clearing Final means the document is saved without its marked-as-final
-                    ' state. As with SaveAs2, a failure of Save ends inside this block.
+                    ' state. As with SaveAs2, a failure of Save other than CAN_NOT_SAVE_BY_DIALOG
+                    ' is passed on to the outer handler.
                     If file.Final Then
                         '新北プロセス優先
                         file.Final = False
@@ -615,7 +626,7 @@ Public Class Word16Manager
                     If ex.HResult = CAN_NOT_SAVE_BY_DIALOG Then
                         Exit Try
                     End If
-
+                    Throw
                 End Try
 
             End If
@@ -873,13 +884,13 @@ Public Class Word16Manager
 #Region "Event"
     ''' <summary>
     ''' Cancels every close of a document, including one the user starts in Word, unless
-    ''' _isApplicationQuiting is True. QuitInner sets that flag before shutting Word down so its
-    ''' own closes are not cancelled. Cancel is set even when the message is suppressed.
+    ''' _isApplicationQuiting or _isClosingDocument is True. QuitInner and Close set these flags
+    ''' so their own closes are not cancelled. Cancel is set even when the message is suppressed.
     ''' </summary>
     Private Sub _application_DocumentBeforeClose(ByVal Doc As Microsoft.Office.Interop.Word.Document, ByRef Cancel As Boolean) Handles _application.DocumentBeforeClose
 
         'Quit処理開始後ならキャンセルメッセージを表示しない
-        If (_isApplicationQuiting) Then
+        If (_isApplicationQuiting OrElse _isClosingDocument) Then
             Exit Sub
         End If
 
@@ -1065,8 +1076,8 @@ Public Class Word16Manager
 
                     result.MacroNames.Add(procName)
 
-                    Dim procCount As Integer = codemodule.ProcCountLines(procName, vbext_ProcKind.vbext_pk_Proc)
-                    Dim procStartLine As Integer = codemodule.ProcStartLine(procName, vbext_ProcKind.vbext_pk_Proc)
+                    Dim procCount As Integer = codemodule.ProcCountLines(procName, procKind)
+                    Dim procStartLine As Integer = codemodule.ProcStartLine(procName, procKind)
 
                     result.MacroNamesAndBody.Add(procName, codemodule.Lines(procStartLine, procCount))
 
