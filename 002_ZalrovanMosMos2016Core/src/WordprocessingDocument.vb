@@ -169,6 +169,7 @@ Partial Public Class WordprocessingDocument
         ' Requires a numbering part; without one this line throws NullReferenceException.
         Dim numbering As Numbering = DirectCast(NumberingDefinitionsPart.RootElement, Numbering)
 
+        If numProp.NumberingId Is Nothing Then Return Nothing
         ' When numIds repeat, the first matching w:num wins.
         Dim ni As NumberingInstance = numbering.Elements(Of NumberingInstance)().FirstOrDefault(
             Function(inst)
@@ -285,7 +286,9 @@ Partial Public Class WordprocessingDocument
     Function GetStyleByText(targetText As String, Optional isTextOnly As Boolean = False) As Style
         Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = CType(Document.MainDocumentPart.StyleDefinitionsPart, StylesPart).Styles
         If styles Is Nothing Then Return Nothing
-        Dim pProp As ParagraphProperties = GetParagraphProperties(targetText, isTextOnly)
+        Dim paragraph As Paragraph = GetParagraph(targetText, False, isTextOnly)
+        If paragraph Is Nothing Then Return Nothing
+        Dim pProp As ParagraphProperties = paragraph.ParagraphProperties
         If pProp Is Nothing Then Return Nothing
         Dim styleId As ParagraphStyleId = pProp.ParagraphStyleId
         If styleId Is Nothing Then Return Nothing
