@@ -74,6 +74,9 @@ Public Class Verifier2_3_3
 
         ' GetMediaFile returns Nothing when the picture carries no media extension.
         Dim workMedia = GetMediaFile(workFirstPicture)
+        If workMedia Is Nothing Then
+            Return False
+        End If
         Dim answerMedia = GetMediaFile(answerFirstPicture)
 
         Dim workFile As System.IO.FileInfo = Nothing
