@@ -23,6 +23,7 @@ Public Class Verifier1_1_2
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim slide As Ppt.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
+        If slide Is Nothing Then Return False
         ' Takes the first shape whose text contains the phrase.
         Dim meanShape As Ppt.Presentation.Shape = slide.ShapeTree.FirstOrDefault(Function(s) s.Text.Contains(MeanText))
         If meanShape Is Nothing Then Return False
@@ -34,9 +35,9 @@ Public Class Verifier1_1_2
         Dim workText As New StringBuilder()
         For Each run As Ppt.Drawing.Run In paragraph.Runs
             Dim rProp As Ppt.Drawing.RunProperties = run.RunProperties
-            ' A run whose text is part of the phrase must link to the exact URL; its text is added
+            ' A run carrying a click hyperlink must link to the exact URL; its text is added
             ' to the rebuilt phrase.
-            If MeanText.Contains(run.Text.InnetText) Then
+            If rProp IsNot Nothing AndAlso rProp.HyperlinkOnClick IsNot Nothing Then
                 If rProp Is Nothing Then Return False
                 If rProp.HyperlinkOnClick Is Nothing Then Return False
                 If rProp.HyperlinkOnClick.Hyperlink Is Nothing Then Return False
@@ -80,11 +81,15 @@ Public Class Verifier1_1_3
         Dim slideMaster = slideMasters.FirstOrDefault()
         Dim slideLayoutParts As IEnumerable(Of OxmlSlideLayoutPart) = slideMaster.Source.SlideMasterPart.SlideLayoutParts
         ' "オリジナル"スライドレイアウト
-        Dim slideLayoutMean As OxmlSlideLayout = _
-            slideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText)).SlideLayout
+        Dim slideLayoutMeanPart As OxmlSlideLayoutPart = _
+            slideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText))
+        If slideLayoutMeanPart Is Nothing Then Return False
+        Dim slideLayoutMean As OxmlSlideLayout = slideLayoutMeanPart.SlideLayout
         ' "タイトル スライド"スライドレイアウト
-        Dim slideLayoutBefore As OxmlSlideLayout = _
-            slideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(BeforeTitleText)).SlideLayout
+        Dim slideLayoutBeforePart As OxmlSlideLayoutPart = _
+            slideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(BeforeTitleText))
+        If slideLayoutBeforePart Is Nothing Then Return False
+        Dim slideLayoutBefore As OxmlSlideLayout = slideLayoutBeforePart.SlideLayout
 
         ' "タイトル スライド"レイアウトは、"オリジナル"レイアウトの1つ前のレイアウト
         If Not GetSlideLayoutIndex(slideLayoutMean) = GetSlideLayoutIndex(slideLayoutBefore) + 1 Then Return False
@@ -186,7 +191,7 @@ Public Class Verifier1_1_4
         ' An extension list with no presentation extension fails.
         If presentationExList.Count() = 0 Then Return False
         ' 存在するPresentationExtension
-        Dim workPresExtension As PresentationExtension = presentationExList.FirstOrDefault()
+        Dim workPresExtension As PresentationExtension = If(presentationExList.FirstOrDefault(Function(ext) ext.Elements(Of Office2010.PowerPoint.SectionList)().Any()), presentationExList.FirstOrDefault())
         ' 期待するPresentationExtension
         Dim anserPresExtension As PresentationExtension = AnswerDocument.Presentation.ExtensionList.Elements(Of PresentationExtension)().FirstOrDefault()
 
@@ -233,6 +238,10 @@ Public Class Verifier1_1_4
             ' 期待するセクションに含まれるスライドID
             Dim answerSectionSlides As IEnumerable(Of SectionSlideIdListEntry) = _
                 answerSection.SectionSlideIdList.Elements(Of SectionSlideIdListEntry)()
+            If Not workSectionSlides.Any() OrElse Not answerSectionSlides.Any() Then
+                If workSectionSlides.Any() <> answerSectionSlides.Any() Then Return False
+                Continue For
+            End If
 
             ' それぞれ1つ目を取得する
             Dim workSectionSlide As SectionSlideIdListEntry = workSectionSlides(0)
@@ -270,6 +279,7 @@ Public Class Verifier1_1_5
 
         ' 図アニメーション対象
         Dim pic As Picture = slide.Source.Descendants(Of Picture)().FirstOrDefault()
+        If pic Is Nothing Then Return False
         Dim picId As String = pic.NonVisualPictureProperties.NonVisualDrawingProperties.Id.ToString()
 
         ' タイミングの確認
