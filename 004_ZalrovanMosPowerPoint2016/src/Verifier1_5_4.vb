@@ -39,6 +39,10 @@ Public Class Verifier1_5_4
             Return False
         End If
 
+        If Not targetCustomShow.SlideIdList.Values.Count = MeanIndexList.Count Then
+            Return False
+        End If
+
         Dim currentCustomShow As Integer = 0
         For Each sldRId In targetCustomShow.SlideIdList.Values
             ' IndexOf is 0-based, so adding 1 gives the position stored in MeanIndexList.
