@@ -59,7 +59,7 @@ Public Class Verifier1_5_6
         Dim clearedShape = WorkDocument.Slides.GetByCenteredTitle(MistakeSlideCenteredTitle)
         ' Every body placeholder on the notes page must hold text, and an empty one fails. A
         ' notes page with no body placeholder passes.
-        If clearedShape.NotesSlide Is Nothing Then
+        If clearedShape Is Nothing OrElse clearedShape.NotesSlide Is Nothing Then
             Return False
         End If
 
