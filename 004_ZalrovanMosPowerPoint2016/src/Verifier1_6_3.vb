@@ -34,6 +34,7 @@ Public Class Verifier1_6_3
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         'アニメーション-メインシーケンス-始め
+        If workSlide.Timing Is Nothing Then Return False
         Dim mainParallelTimeNode = workSlide.Timing.TimeNodeList.ParallelTimeNode
         Dim mainCommonTimeNode = mainParallelTimeNode.CommonTimeNode
         ' The main sequence must use Seek as its next action. Any other value fails before the
