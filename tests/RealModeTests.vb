@@ -47,8 +47,8 @@ Public Class RealModeTests
     End Function
 
     ' Task 1-1-1 asks for the slides 京都のご案内 (centred title), 京都について and 人気の観光スポットBest5. The score
-    ' counts all of test 1's 33 tasks, a task whose verifier throws on the plain decks as failed; 4 pass (1-1-1 and
-    ' three that the plain decks fulfil): 4 / 33 * 1000 = 121, below the pass mark 700.
+    ' counts all of test 1's 33 tasks, a task whose verifier throws on the plain decks as failed; 3 pass (1-1-1 and
+    ' two that the plain decks fulfil): 3 / 33 * 1000 = 91, below the pass mark 700.
     <Fact>
     Public Sub AnExamMarksEveryProjectAndItsResultIsKeptOverARestart()
         Dim home As String
@@ -65,7 +65,7 @@ Public Class RealModeTests
                                  ' Task 1 ticked complete on the instructions page, which [次のプロジェクト] takes in.
                                  agent.TickInstructionsInput("task_iscomplete_1")
                              End Sub)
-            Assert.True(WaitFor(Function() agent.Text("MenuForm", "ResultPointLabel") = "121"), agent.Text("MenuForm", "ResultPointLabel"))
+            Assert.True(WaitFor(Function() agent.Text("MenuForm", "ResultPointLabel") = "91"), agent.Text("MenuForm", "ResultPointLabel"))
             Assert.Equal(Failed, agent.Text("MenuForm", "ResultTextLabel"))
             Assert.Equal("MainReportPanel", agent.ShownResultPage())
             Assert.Equal("True/False/False", agent.TaskStatusOf(1))
@@ -73,22 +73,22 @@ Public Class RealModeTests
 
             Dim results As String = agent.ResultFilePath()
             Dim testResult = Rows(results, "TestResult").Single()
-            Assert.Equal({"1", "121", "false"}, {testResult("TestId"), testResult("Point"), testResult("IsSuccess")})
+            Assert.Equal({"1", "91", "false"}, {testResult("TestId"), testResult("Point"), testResult("IsSuccess")})
             Dim projectResults = Rows(results, "ProjectResult")
             Assert.Equal(Enumerable.Range(1, 7).Select(Function(n) $"p1-{n}_bp.pptx"), projectResults.Select(Function(p) p("WorkFileName")))
             Assert.Equal(deck, Convert.FromBase64String(projectResults(0)("WorkFile")))
             Dim taskResults = Rows(results, "TaskResult")
             Assert.Equal(Enumerable.Range(1, 33), taskResults.Select(Function(t) CInt(t("TaskId"))))
-            Assert.Equal({1, 11, 28, 31}, taskResults.Where(Function(t) t("IsSuccess") = "true").Select(Function(t) CInt(t("TaskId"))))
+            Assert.Equal({1, 11, 28}, taskResults.Where(Function(t) t("IsSuccess") = "true").Select(Function(t) CInt(t("TaskId"))))
         End Using
 
         Using host As New ProgramHost(Project, Exe, userHome:=home)
             Dim agent = host.Agent
             Assert.True(agent.WaitForForm("MenuForm"))
             agent.Click("MenuForm", "ResultHistoryButton")
-            Assert.Contains("|121 点|", agent.ResultListRows().Single())
+            Assert.Contains("|91 点|", agent.ResultListRows().Single())
             agent.ClickResultRow(0, "PointColumn")
-            Assert.True(WaitFor(Function() agent.Text("MenuForm", "ResultPointLabel") = "121"))
+            Assert.True(WaitFor(Function() agent.Text("MenuForm", "ResultPointLabel") = "91"))
             Assert.Contains("タスク1○", agent.PageText("MenuForm", "MainWebBrowser"))
         End Using
     End Sub
@@ -126,12 +126,12 @@ Public Class RealModeTests
         End Using
     End Sub
 
-    ' With a pass mark of 121 (a Japanese resource of the program) an untouched exam of test 1 (4 of 33 tasks,
-    ' 121) passes, and of 21 results the oldest goes with its project and task results.
+    ' With a pass mark of 91 (a Japanese resource of the program) an untouched exam of test 1 (3 of 33 tasks,
+    ' 91) passes, and of 21 results the oldest goes with its project and task results.
     <Fact>
     Public Sub AnExamPassesAtThePassMarkAndTheOldestOfTooManyResultsGoes()
         Dim kept = Enumerable.Range(1, 20).SelectMany(Function(n) Result(-n, #2026-01-01#.AddDays(n), {}))
-        Using host = StartWithResults(kept, prepare:=WithJapaneseText(Exe, "SuccessPoint", "121"), uiCulture:=New Globalization.CultureInfo("ja-JP"))
+        Using host = StartWithResults(kept, prepare:=WithJapaneseText(Exe, "SuccessPoint", "91"), uiCulture:=New Globalization.CultureInfo("ja-JP"))
             Dim agent = host.Agent
             Assert.True(agent.WaitForForm("MenuForm"))
             TakeTest1(agent)
@@ -140,7 +140,7 @@ Public Class RealModeTests
             Dim results As String = agent.ResultFilePath()
             Dim testResults = Rows(results, "TestResult")
             Assert.Equal(Enumerable.Range(2, 20).Select(Function(n) CStr(-n)), testResults.Select(Function(r) r("Id")).OrderByDescending(Function(id) CInt(id)))
-            Assert.Equal({"121", "true"}, {testResults.Single(Function(r) r("Id") = "-21")("Point"), testResults.Single(Function(r) r("Id") = "-21")("IsSuccess")})
+            Assert.Equal({"91", "true"}, {testResults.Single(Function(r) r("Id") = "-21")("Point"), testResults.Single(Function(r) r("Id") = "-21")("IsSuccess")})
             Assert.DoesNotContain(Rows(results, "ProjectResult").Concat(Rows(results, "TaskResult")), Function(r) r("TestResultId") = "-1")
         End Using
     End Sub

@@ -20,13 +20,19 @@ Public Class Verifier1_6_4
             Return False
         End If
 
+        Dim rangeCount As Integer = 0
         For Each targetPrintRange In lastStatus.PrintOptions.PrintRanges
-            ' Only the start of each range is compared, so every range must begin at slide 3
-            ' or slide 6.
-            If ((targetPrintRange.Start <> 3) AndAlso (targetPrintRange.Start <> 6)) Then
+            ' Every range must be exactly slide 3 or slide 6, and at least one range is
+            ' required.
+            If ((targetPrintRange.Start <> 3) AndAlso (targetPrintRange.Start <> 6)) OrElse (targetPrintRange.End <> targetPrintRange.Start) Then
                 Return False
             End If
+            rangeCount += 1
         Next
+
+        If rangeCount = 0 Then
+            Return False
+        End If
 
         Return True
 
@@ -50,8 +56,12 @@ Public Class Verifier1_6_4
             Return False
         End If
 
+        If lastStatus.PrintOptions.PrintRanges.Count = 0 Then
+            Return False
+        End If
+
         For Each targetPrintRange In lastStatus.PrintOptions.PrintRanges
-            If ((targetPrintRange.Start <> 3) AndAlso (targetPrintRange.Start <> 6)) Then
+            If ((targetPrintRange.Start <> 3) AndAlso (targetPrintRange.Start <> 6)) OrElse (targetPrintRange.End <> targetPrintRange.Start) Then
                 Return False
             End If
         Next
