@@ -17,6 +17,10 @@ Public Class Verifier2_2_4
         Dim workSlide As Presentation.Slide =
             WorkDocument.Slides.GetBySlideTitle(SlideTitle)
 
+        If workSlide Is Nothing Then
+            Return False
+        End If
+
         Dim slideTree As Presentation.ShapeTree = workSlide.ShapeTree
 
         ' Contains also matches shapes with more text than the paragraph, and only the first
