@@ -25,7 +25,8 @@ Public Class Verifier2_5_2
 
         ' The first shape whose text contains MeanShapeText is used, so a shape earlier in the
         ' tree with the same text would be checked instead.
-        Dim w_shape As Shape = w_slide.ShapeTree.FirstOrDefault(Function(s) s.Text.Contains(Me.MeanShapeText))
+        Dim w_shape As Shape = w_slide.ShapeTree.FirstOrDefault(Function(s) s.TextBody IsNot Nothing AndAlso s.Text.Contains(Me.MeanShapeText))
+        If w_shape Is Nothing Then Return False
         Dim a_shape As Shape = a_slide.ShapeTree.FirstOrDefault(Function(s) s.Text.Contains(Me.MeanShapeText))
 
         Dim w_bodyPr As BodyProperties = w_shape.TextBody.BodyProperties
