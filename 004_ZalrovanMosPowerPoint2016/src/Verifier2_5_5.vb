@@ -57,7 +57,7 @@ Public Class Verifier2_5_5
             End If
             index += 1
         Next
-        Return True
+        Return index = MeanIndexList.Count
     End Function
 
 End Class
