@@ -12,6 +12,8 @@ Public Class Verifier2_5_6
             Return False
         End If
         ' 印刷範囲
+        Dim hasFive As Boolean = False
+        Dim hasSeven As Boolean = False
         For Each sectionPrintRange In WorkOfficeManager.LastStatus.PrintOptions.PrintRanges
             ' 同じかどうか
             If sectionPrintRange.Start <> sectionPrintRange.[End] Then
@@ -20,7 +22,12 @@ Public Class Verifier2_5_6
             If sectionPrintRange.[Start] <> 5 AndAlso sectionPrintRange.[Start] <> 7 Then
                 Return False
             End If
+            If sectionPrintRange.[Start] = 5 Then hasFive = True
+            If sectionPrintRange.[Start] = 7 Then hasSeven = True
         Next
+        If Not (hasFive AndAlso hasSeven) Then
+            Return False
+        End If
         ' 部数エラーのとき
         If WorkOfficeManager.LastStatus.PrintOptions.NumberOfCopies <> 2 Then
             Return False
@@ -43,6 +50,8 @@ Public Class Verifier2_5_6
             Return False
         End If
         ' 印刷範囲
+        Dim hasFive As Boolean = False
+        Dim hasSeven As Boolean = False
         For Each sectionPrintRange In status.PrintOptions.PrintRanges
             ' 同じかどうか
             If sectionPrintRange.Start <> sectionPrintRange.[End] Then
@@ -51,7 +60,12 @@ Public Class Verifier2_5_6
             If sectionPrintRange.[Start] <> 5 AndAlso sectionPrintRange.[Start] <> 7 Then
                 Return False
             End If
+            If sectionPrintRange.[Start] = 5 Then hasFive = True
+            If sectionPrintRange.[Start] = 7 Then hasSeven = True
         Next
+        If Not (hasFive AndAlso hasSeven) Then
+            Return False
+        End If
         ' 部数エラーのとき
         If status.PrintOptions.NumberOfCopies <> 2 Then
             Return False
