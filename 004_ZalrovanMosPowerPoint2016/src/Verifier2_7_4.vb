@@ -80,7 +80,7 @@ Public Class Verifier2_7_4
 
         ' Start and end are compared for exact equality, with none of the tolerance used for
         ' positions. Any difference in trim fails.
-        If workApplicationNonVisualDrawingPropertiesExtension.Media.MediaTrim.Start.Equals(answerApplicationNonVisualDrawingPropertiesExtension.Media.MediaTrim.Start) = False Then
+        If Object.Equals(workApplicationNonVisualDrawingPropertiesExtension.Media.MediaTrim.Start, answerApplicationNonVisualDrawingPropertiesExtension.Media.MediaTrim.Start) = False Then
             Return False
         End If
 
