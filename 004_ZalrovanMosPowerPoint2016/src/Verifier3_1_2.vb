@@ -26,7 +26,8 @@ Public Class Verifier3_1_2
         End If
 
         '会社
-        If MeanCompanyText.Equals(WorkDocument.Document.ExtendedFilePropertiesPart.Properties.Company.Text) = False Then
+        If WorkDocument.Document.ExtendedFilePropertiesPart.Properties.Company Is Nothing OrElse
+            MeanCompanyText.Equals(WorkDocument.Document.ExtendedFilePropertiesPart.Properties.Company.Text) = False Then
             Return False
         End If
 
