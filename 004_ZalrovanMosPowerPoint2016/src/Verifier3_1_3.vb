@@ -94,7 +94,7 @@ Public Class Verifier3_1_3
 
         ' Alpha is in thousandths of a percent, so 43137 means 43.137% opacity. It is compared
         ' exactly.
-        If outerShadow.RgbColorModelHex.Alpha.Value <> 43137 Then
+        If outerShadow.RgbColorModelHex.Alpha Is Nothing OrElse outerShadow.RgbColorModelHex.Alpha.Value <> 43137 Then
             Return False
         End If
 
