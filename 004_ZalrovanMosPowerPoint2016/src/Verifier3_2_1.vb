@@ -52,10 +52,12 @@ Public Class Verifier3_2_1
 
 	Protected Overrides Function VerifyInner() As Boolean
 		Dim slideExpect = Me.WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
+		If slideExpect Is Nothing Then Return False
 		Dim shapeTreeExpect = slideExpect.ShapeTree
 
 		' The first Object placeholder on the slide is taken as the bullet body.
 		Dim shapeExpect = shapeTreeExpect.Where(Function(s) s.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.[Object]).FirstOrDefault()
+		If shapeExpect Is Nothing Then Return False
 		Dim txtBodyExpect = shapeExpect.TextBody
 
 		For Each value In MeanValues
@@ -63,6 +65,7 @@ Public Class Verifier3_2_1
 			' i must match entry i, and paragraphs after the sixth are not checked.
 			Dim index = MeanValues.IndexOf(value)
 
+			If index >= txtBodyExpect.Paragraphs.Count Then Return False
 			Dim pExpected = txtBodyExpect.Paragraphs(index)
 
 			If Not value.Text.Equals(pExpected.Text) Then
