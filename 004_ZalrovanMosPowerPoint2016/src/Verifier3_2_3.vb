@@ -20,6 +20,7 @@ Public Class Verifier3_2_3
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim slideExpect = Me.WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
+        If slideExpect Is Nothing Then Return False
         Dim slideAns = MyBase.AnswerDocument.Slides.GetBySlideTitle(MeanSliteTitle)
 
         ' Only the first graphic frame on each slide is considered.
