@@ -20,6 +20,9 @@ Public Class Verifier3_2_5
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim slide As Slide = WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
+        If slide Is Nothing Then
+            Return False
+        End If
         Dim st As ShapeTree = slide.ShapeTree
 
         If st.Pictures Is Nothing OrElse st.Pictures.Count = 0 Then
