@@ -10,6 +10,9 @@ Public Class Verifier3_3_1
         Dim slides = WorkDocument.Slides
         For Each slide In slides
             Dim alternative = slide.AlternateContent
+            If alternative Is Nothing Then
+                Return False
+            End If
             Dim choice = alternative.Choice
             Dim currentTran = choice.Transition
 
