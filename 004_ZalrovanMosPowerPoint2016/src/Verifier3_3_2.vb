@@ -11,6 +11,9 @@ Public Class Verifier3_3_2
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
+        If workSlide Is Nothing Then
+            Return False
+        End If
         ' The answer document is read without null checks, so it must contain this slide, a
         ' graphic frame and its diagram drawing.
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanSliteTitle)
