@@ -35,6 +35,15 @@ Public Class Verifier3_3_3
             Return False
         End If
 
+        ' Two grid columns and five rows: the header plus four data rows.
+        If tabl.TableGrid.Count <> 2 Then
+            Return False
+        End If
+
+        If tabl.Rows.Count <> 5 Then
+            Return False
+        End If
+
         ' Header cell texts must match exactly, including full-width characters.
         Dim row1 = tabl.Rows(0)
         If (row1.TableCells(0).TextBody.Text <> "研修名") Then
@@ -42,15 +51,6 @@ Public Class Verifier3_3_3
         End If
 
         If (row1.TableCells(1).TextBody.Text <> "開催月") Then
-            Return False
-        End If
-
-        ' Two grid columns and five rows: the header plus four data rows.
-        If tabl.TableGrid.Count <> 2 Then
-            Return False
-        End If
-
-        If tabl.Rows.Count <> 5 Then
             Return False
         End If
 
