@@ -13,6 +13,10 @@ Public Class Verifier3_3_4
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanSliteTitle)
 
+        If workSlide Is Nothing Then
+            Return False
+        End If
+
         ' Shape and frame counts must match the answer, so added or removed shapes fail before the
         ' chart is read.
         If workSlide.ShapeTree.Count <> answerSlide.ShapeTree.Count Then
@@ -25,7 +29,11 @@ Public Class Verifier3_3_4
 
         ' Only the first graphic frame on each slide is taken as the chart, and both are expected
         ' to hold a 3-D pie.
-        Dim workChartPart = workSlide.GraphicFrames.FirstOrDefault().Graphic.GraphicData.Chart.ChartPart
+        Dim workChart = workSlide.GraphicFrames.FirstOrDefault().Graphic.GraphicData.Chart
+        If workChart Is Nothing Then
+            Return False
+        End If
+        Dim workChartPart = workChart.ChartPart
         Dim answerChartPart = answerSlide.GraphicFrames.FirstOrDefault().Graphic.GraphicData.Chart.ChartPart
 
         If workChartPart.Chart.Title Is Nothing Then
