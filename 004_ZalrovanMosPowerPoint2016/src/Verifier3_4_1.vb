@@ -16,6 +16,7 @@ Public Class Verifier3_4_1
     Protected Overrides Function VerifyInner() As Boolean
         ' 引き取り手順3： スライド5内のスマートアート グラフィック図形内のテキストが、回答ファイルと一致していることを確認
         Dim wSlide = Me.WorkDocument.Slides.GetBySlideTitle(MeanSlide5Title)
+        If wSlide Is Nothing Then Return False
         Dim aSlide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanSlide5Title)
 
         Dim wGrf = wSlide.GraphicFrames.FirstOrDefault
