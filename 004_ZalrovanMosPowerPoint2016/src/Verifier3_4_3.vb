@@ -76,7 +76,7 @@ Public Class Verifier3_4_3
         Else
             If Not w Is Nothing AndAlso Not a Is Nothing Then
                 ' 枠線の色
-                If If(w.SchemeColor Is Nothing, Not w.SchemeColor Is Nothing, w.SchemeColor Is Nothing) Then ' 排他的論理和(XOR)
+                If If(w.SchemeColor Is Nothing, Not a.SchemeColor Is Nothing, a.SchemeColor Is Nothing) Then ' 排他的論理和(XOR)
                     Return False
                 Else
                     If Not w.SchemeColor Is Nothing AndAlso Not w.SchemeColor Is Nothing Then
@@ -102,7 +102,7 @@ Public Class Verifier3_4_3
         Else
             If Not w2 Is Nothing AndAlso Not a2 Is Nothing Then
                 ' 塗りつぶしの色
-                If If(w2.SchemeColor Is Nothing, Not w2.SchemeColor Is Nothing, w2.SchemeColor Is Nothing) Then ' 排他的論理和(XOR)
+                If If(w2.SchemeColor Is Nothing, Not a2.SchemeColor Is Nothing, a2.SchemeColor Is Nothing) Then ' 排他的論理和(XOR)
                     Return False
                 ElseIf Not w2.SchemeColor Is Nothing AndAlso Not w2.SchemeColor Is Nothing Then
                     If Not w2.SchemeColor.Value = a2.SchemeColor.Value Then Return False ' 色
@@ -117,7 +117,7 @@ Public Class Verifier3_4_3
         Else
             If Not w3 Is Nothing AndAlso Not a3 Is Nothing Then
                 ' 影
-                If If(w3.SchemeColor Is Nothing, Not w3.SchemeColor Is Nothing, w3.SchemeColor Is Nothing) Then ' 排他的論理和(XOR)
+                If If(w3.SchemeColor Is Nothing, Not a3.SchemeColor Is Nothing, a3.SchemeColor Is Nothing) Then ' 排他的論理和(XOR)
                     Return False
                 ElseIf Not w3.SchemeColor Is Nothing AndAlso Not w3.SchemeColor Is Nothing Then
                     If Not w3.SchemeColor.Value = a3.SchemeColor.Value Then Return False ' 色
@@ -132,7 +132,7 @@ Public Class Verifier3_4_3
         Else
             If Not w4 Is Nothing AndAlso Not a4 Is Nothing Then
                 ' フォントの色
-                If If(w4.SchemeColor Is Nothing, Not w4.SchemeColor Is Nothing, w4.SchemeColor Is Nothing) Then ' 排他的論理和(XOR)
+                If If(w4.SchemeColor Is Nothing, Not a4.SchemeColor Is Nothing, a4.SchemeColor Is Nothing) Then ' 排他的論理和(XOR)
                     Return False
                 ElseIf Not w4.SchemeColor Is Nothing AndAlso Not w4.SchemeColor Is Nothing Then
                     If Not w4.SchemeColor.Value = a4.SchemeColor.Value Then Return False ' 色
