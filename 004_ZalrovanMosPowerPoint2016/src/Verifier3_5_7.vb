@@ -21,6 +21,8 @@ Public Class Verifier3_5_7
                 Return False
             ElseIf targetSlide.AlternateContent.Choice.Transition.AdvanceAfterTime Is Nothing Then
                 Return False
+            ElseIf targetSlide.AlternateContent.Choice.Transition.AdvanceAfterTime.ToString() <> "5000" Then
+                Return False
             End If
 
         Next
