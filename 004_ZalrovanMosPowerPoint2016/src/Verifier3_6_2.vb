@@ -11,10 +11,10 @@ Public Class Verifier3_6_2
     Inherits AbstractPresentationDocumentVerifier
 
     Protected Overrides Function VerifyInner() As Boolean
-        ' Body placeholders come from the notes master of both the learner's file and the answer
+        ' Slide-number placeholders come from the notes master of both the learner's file and the answer
         ' file. They are paired by position.
-        Dim studentSldNbrphList As IEnumerable(Of PowerPoint2016Wrapper.Presentation.Shape) = Me.WorkDocument.NotesMaster.CommonSlideData.ShapeTree.GetByPlaceHolderType(PlaceholderValues.Body)
-        Dim collectSldNbrphList As IEnumerable(Of PowerPoint2016Wrapper.Presentation.Shape) = Me.AnswerDocument.NotesMaster.CommonSlideData.ShapeTree.GetByPlaceHolderType(PlaceholderValues.Body)
+        Dim studentSldNbrphList As IEnumerable(Of PowerPoint2016Wrapper.Presentation.Shape) = Me.WorkDocument.NotesMaster.CommonSlideData.ShapeTree.GetByPlaceHolderType(PlaceholderValues.SlideNumber)
+        Dim collectSldNbrphList As IEnumerable(Of PowerPoint2016Wrapper.Presentation.Shape) = Me.AnswerDocument.NotesMaster.CommonSlideData.ShapeTree.GetByPlaceHolderType(PlaceholderValues.SlideNumber)
 
         'スライド番号テキストの数が合わない場合Falseを返す
         If collectSldNbrphList.Count <> studentSldNbrphList.Count Then
