@@ -64,7 +64,10 @@ Public Class Verifier3_7_1
             Return False
         End If
         ' This is the byte count of the stored part, not the image's pixel dimensions.
-        Dim wrkImagePartSize As Long = wrkImagePart.PackagePart.GetStream().Length
+        Dim wrkImagePartSize As Long
+        Using wrkImageStream = wrkImagePart.PackagePart.GetStream()
+            wrkImagePartSize = wrkImageStream.Length
+        End Using
 
         '画像のサイズは一致すること
         If Not MeanImageSizes.Contains(wrkImagePartSize) Then
