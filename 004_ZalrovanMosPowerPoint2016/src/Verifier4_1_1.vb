@@ -21,7 +21,9 @@ Public Class Verifier4_1_1
 
         '作成されたスライドレイアウトを取得
         Dim slideLayouts = slideMaster.Source.SlideMasterPart.SlideLayoutParts
-        Dim slideLayout = slideLayouts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText)).SlideLayout
+        Dim slideLayoutPart = slideLayouts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name IsNot Nothing AndAlso MeanTitleText.Equals(sp.SlideLayout.CommonSlideData.Name.Value))
+        If slideLayoutPart Is Nothing Then Return False
+        Dim slideLayout = slideLayoutPart.SlideLayout
         Dim slideLayoutIndex = GetSlideLayoutIndex(slideLayout)
         ' The layout number in the part name must equal the layout count, so the named layout
         ' must be the last-numbered one. For example, 12 layouts require slideLayout12.xml.
@@ -30,12 +32,12 @@ Public Class Verifier4_1_1
 
         'タイトルプレースホルダーチェック
         Dim titleShape = slideLayout.CommonSlideData.ShapeTree.Elements(Of Shape).
-            FirstOrDefault(Function(sh) sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.Title)
+            FirstOrDefault(Function(sh) sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type IsNot Nothing AndAlso sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.Title)
         If titleShape Is Nothing Then Return False
 
         '本文プレースホルダチェック（縦書きかどうか）
         Dim bodyShape = slideLayout.CommonSlideData.ShapeTree.Elements(Of Shape).
-            FirstOrDefault(Function(sh) sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.Body)
+            FirstOrDefault(Function(sh) sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type IsNot Nothing AndAlso sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.Body)
         If bodyShape Is Nothing Then Return False
         ' Only an explicit vertical orientation fails; a body with no orientation attribute
         ' passes.
@@ -46,7 +48,7 @@ Public Class Verifier4_1_1
         End If
 
         'メディアプレースホルダチェック
-        Dim mediaShape = slideLayout.CommonSlideData.ShapeTree.Elements(Of Shape).FirstOrDefault(Function(sh) sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.Media)
+        Dim mediaShape = slideLayout.CommonSlideData.ShapeTree.Elements(Of Shape).FirstOrDefault(Function(sh) sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type IsNot Nothing AndAlso sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.Media)
         If mediaShape Is Nothing Then Return False
 
         'タイトルプレースホルダーの右端位置
