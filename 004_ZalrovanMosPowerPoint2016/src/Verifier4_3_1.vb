@@ -65,6 +65,7 @@ Public Class Verifier4_3_1
 
             ' Shapeの数を比較
             If workShapeList.Count <> answerShapeList.Count Then Return False
+            If workShapeList.Count = 0 Then Continue For
 
             ' テキストを検証
             If String.Equals(workShapeList.FirstOrDefault().Text, answerShapeList.FirstOrDefault().Text) = False Then Return False
