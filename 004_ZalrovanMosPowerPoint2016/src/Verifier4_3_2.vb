@@ -84,9 +84,9 @@ Public Class Verifier4_3_2
         Dim workNextConditionList As NextConditionList = workTiming.TimeNodeList.ParallelTimeNode.CommonTimeNode.ChildTimeNodeList.SequenceTimeNode.NextConditionList
         If workNextConditionList Is Nothing Then Return False
         If workNextConditionList.FirstOrDefault() Is Nothing Then Return False
-        ' The main sequence must advance on the previous event, which matches the "With
-        ' previous" entry in the Animation Pane.
-        If workNextConditionList.FirstOrDefault().Event <> DocumentFormat.OpenXml.Presentation.TriggerEventValues.OnPrevious Then Return False
+        ' The main sequence must advance on the next event, as the application writes it in
+        ' the next-condition list.
+        If workNextConditionList.FirstOrDefault().Event <> DocumentFormat.OpenXml.Presentation.TriggerEventValues.OnNext Then Return False
 
         ' Animation Paneの2行目
         Dim workCommonTimeNode As CommonTimeNode
