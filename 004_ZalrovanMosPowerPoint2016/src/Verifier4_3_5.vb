@@ -42,6 +42,10 @@ Public Class Verifier4_3_5
             answerSlide = AnswerDocument.Slides.GetByCenteredTitle(centeredTitle)
         End If
 
+        If workSlide Is Nothing Then
+            Return False
+        End If
+
         ' 存在チェック
         If (workSlide.Transition Is Nothing Xor answerSlide.Transition Is Nothing) Then
             ' A transition on only one side fails, and no transition on either side passes.
