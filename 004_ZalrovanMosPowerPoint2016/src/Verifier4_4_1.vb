@@ -41,10 +41,14 @@ Public Class Verifier4_4_1
         ' 目標とした画像の位置にあるかチェック ※名前で確認
         Dim slideMaster = slideMasters.FirstOrDefault
         Dim slideLayout = slideMaster.Source.SlideMasterPart.SlideLayoutParts _
-            .FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText)).SlideLayout
+            .FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText))?.SlideLayout
+        If slideLayout Is Nothing Then
+            Return False
+        End If
         ' Only the first shape whose placeholder type is ClipArt is examined.
         Dim cont = slideLayout.CommonSlideData.ShapeTree.Elements(Of Shape) _
             .FirstOrDefault(Function(sh) sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso
+                                         sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type IsNot Nothing AndAlso
                                          sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.ClipArt)
 
         If cont Is Nothing Then
