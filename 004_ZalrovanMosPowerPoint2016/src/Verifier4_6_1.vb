@@ -284,17 +284,17 @@ Public Class Verifier4_6_1
             Return False
         Else
             Dim workList = workCommonTimeNode.StartConditionList
-            If workList Is Nothing Then
-                Return True
-            End If
             Dim answerList = answerCommonTimeNode.StartConditionList
+            If workList Is Nothing Xor answerList Is Nothing Then
+                Return False
+            End If
             ' The two sides must have the same number of start conditions before they are paired
             ' one by one.
-            If Not workList.Count.Equals(answerList.Count) Then
+            If workList IsNot Nothing AndAlso Not workList.Count.Equals(answerList.Count) Then
                 Return _
                     False
             Else
-                For i As Integer = 0 To workList.Count - 1
+                For i As Integer = 0 To If(workList Is Nothing, 0, workList.Count) - 1
                     Dim workCon = workList(i)
                     Dim answerCon = answerList(i)
                     ' Start conditions are paired by position. Two lists holding the same delays
@@ -376,18 +376,19 @@ Public Class Verifier4_6_1
                                 Else
                                     ' CommonTimeNodeの子要素を判断します。
                                     Dim workStartConditionList = workCommonTimeNode.StartConditionList
-                                    If workStartConditionList Is Nothing Then
-                                        Return True
-                                    End If
                                     Dim answerStartConditionList = answerCommonTimeNode.StartConditionList
+                                    If workStartConditionList Is Nothing Xor answerStartConditionList Is Nothing Then
+                                        Return False
+                                    End If
                                     ' Start conditions on the effect node follow the same
                                     ' positional pairing as for time nodes 3 and 4.
                                     If _
+                                        workStartConditionList IsNot Nothing AndAlso
                                         Not workStartConditionList.Count.Equals(answerStartConditionList.Count) _
                                         Then
                                         Return False
                                     Else
-                                        For i As Integer = 0 To workStartConditionList.Count - 1
+                                        For i As Integer = 0 To If(workStartConditionList Is Nothing, 0, workStartConditionList.Count) - 1
                                             Dim workCon = workStartConditionList(i)
                                             Dim answerCon = answerStartConditionList(i)
                                             If Not workCon.Delay Is Nothing Xor Not answerCon.Delay Is Nothing Then
