@@ -47,12 +47,12 @@ Public Class Verifier4_6_2
         End If
 
         Dim workTimeNodeList = workTiming.TimeNodeList
-        If (workTiming Is Nothing) Then
+        If (workTimeNodeList Is Nothing) Then
             Return False
         End If
 
         Dim workAnswerTimeNodeList = workAnswerTiming.TimeNodeList
-        If (workAnswerTiming Is Nothing) Then
+        If (workAnswerTimeNodeList Is Nothing) Then
             Return False
         End If
 
@@ -268,7 +268,7 @@ Public Class Verifier4_6_2
         '開始条件リスト
         Dim workStartConditionList = workCTn.StartConditionList
         If (workStartConditionList Is Nothing) Then
-            Return True
+            Return False
         End If
         Dim answerStartConditionList = answerCTn.StartConditionList
 
@@ -330,11 +330,11 @@ Public Class Verifier4_6_2
         End If
 
         '開始条件リスト
-        Dim workStartConditionList2 = workCTn.StartConditionList
+        Dim workStartConditionList2 = workCTn2.StartConditionList
         If (workStartConditionList2 Is Nothing) Then
-            Return True
+            Return False
         End If
-        Dim answerStartConditionList2 = answerCTn.StartConditionList
+        Dim answerStartConditionList2 = answerCTn2.StartConditionList
 
 
         If (workStartConditionList2.Count <> answerStartConditionList2.Count) Then
