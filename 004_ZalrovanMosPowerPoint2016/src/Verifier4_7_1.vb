@@ -13,6 +13,7 @@ Public Class Verifier4_7_1
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         If workSlide.ShapeTree.Count <> answerSlide.ShapeTree.Count Then Return False
@@ -22,6 +23,7 @@ Public Class Verifier4_7_1
         Dim blockArow = Function(shape As P.Presentation.Shape) shape.ShapeProperties.PresetGeometry IsNot Nothing AndAlso
                                                shape.ShapeProperties.PresetGeometry.Preset = DrawingML.ShapeTypeValues.MathPlus
         Dim workBlockArow = workSlide.ShapeTree.FirstOrDefault(blockArow)
+        If workBlockArow Is Nothing Then Return False
         Dim answerBlockArow = answerSlide.ShapeTree.FirstOrDefault(blockArow)
 
         ' The aspect-ratio lock must be set the same way as in the answer.
