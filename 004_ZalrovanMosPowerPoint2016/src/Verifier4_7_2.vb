@@ -16,6 +16,7 @@ Public Class Verifier4_7_2
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
 
         Dim workShapeTree = workSlide.ShapeTree
 
