@@ -17,12 +17,12 @@ Public Class Verifier4_7_4
             ' before any transition is compared.
             If Not String.Equals(workSlide.SlideTitle, answerSlide.SlideTitle) Then Return False
 
-            Dim workTransition = WorkDocument.Slides(i).AlternateContent.Choice.Transition
+            Dim workTransition = WorkDocument.Slides(i).AlternateContent?.Choice?.Transition
             Dim answerTransition = AnswerDocument.Slides(i).AlternateContent.Choice.Transition
 
             ' Only the transition duration under the AlternateContent choice is compared, as a
             ' string.
-            If Not String.Equals(workTransition.Duration, answerTransition.Duration) Then Return False
+            If Not String.Equals(workTransition?.Duration, answerTransition.Duration) Then Return False
         Next
         Return True
     End Function
