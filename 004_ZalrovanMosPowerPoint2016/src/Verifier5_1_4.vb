@@ -103,11 +103,16 @@ Public Class Verifier5_1_4
                 End If
 
                 ' 色
-                If String.Equals(workOuterShadow.RgbColorModelHex.Value, answerOuterShadow.RgbColorModelHex.Value) = False Then
+                If String.Equals(workOuterShadow.RgbColorModelHex?.Value, answerOuterShadow.RgbColorModelHex?.Value) = False Then
                     Return False
                 End If
                 '透明度
-                If workOuterShadow.RgbColorModelHex.Alpha.Value <> answerOuterShadow.RgbColorModelHex.Alpha.Value Then
+                Dim workAlpha = workOuterShadow.RgbColorModelHex?.Alpha
+                Dim answerAlpha = answerOuterShadow.RgbColorModelHex?.Alpha
+                If IsExistEither(workAlpha, answerAlpha) Then
+                    Return False
+                End If
+                If answerAlpha IsNot Nothing AndAlso workAlpha.Value <> answerAlpha.Value Then
                     Return False
                 End If
 
