@@ -18,7 +18,7 @@ Public Class Verifier5_4_2
         ' class.
         Dim oWorkSlide As Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
 
-        If oWorkSlide.CommonSlideData.Background Is Nothing Then
+        If oWorkSlide Is Nothing OrElse oWorkSlide.CommonSlideData.Background Is Nothing Then
             Return False
         ElseIf oWorkSlide.CommonSlideData.Background.BackgroundProperties Is Nothing Then
             Return False
@@ -33,7 +33,10 @@ Public Class Verifier5_4_2
 
         ' The image is identified by the byte length of its stored part alone, not by its
         ' content.
-        Dim length As Long = blip.ImagePart.PackagePart.GetStream().Length
+        Dim length As Long
+        Using oStream As System.IO.Stream = blip.ImagePart.PackagePart.GetStream()
+            length = oStream.Length
+        End Using
 
         '設定してある画像が想定していた画像サイズと異なる場合、異なる画像と判断する
         If Not MeanImageSizes.Contains(length) Then
