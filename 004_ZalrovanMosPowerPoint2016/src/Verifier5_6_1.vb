@@ -66,7 +66,10 @@ Public Class Verifier5_6_1
                 If workPictureBullet.Blip.ImagePart Is Nothing Then Return False 'リレーションシップが削除されているのかもしれない
                 ' The picture is recognised only by the byte length of its image part. Any image
                 ' of the same length passes.
-                Dim size As Long = workPictureBullet.Blip.ImagePart.PackagePart.GetStream().Length
+                Dim size As Long
+                Using imageStream = workPictureBullet.Blip.ImagePart.PackagePart.GetStream()
+                    size = imageStream.Length
+                End Using
                 ' More accepted lengths can be added to MeanImageSizes.
                 If Not MeanImageSizes.Contains(size) Then Return False
             End If
