@@ -345,9 +345,9 @@ Public Class Verifier5_6_2
 
 
         '開始のタイミング
-        Dim wproSC As StartConditionList = wCTn.StartConditionList
-        If wproSC Is Nothing Then Return True
-        Dim aproSC As StartConditionList = aCTn.StartConditionList
+        Dim wproSC As StartConditionList = wProCTN.StartConditionList
+        If wproSC Is Nothing Then Return False
+        Dim aproSC As StartConditionList = aProCTN.StartConditionList
         If Not wproSC.Count = aproSC.Count Then Return False
 
         For i = 0 To wproSC.Count - 1
