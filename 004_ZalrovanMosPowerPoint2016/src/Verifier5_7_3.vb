@@ -55,7 +55,10 @@ Public Class Verifier5_7_3
         End If
         ' This is the length of the stored image part, not the picture's displayed size; any other
         ' image with exactly this length also passes.
-        Dim workLength As Long = workImgPart.PackagePart.GetStream.Length
+        Dim workLength As Long
+        Using workStream As System.IO.Stream = workImgPart.PackagePart.GetStream
+            workLength = workStream.Length
+        End Using
         If (MeanImageSizes.Contains(workLength) = False) Then
             Return False
         End If
