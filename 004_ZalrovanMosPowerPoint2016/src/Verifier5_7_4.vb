@@ -35,7 +35,10 @@ Public Class Verifier5_7_4
 
         Dim workCloudShape As Presentation.Shape = _
             workSlide.ShapeTree.GetShapeByName(MeanCloudShapeName)
-        Dim workPic As Presentation.Picture = workSlide.ShapeTree.Pictures.FirstOrDefault
+        Dim workPic As Presentation.Picture = workSlide.ShapeTree.Pictures?.FirstOrDefault()
+        If (workCloudShape Is Nothing OrElse workPic Is Nothing) Then
+            Return False
+        End If
         ' The cloud's element must come after the picture's among the shape tree's child elements,
         ' which puts it in front.
         If (workSlide.ShapeTree.Source.IndexOf(workCloudShape.Source) < workSlide.ShapeTree.Source.IndexOf(workPic.Source)) Then
