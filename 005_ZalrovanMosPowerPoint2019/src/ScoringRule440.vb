@@ -108,7 +108,7 @@ Public Class Verifier4_4_3
         '動画プロパティ
         Dim audio As DocumentFormat.OpenXml.Presentation.Audio = foundWorkSlide.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.Audio).FirstOrDefault
         '「中」は Volume が指定されていないこと
-        If audio.CommonMediaNode.Volume Is Nothing Then
+        If audio IsNot Nothing AndAlso audio.CommonMediaNode.Volume Is Nothing Then
 
         Else
             Return False
@@ -151,6 +151,9 @@ Public Class Verifier4_4_4
     ''' </summary>
     Protected Overrides Function VerifyInner() As Boolean
         Dim foundWorkSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If foundWorkSlide Is Nothing Then
+            Return False
+        End If
         Dim foundAnswerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         '図形の数が異なっていたら
