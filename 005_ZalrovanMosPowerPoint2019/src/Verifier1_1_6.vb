@@ -18,6 +18,9 @@ Public Class Verifier1_1_6
         End If
         '図を取得する
         Dim workPicture = targetSlide.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.Picture)()?.FirstOrDefault()
+        If workPicture Is Nothing Then
+            Return False
+        End If
         ' The id is taken as text so it can be compared with the spid string of the effect target.
         Dim workShapeId = workPicture.NonVisualPictureProperties.NonVisualDrawingProperties.Id.ToString()
         ' This walks timing, tnLst, par, cTn, childTnLst and seq. Any missing level means no
