@@ -17,6 +17,7 @@ Public Class Verifier1_2_3
     ''' </summary>
     Protected Overrides Function VerifyInner() As Boolean
         Dim WorkSlide As Slide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
+        If WorkSlide Is Nothing Then Return False
 
         Dim TargetShape As Shape = WorkSlide.ShapeTree.FirstOrDefault(Function(s) s.Text.Contains(MeanText))
         If TargetShape Is Nothing Then Return False
