@@ -17,7 +17,7 @@ Public Class Verifier1_3_1
         ' Starts above any expected offset so that the first drawing sets minX. With no drawings
         ' it keeps this value and the range check below fails.
         Dim minX As Long = 9999999999
-        Dim minY As Long = 0
+        Dim minY As Long = 9999999999
         Dim maxX As Long = 0
         Dim maxY As Long = 0
 
@@ -59,7 +59,7 @@ Public Class Verifier1_3_1
             Next
             Dim inkTransform As DocumentFormat.OpenXml.Office2010.PowerPoint.Transform2D = WordArt.Choice.ContentPart.Source.Elements(Of DocumentFormat.OpenXml.Office2010.PowerPoint.Transform2D)().FirstOrDefault
             If minX > inkTransform.Offset.X.Value Then minX = inkTransform.Offset.X.Value
-            If minY < inkTransform.Offset.Y.Value Then minY = inkTransform.Offset.Y.Value
+            If minY > inkTransform.Offset.Y.Value Then minY = inkTransform.Offset.Y.Value
 
             ' maxX is the right edge of a drawing. An offset of 1,800,000 with a width of
             ' 2,000,000 gives 3,800,000.
