@@ -39,6 +39,7 @@ Public Class Verifier1_3_3
 
                 ' Runs are counted from the candidate's paragraph, so the answer paragraph needs
                 ' at least as many runs. Extra answer runs are not compared.
+                If workParagraph.Runs.Count > answerParagraph.Runs.Count Then Return False
                 For i = 0 To workParagraph.Runs.Count - 1
 
                     Dim workRunProperties As Drawing.RunProperties = workParagraph.Runs(i).RunProperties
