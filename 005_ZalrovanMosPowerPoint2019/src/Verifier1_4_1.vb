@@ -46,10 +46,17 @@ Public Class Verifier1_4_1
         Dim slideModel As PW.Slide =
             Me.AnswerDocument.Slides.FirstOrDefault(Function(sl) sl.ShapeTree.FirstOrDefault(Function(sh) sh.PlaceHolderType = P.PlaceholderValues.CenteredTitle AndAlso sh.Text.Equals(MeanTitleText)) IsNot Nothing)
 
+        If slideWork Is Nothing Then
+            Return False
+        End If
+
         ' The picture is matched by its shape name, so a picture renamed in the learner's file is
         ' not found.
         Dim pictureIdInWork As PW.Picture =
             slideWork.ShapeTree.Pictures.FirstOrDefault(Function(sh) sh.Name.Equals(MeanPictureName))
+        If pictureIdInWork Is Nothing Then
+            Return False
+        End If
         ' This id is matched against the spid of each motion effect's shape target in the slide
         ' timing.
         Dim animMotMeanWork As String = pictureIdInWork.AnimationId
