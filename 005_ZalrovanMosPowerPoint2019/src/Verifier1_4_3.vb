@@ -98,6 +98,14 @@ Public Class Verifier1_4_3
             Dim slideIdListEntryAnswer As P14.SectionSlideIdListEntry =
                 slideIdListEntryAnswerList.ElementAtOrDefault(0)
 
+            ' A section that holds no slides matches only another empty section.
+            If (slideIdListEntryWork Is Nothing) Xor (slideIdListEntryAnswer Is Nothing) Then
+                Return False
+            End If
+            If slideIdListEntryWork Is Nothing Then
+                Continue For
+            End If
+
             ' Slide ids are turned into slide titles instead of being compared as numbers, so the
             ' two files may use different ids for the same slide.
             Dim titleWork As String = Me.WorkDocument.Slides.GetById(CType(slideIdListEntryWork.Id, UInt32)).SlideTitle
