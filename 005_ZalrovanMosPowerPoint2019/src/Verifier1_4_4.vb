@@ -43,12 +43,18 @@ Public Class Verifier1_4_4
             Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim slideModel As PW.Slide =
             Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If slideWork Is Nothing Then
+            Return False
+        End If
 
         ' 対象のシェイプ
         Dim shapeWork As PW.Shape = slideWork.ShapeTree.GetShapeByName(MeanShapeText)
         ' Both placeholders are found by shape name, so the learner's placeholder must keep that
         ' name.
         Dim shapeModel As PW.Shape = slideModel.ShapeTree.GetShapeByName(MeanShapeText)
+        If shapeWork Is Nothing Then
+            Return False
+        End If
 
         ' 複数段組が設定されていること
         If shapeWork.TextBody.BodyProperties.ColumnCount <> shapeModel.TextBody.BodyProperties.ColumnCount Then
