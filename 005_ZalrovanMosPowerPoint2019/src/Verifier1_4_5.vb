@@ -27,6 +27,9 @@ Public Class Verifier1_4_5
         ' checked on the learner's audio alone.
         Dim nvpPr As Presentation.Audio = targetSlide.Source.Descendants(Of Presentation.Audio).FirstOrDefault
         Dim nvpPr2 As Presentation.Audio = answerSlide.Source.Descendants(Of Presentation.Audio).FirstOrDefault
+        If nvpPr Is Nothing Then
+            Return False
+        End If
 
         '停止中の表示設定を出題、解答で比較する
         If Not Me.IsSameVal_OpenXmlSimpleType(
