@@ -74,9 +74,15 @@ Public Class Verifier1_4_6
         Dim answerSlideLayoutPart As ZipPackagePart = Me.GetSlideLayoutImagePart(answerSlideLayout, targetPictureBullet.Blip.Embed)
 
         'スライドレイアウト内の図
-        Dim targetSLPImageSize As Int64 = targetSlideLayoutPart.GetStream().Length()
+        Dim targetSLPImageSize As Int64
+        Using targetStream As System.IO.Stream = targetSlideLayoutPart.GetStream()
+            targetSLPImageSize = targetStream.Length()
+        End Using
         'Answerの図の値を比較
-        Dim answerSLPImageSize As Int64 = answerSlideLayoutPart.GetStream().Length()
+        Dim answerSLPImageSize As Int64
+        Using answerStream As System.IO.Stream = answerSlideLayoutPart.GetStream()
+            answerSLPImageSize = answerStream.Length()
+        End Using
 
         If Not targetSLPImageSize.Equals(answerSLPImageSize) Then
             Return False
@@ -117,7 +123,7 @@ Public Class Verifier1_4_6
         targetSlideMaster = TargetslideMasters.FirstOrDefault
         Dim targetSlideLayoutParts As IEnumerable(Of SlideLayoutPart) = targetSlideMaster.Source.SlideMasterPart.SlideLayoutParts
         '指定したスライドマスター内のスライドレイアウトから指定した名前を持つスライドレイアウトを取得する
-        targetSlideLayout = targetSlideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(SlideLayoutName)).SlideLayout
+        targetSlideLayout = targetSlideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(SlideLayoutName))?.SlideLayout
         Return targetSlideLayout
     End Function
 
