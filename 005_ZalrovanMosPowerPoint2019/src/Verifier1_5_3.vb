@@ -28,7 +28,14 @@ Public Class Verifier1_5_3
 
         ' The shape is found by its name, so the trainee's copy must keep that name. Its animation
         ' id is matched below against the shape id of the ShapeTarget in the timing tree.
-        workAnimeId = workSlideFrom.ShapeTree.FirstOrDefault(Function(sh) sh.Name.Equals(MeanShapeName)).AnimationId
+        If workSlideFrom Is Nothing Then
+            Return False
+        End If
+        Dim workShape = workSlideFrom.ShapeTree.FirstOrDefault(Function(sh) sh.Name.Equals(MeanShapeName))
+        If workShape Is Nothing Then
+            Return False
+        End If
+        workAnimeId = workShape.AnimationId
         answerAnimeId = answerSlideFrom.ShapeTree.FirstOrDefault(Function(sh) sh.Name.Equals(MeanShapeName)).AnimationId
 
         If workSlideFrom.Timing Is Nothing Then
