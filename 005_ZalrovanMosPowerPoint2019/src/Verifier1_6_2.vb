@@ -15,6 +15,7 @@ Public Class Verifier1_6_2
         ' shapes on that same slide.
         Dim workSlide As Slide = WorkDocument.Slides.GetByCenteredTitle(CenteredTitle)
 
+        If workSlide Is Nothing Then Return False
         If workSlide.Timing Is Nothing Then Return False
         Dim mainSequenceCommonTimeNode As CommonTimeNode = workSlide.Timing.TimeNodeList.ParallelTimeNode.CommonTimeNode
 
