@@ -33,6 +33,14 @@ Public Class Verifier1_6_5
 			Return False
 		End If
 
+		If workTable.TableGrid.Count <> 3 Then
+			Return False
+		End If
+
+		If workTable.Rows.Count <> 5 Then
+			Return False
+		End If
+
 		' 指定の行が作成されていること
 		Dim workTableRow0 = workTable.Rows.ElementAtOrDefault(0)
 		If Not "Aプラン".Equals(workTableRow0.TableCells(0).TextBody.Text) Then
@@ -52,14 +60,6 @@ Public Class Verifier1_6_5
 
 		Dim workTableRow2 = workTable.Rows.ElementAtOrDefault(2)
 		If Not String.Empty.Equals(workTableRow2.TableCells(0).TextBody.Text) Then
-			Return False
-		End If
-
-		If workTable.TableGrid.Count <> 3 Then
-			Return False
-		End If
-
-		If workTable.Rows.Count <> 5 Then
 			Return False
 		End If
 
