@@ -15,6 +15,9 @@ Public Class Verifier2_1_4
     Protected Overrides Function VerifyInner() As Boolean
         Dim workSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
         Dim answerSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
+        If workSlide Is Nothing Then
+            Return False
+        End If
 
         ' 図表([1つめの図表(グラフ)]/[グラフ挿入]内と推定)の数が一致しているか.
         If workSlide.GraphicFrames.Count <> answerSlide.GraphicFrames.Count Then
