@@ -92,7 +92,7 @@ Public Class Verifier2_1_6
             Dim answerText As String = GetAnimParagraphText(answerAnimationShapeList(i))
             ' Contains rather than Equals: the learner's text passes when it holds the answer text
             ' plus extra characters, e.g. answer "AB" matches work "ABC".
-            If Not workText.Contains(answerText) Then
+            If workText Is Nothing OrElse Not workText.Contains(answerText) Then
                 Return False
             End If
             ' The nearest enclosing parallel node of a target is the effect node whose cTn carries
@@ -146,7 +146,12 @@ Public Class Verifier2_1_6
         Dim animationShapeList As New LinkedList(Of ShapeTarget)
         For Each parallelTimeNode As ParallelTimeNode In mainSequenceCommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList
             '1つのParallelTimeNode(各アニメーション設定)につき、存在するshapeTargetは複数の場合がある
-            animationShapeList.AddLast((New ShapeTarget(document, parallelTimeNode.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget)().FirstOrDefault())))
+            For Each effectTimeNode As ParallelTimeNode In parallelTimeNode.CommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList
+                Dim target As DocumentFormat.OpenXml.Presentation.ShapeTarget = effectTimeNode.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget)().FirstOrDefault()
+                If target IsNot Nothing Then
+                    animationShapeList.AddLast(New ShapeTarget(document, target))
+                End If
+            Next
         Next
 
         Return animationShapeList
