@@ -64,6 +64,9 @@ Public Class Verifier2_2_2
         ' The media is taken from the first p14 extension that carries a media element in the
         ' picture's application non-visual properties.
         Dim workMediaFile As P14.Media = GetMediaFile(workPicture)
+        If workMediaFile Is Nothing Then
+            Return False
+        End If
         Dim answerMediaFile As P14.Media = GetMediaFile(answerPicture)
 
         Dim workFileInfo As FileInfo = Nothing
