@@ -82,11 +82,11 @@ Public Class Verifier2_3_1
             End If
         Next
 
-        If (Not (actualSectionZoom.Transform.Offset.X.Value > 6096000) And (actualSectionZoom.Transform.Offset.X.Value < 9144000))
+        If (Not ((actualSectionZoom.Transform.Offset.X.Value > 6096000) And (actualSectionZoom.Transform.Offset.X.Value < 9144000)))
             Return False
         End If
 
-        If (Not (actualSectionZoom.Transform.Offset.Y.Value > 3429000) And (actualSectionZoom.Transform.Offset.Y.Value < 5143500))
+        If (Not ((actualSectionZoom.Transform.Offset.Y.Value > 3429000) And (actualSectionZoom.Transform.Offset.Y.Value < 5143500)))
             Return False
         End If
 
