@@ -75,6 +75,10 @@ Public Class Verifier2_3_4
             index = index + 1
         Next slideId
 
+        If index <> MeanIndexList.Count Then
+            Return False
+        End If
+
         Return True
     End Function
 End Class
