@@ -62,6 +62,9 @@ Public Class Verifier2_3_6
 
         '[問題名]スライドを取得する
         Dim workSlide1 As Slide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
+        If workSlide1 Is Nothing Then
+            Return False
+        End If
         ' IndexOf returns -1 when the slide is not in the list, so workSlidePage becomes 0 in that
         ' case.
         Dim workSlide2 As Slide = WorkDocument.Slides.GetBySlideTitle(TargetSlideTitle)
@@ -162,6 +165,9 @@ Public Class Verifier2_3_6
 
         '[問題名]スライドを取得する
         Dim workSlide1 As Slide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
+        If workSlide1 Is Nothing Then
+            Return False
+        End If
         Dim workSlide2 As Slide = WorkDocument.Slides.GetBySlideTitle(TargetSlideTitle)
         'URLが指すスライド
         Dim workSlidePage As Integer = DirectCast(WorkDocument.Slides, List(Of Slide)).IndexOf(workSlide2) + 1
