@@ -73,6 +73,11 @@ Public Class Verifier2_4_3
             ' Only the first slide of each section is compared. The remaining slides may differ.
             workSectionSlideIdListEntry = workSectionSlideIdListEntrys(0)
             answerSectionSlideIdListEntry = answerSectionSlideIdListEntrys(0)
+            If (workSectionSlideIdListEntry Is Nothing) Xor (answerSectionSlideIdListEntry Is Nothing) Then
+                Return False
+            ElseIf (workSectionSlideIdListEntry Is Nothing) AndAlso (answerSectionSlideIdListEntry Is Nothing) Then
+                Continue For
+            End If
             '先頭のスライド（タイトルスライド）の取得
             workSlideSectionTitle = WorkDocument.Slides.GetById(workSectionSlideIdListEntry.Id).SlideTitle
             answerSlideSectionTitle = AnswerDocument.Slides.GetById(answerSectionSlideIdListEntry.Id).SlideTitle
