@@ -363,6 +363,9 @@ Public Class Verifier2_4_4
 
 
         ' 輪郭の色
+        If workShape3D.ContourColor Is Nothing Then
+            Return False
+        End If
         Dim workColor As DocumentFormat.OpenXml.Drawing.RgbColorModelHex = workShape3D.ContourColor.RgbColorModelHex
         If workColor Is Nothing Then
             Return False
