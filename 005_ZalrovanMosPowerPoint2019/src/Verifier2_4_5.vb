@@ -55,7 +55,7 @@ Public Class Verifier2_4_5
                 End If
 
                 If workTr.TableCells(i).Source.RowSpan Is Nothing = False AndAlso answerTr.TableCells(i).Source.RowSpan Is Nothing = False Then
-                    If workTr.TableCells(i).Source.RowSpan.Equals(answerTr.TableCells(i).Source.RowSpan) Then
+                    If Not workTr.TableCells(i).Source.RowSpan.Equals(answerTr.TableCells(i).Source.RowSpan) Then
                         Return False
                     End If
                 End If
@@ -66,7 +66,7 @@ Public Class Verifier2_4_5
                 End If
 
                 If workTr.TableCells(i).Source.VerticalMerge Is Nothing = False AndAlso answerTr.TableCells(i).Source.VerticalMerge Is Nothing = False Then
-                    If workTr.TableCells(i).Source.VerticalMerge.Equals(answerTr.TableCells(i).Source.VerticalMerge) Then
+                    If Not workTr.TableCells(i).Source.VerticalMerge.Equals(answerTr.TableCells(i).Source.VerticalMerge) Then
                         Return False
                     End If
                 End If
