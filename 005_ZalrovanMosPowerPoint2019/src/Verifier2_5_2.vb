@@ -66,7 +66,7 @@ Public Class Verifier2_5_2
                 Return False
             End If
 
-            If workAlternateContent.Choice.Transition.PrismTransition.Source.IsContent.Value = False Then
+            If workAlternateContent.Choice.Transition.PrismTransition.Source.IsContent Is Nothing OrElse workAlternateContent.Choice.Transition.PrismTransition.Source.IsContent.Value = False Then
                 Return False
             End If
 
