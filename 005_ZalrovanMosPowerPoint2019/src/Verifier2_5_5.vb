@@ -96,6 +96,9 @@ Public Class Verifier2_5_5
                     Return False
                 End If
                 answerBuFont = answerProperty.Source.Elements(Of BulletFont)().FirstOrDefault
+                If answerBuFont Is Nothing Then
+                    Return False
+                End If
                 ' 箇条書きフォントチェック
                 If IsChk_BulletFont(workBuFont, answerBuFont) = False Then
                     Return False
@@ -116,6 +119,9 @@ Public Class Verifier2_5_5
                 ' the answer's.
                 If workBuFont IsNot Nothing Then
                     answerBuFont = answerProperty.Source.Elements(Of BulletFont)().FirstOrDefault
+                    If answerBuFont Is Nothing Then
+                        Return False
+                    End If
                     ' 箇条書きフォントチェック
                     If IsChk_BulletFont(workBuFont, answerBuFont) = False Then
                         Return False
