@@ -37,11 +37,11 @@ Public Class Verifier2_6_2
 
             ' Auto-advance timing is read from the Choice branch of each slide's AlternateContent.
             ' Durations are compared as text, so both unset counts as a match.
-            workTran = WorkDocument.Slides(index).AlternateContent.Choice.Transition
-            answerTran = AnswerDocument.Slides(index).AlternateContent.Choice.Transition
+            workTran = WorkDocument.Slides(index).AlternateContent?.Choice.Transition
+            answerTran = AnswerDocument.Slides(index).AlternateContent?.Choice.Transition
 
             ' スライド一定自動切り替え時間チェック
-            If String.Equals(workTran.Duration, answerTran.Duration) = False Then
+            If String.Equals(workTran?.Duration, answerTran?.Duration) = False Then
                 Return False
             End If
         Next
