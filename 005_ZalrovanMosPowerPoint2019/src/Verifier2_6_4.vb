@@ -34,6 +34,9 @@ Public Class Verifier2_6_4
         ' The same shape name is looked up in both files, so the shapes are paired by name rather
         ' than by position.
         Dim workTextShape As Shape = workSlide.ShapeTree.GetShapeByName(MeanShapeName)
+        If workTextShape Is Nothing Then
+            Return False
+        End If
         Dim answerTextShape As Shape = answerSlide.ShapeTree.GetShapeByName(MeanShapeName)
         ' データ確認：フォント色 pp. 246
 
@@ -83,6 +86,9 @@ Public Class Verifier2_6_4
                     ' 一致チェック：フォント色
                     Dim workColor As SchemeColor = workProperty.SolidFill.SchemeColor
                     Dim answerColor As SchemeColor = answerProperty.SolidFill.SchemeColor
+                    If workColor Is Nothing Then
+                        Return False
+                    End If
 
                     If workColor.Value.Equals(answerColor.Value) = False Then
                         Return False
