@@ -12,6 +12,9 @@ Public Class Verifier2_6_6
     Private Const MeanShapeText As String = "傾向"
     Protected Overrides Function VerifyInner() As Boolean
         Dim workSlide As Slide = WorkDocument().Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then
+            Return False
+        End If
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         ' The work slide must no longer hold a shape containing MeanShapeText. Finding one fails
         ' the check.
@@ -50,9 +53,15 @@ Public Class Verifier2_6_6
                     Dim answerText As String = String.Empty
                     ' The answer table is read at the work table's row and cell positions, so it
                     ' must have at least as many rows and cells.
+                    If workDTable.Rows.Count > answerDTable.Rows.Count Then
+                        Return False
+                    End If
                     For i As Integer = 0 To workDTable.Rows.Count - 1
                         workDRow = workDTable.Rows(i)
                         answerDRow = answerDTable.Rows(i)
+                        If workDRow.TableCells.Count > answerDRow.TableCells.Count Then
+                            Return False
+                        End If
                         For j As Integer = 0 To workDRow.TableCells.Count - 1
                             workDCell = workDRow.TableCells(j)
                             answerDCell = answerDRow.TableCells(j)
