@@ -23,6 +23,8 @@ Public Class Verifier3_2_1
         ' Only the first graphic frame on each slide is used. The first Extents under it is
         ' taken as its width and height.
         Dim workGraphicFrame = workSlide.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.GraphicFrame).FirstOrDefault()
+
+        If workGraphicFrame Is Nothing Then Return False
         Dim answerGraphicFrame = answerSlide.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.GraphicFrame).FirstOrDefault()
 
         ' 幅と高さ
@@ -58,12 +60,10 @@ Public Class Verifier3_2_1
 
             For cIdx As Integer = 0 To workRow.TableCells.Count - 1
 
-                ' A cell whose first paragraph has no paragraph properties is skipped instead
-                ' of failing the check.
-                If workRow.TableCells(cIdx).TextBody.Paragraphs.FirstOrDefault().ParagraphProperties Is Nothing Then Continue For
-
-                Dim workAlignment = workRow.TableCells(cIdx).TextBody.Paragraphs.FirstOrDefault().ParagraphProperties.Alignment
-                Dim ansAlignment = ansRow.TableCells(cIdx).TextBody.Paragraphs.FirstOrDefault().ParagraphProperties.Alignment
+                ' A first paragraph without paragraph properties counts as left-aligned, like one
+                ' whose properties set no alignment.
+                Dim workAlignment = If(workRow.TableCells(cIdx).TextBody.Paragraphs.FirstOrDefault().ParagraphProperties?.Alignment, TextAlignmentTypeValues.Left)
+                Dim ansAlignment = If(ansRow.TableCells(cIdx).TextBody.Paragraphs.FirstOrDefault().ParagraphProperties?.Alignment, TextAlignmentTypeValues.Left)
 
                 If workAlignment.Equals(ansAlignment) = False Then Return False
 
