@@ -19,6 +19,9 @@ Public Class Verifier3_2_3
         Dim slideList As Slides = WorkDocument.Slides
         ' The added slide is found by its centered title, so the title-only layout is assumed.
         Dim meanSlide As Slide = WorkDocument.Slides.GetByCenteredTitle(MeanSlideTitle)
+        If meanSlide Is Nothing Then
+            Return False
+        End If
 
         'タイトルのみスライド挿入確認
         For i = 0 To slideList.Count - 1
@@ -38,7 +41,7 @@ Public Class Verifier3_2_3
             End If
         Next
 
-        ' Reached only after every slide met its rule, including when the deck has no slides.
+        ' Reached only after the titled slide was found and every slide met its rule.
         Return True
 
     End Function
