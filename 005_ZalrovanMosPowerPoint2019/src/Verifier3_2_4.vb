@@ -13,6 +13,7 @@ Public Class Verifier3_2_4
 
         Dim workSlide As PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim originalSlide As PowerPoint2016Wrapper.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
 
         ' Frame counts must match before the first frame of each slide is read.
         If workSlide.GraphicFrames.Count <> originalSlide.GraphicFrames.Count Then Return False
