@@ -97,7 +97,7 @@ Public Class Verifier3_6_4
             ' Per position the answer text only has to occur inside the candidate text, so the
             ' candidate's animation may cover extra paragraphs around it. Order counts, since
             ' entries are matched by index.
-            If Not workText.Contains(answerText) Then
+            If workText Is Nothing OrElse Not workText.Contains(answerText) Then
                 Return False
             End If
 
