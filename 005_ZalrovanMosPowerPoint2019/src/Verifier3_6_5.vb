@@ -55,6 +55,9 @@ Public Class Verifier3_6_5
         ' order.
         Dim workAlternateContent As DocumentFormat.OpenXml.AlternateContent = workSlide.ShapeTree.Source.Descendants(Of DocumentFormat.OpenXml.AlternateContent).FirstOrDefault()
         Dim answerAlternateContent As DocumentFormat.OpenXml.AlternateContent = answerSlide.ShapeTree.Source.Descendants(Of DocumentFormat.OpenXml.AlternateContent).FirstOrDefault()
+        If workAlternateContent Is Nothing Then
+            Return False
+        End If
 
         ' Descendants searches both the Choice and Fallback branches, so the first graphic frame
         ' in document order is used.
@@ -452,11 +455,12 @@ Public Class Verifier3_6_5
             aPtLightCollection.Add(New Object3DPtLight(answerPtLightClrNode.OuterXml, answerPtLightIntensityNode.OuterXml, answerPtLightPosNode.OuterXml))
 
         Next
+        If wPtLightCollection.Count <> aPtLightCollection.Count Then
+            Return False
+        End If
         '点光源の数だけ処理
         For i As Integer = 0 To aPtLightCollection.Count - 1
-            ' The loop runs over the answer's lights only. Extra lights in the trainee's file are
-            ' ignored. With fewer lights, wPtLightCollection(i) throws
-            ' ArgumentOutOfRangeException.
+            ' Both lists hold the same number of lights here, so each index exists in both.
             If Not aPtLightCollection(i).Am3d_PtLightClr.Equals(wPtLightCollection(i).Am3d_PtLightClr) Then
                 Return False
             End If
