@@ -24,7 +24,9 @@ Public Class Verifier4_1_3
         Dim objSlideMaster As SlideMaster = colSlideLayouts.FirstOrDefault()
         Dim colParts As IEnumerable(Of SlideLayoutPart) = objSlideMaster.Source.SlideMasterPart.SlideLayoutParts
         ' The layout is found by the name stored in its common slide data.
-        Dim objSlideLayout As SlideLayout = colParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText)).SlideLayout
+        Dim objSlideLayoutPart As SlideLayoutPart = colParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText))
+        If objSlideLayoutPart Is Nothing Then Return False
+        Dim objSlideLayout As SlideLayout = objSlideLayoutPart.SlideLayout
         Dim index As Integer = GetSlideLayoutIndex(objSlideLayout)
 
         ' The named layout must be the last one: its part number must equal the layout count, for
@@ -35,6 +37,7 @@ Public Class Verifier4_1_3
         Dim objTitleShape As Shape = objSlideLayout.CommonSlideData.ShapeTree.Elements(Of Shape).
             FirstOrDefault(Function(sh) _
                                sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso
+                               sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type IsNot Nothing AndAlso
                                sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.Title)
 
         If objTitleShape Is Nothing Then Return False
@@ -43,6 +46,7 @@ Public Class Verifier4_1_3
         Dim objContentShape As Shape = objSlideLayout.CommonSlideData.ShapeTree.Elements(Of Shape).
             FirstOrDefault(Function(sh) _
                                sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso
+                               sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type IsNot Nothing AndAlso
                                sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.Body)
 
         If objContentShape Is Nothing Then Return False
@@ -56,6 +60,7 @@ Public Class Verifier4_1_3
         Dim objDateShape As Shape = objSlideLayout.CommonSlideData.ShapeTree.Elements(Of Shape).
             FirstOrDefault(Function(sh) _
                                sh.Descendants(Of PlaceholderShape).FirstOrDefault IsNot Nothing AndAlso
+                               sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type IsNot Nothing AndAlso
                                sh.Descendants(Of PlaceholderShape).FirstOrDefault.Type.Value = PlaceholderValues.Media)
 
         If objDateShape Is Nothing Then Return False
