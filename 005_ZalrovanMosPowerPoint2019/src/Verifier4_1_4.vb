@@ -14,6 +14,7 @@ Public Class Verifier4_1_4
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
+        If workSlide Is Nothing Then Return False
         ' The first shape whose text contains the link text is checked.
         Dim targetShape As Shape = workSlide.ShapeTree.FirstOrDefault(Function(s) s.Text.Contains(MeanText))
 
