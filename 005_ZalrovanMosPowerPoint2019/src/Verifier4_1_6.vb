@@ -15,6 +15,9 @@ Public Class Verifier4_1_6
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim workSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then
+            Return False
+        End If
 
         ' The entry at index 1 of the shape tree is taken as the animated shape. Its id, as text,
         ' is what an effect's target must equal.
