@@ -12,6 +12,9 @@ Public Class Verifier4_3_2
     Protected Overrides Function VerifyInner() As Boolean
         Dim wSlide As Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim aSlide As Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If wSlide Is Nothing Then
+            Return False
+        End If
 
         '図形の数が一致しない場合
         If wSlide.GraphicFrames.Count <> aSlide.GraphicFrames.Count Then
