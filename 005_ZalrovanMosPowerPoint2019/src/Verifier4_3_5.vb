@@ -14,6 +14,9 @@ Public Class Verifier4_3_5
         ' exactly, not through GetBySlideTitle.
         Dim wSlide As Slide = Me.WorkDocument.Slides.FirstOrDefault(Function(sl) sl.ShapeTree.FirstOrDefault(Function(sh) sh.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.CenteredTitle AndAlso sh.Text.Equals(MeanTitleText)) IsNot Nothing)
         Dim aSlide As Slide = Me.AnswerDocument.Slides.FirstOrDefault(Function(sl) sl.ShapeTree.FirstOrDefault(Function(sh) sh.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.CenteredTitle AndAlso sh.Text.Equals(MeanTitleText)) IsNot Nothing)
+        If wSlide Is Nothing Then
+            Return False
+        End If
         ' The picture is looked up among group shapes by name. Its AnimationId is compared with
         ' ShapeTarget.ShapeId below to find its animation.
         wAnimationId = wSlide.ShapeTree.GroupShapes.FirstOrDefault(Function(sh) sh.Name.Equals(MeanPictureName)).AnimationId
