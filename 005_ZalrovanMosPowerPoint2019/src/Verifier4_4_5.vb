@@ -71,6 +71,9 @@ Public Class Verifier4_4_5
 			' Only the first AlternateContent on each slide is examined, so the 3D model is
 			' expected to be in that block.
 			Dim workFirstAlternateContent As AlternateContent = workSlide.ShapeTree.Source.Descendants(Of AlternateContent)().FirstOrDefault()
+			If workFirstAlternateContent Is Nothing Then
+				Return False
+			End If
 			Dim answerFirstAlternateContent As AlternateContent = answerSlide.ShapeTree.Source.Descendants(Of AlternateContent)().FirstOrDefault()
 
 			' Position and size come from the transform of the first graphic frame inside that
@@ -425,8 +428,10 @@ Public Class Verifier4_4_5
 		Next
 
 		' Lights are paired by position in document order, driven by the answer's count. Reordered
-		' lights fail, a work model with fewer lights throws ArgumentOutOfRangeException, and
-		' extra work lights are not compared.
+		' lights fail, and a work model with a different number of lights fails.
+		If lstPtLigt.Count <> listPotlightA.Count Then
+			Return False
+		End If
 		For i As Integer = 0 To listPotlightA.Count - 1 Step 1
 			If Not listPotlightA(i).Am3d_PtLightClr.Equals(lstPtLigt(i).Am3d_PtLightClr) Then
 				Return False
