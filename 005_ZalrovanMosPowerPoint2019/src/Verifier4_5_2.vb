@@ -32,6 +32,7 @@ Public Class Verifier4_5_2
         If alternateContents.Count <> 2 Then Return False
         Dim titleFrame As NotOpenXml.Presentation.GraphicFrame = workSlide.GraphicFrames.FirstOrDefault
         Dim firstZoomSlideId As UInteger = 0
+        Dim seenZoomSlideIdList As New List(Of UInteger)
         Dim zoomFrameTransformList As New List(Of Transform)
         Dim slideTitle As String = String.Empty
         For alternateContentCount As Integer = 0 To alternateContents.Count - 1
@@ -45,13 +46,15 @@ Public Class Verifier4_5_2
             slideZoomObjectNameSpace.AddNamespace("pslz", "http://schemas.microsoft.com/office/powerpoint/2016/slidezoom")
             ' This matches the literal qualified name, so the zoom XML must use the pslz prefix.
             Dim slideZoomObjectNodes = slideZoomObjectDoc.GetElementsByTagName("pslz:sldZmObj")
-            ' This is reset for each zoom, so the repeat check below compares only against the
-            ' previous id in the same zoom object.
+            ' This is reset for each zoom; ids linked by every zoom so far are also kept in
+            ' seenZoomSlideIdList for the repeat check below.
             firstZoomSlideId = 0
             'slideの名前がアジェンダのslideをべーすに処理を行う。
             For Each slideZoomObjectElement As System.Xml.XmlNode In slideZoomObjectNodes
                 If firstZoomSlideId = CUInt(slideZoomObjectElement.Attributes("sldId").Value) Then Return False
                 firstZoomSlideId = CUInt(slideZoomObjectElement.Attributes("sldId").Value)
+                If seenZoomSlideIdList.Contains(firstZoomSlideId) Then Return False
+                seenZoomSlideIdList.Add(firstZoomSlideId)
                 slideTitle = WorkDocument.Slides.GetById(firstZoomSlideId).SlideTitle
                 ' The linked slide's title must be one of the expected titles.
                 If MeanSlideZoomList.Where(Function(p) p.Equals(slideTitle)).Count = 0 Then Return False
