@@ -44,9 +44,9 @@ Public Class Verifier5_1_1
         If workLRef Is Nothing Xor answerLRef Is Nothing Then
             Return False
         ElseIf workLRef IsNot Nothing AndAlso answerLRef IsNot Nothing Then
-            If workLRef.SchemeColor Is Nothing Xor workLRef.SchemeColor Is Nothing Then
+            If workLRef.SchemeColor Is Nothing Xor answerLRef.SchemeColor Is Nothing Then
                 Return False
-            ElseIf workLRef.SchemeColor IsNot Nothing AndAlso workLRef.SchemeColor IsNot Nothing Then
+            ElseIf workLRef.SchemeColor IsNot Nothing AndAlso answerLRef.SchemeColor IsNot Nothing Then
                 If workLRef.SchemeColor.Value <> answerLRef.SchemeColor.Value Then
                     Return False
                 End If
@@ -67,9 +67,9 @@ Public Class Verifier5_1_1
         If workFRef Is Nothing Xor answerFRef Is Nothing Then
             Return False
         ElseIf workFRef IsNot Nothing AndAlso answerFRef IsNot Nothing Then
-            If workFRef.SchemeColor Is Nothing Xor workFRef.SchemeColor Is Nothing Then
+            If workFRef.SchemeColor Is Nothing Xor answerFRef.SchemeColor Is Nothing Then
                 Return False
-            ElseIf workFRef.SchemeColor IsNot Nothing AndAlso workFRef.SchemeColor IsNot Nothing Then
+            ElseIf workFRef.SchemeColor IsNot Nothing AndAlso answerFRef.SchemeColor IsNot Nothing Then
                 If workFRef.SchemeColor.Value <> answerFRef.SchemeColor.Value Then
                     Return False
                 End If
@@ -81,9 +81,9 @@ Public Class Verifier5_1_1
         If workERef Is Nothing Xor answerERef Is Nothing Then
             Return False
         ElseIf workERef IsNot Nothing AndAlso answerERef IsNot Nothing Then
-            If workERef.SchemeColor Is Nothing Xor workERef.SchemeColor Is Nothing Then
+            If workERef.SchemeColor Is Nothing Xor answerERef.SchemeColor Is Nothing Then
                 Return False
-            ElseIf workERef.SchemeColor IsNot Nothing AndAlso workERef.SchemeColor IsNot Nothing Then
+            ElseIf workERef.SchemeColor IsNot Nothing AndAlso answerERef.SchemeColor IsNot Nothing Then
                 If workERef.SchemeColor.Value <> answerERef.SchemeColor.Value Then
                     Return False
                 End If
@@ -95,9 +95,9 @@ Public Class Verifier5_1_1
         If workFoRef Is Nothing Xor answerFoRef Is Nothing Then
             Return False
         ElseIf workFoRef IsNot Nothing AndAlso answerFoRef IsNot Nothing Then
-            If workFoRef.SchemeColor Is Nothing Xor workFoRef.SchemeColor Is Nothing Then
+            If workFoRef.SchemeColor Is Nothing Xor answerFoRef.SchemeColor Is Nothing Then
                 Return False
-            ElseIf workFoRef.SchemeColor IsNot Nothing AndAlso workFoRef.SchemeColor IsNot Nothing Then
+            ElseIf workFoRef.SchemeColor IsNot Nothing AndAlso answerFoRef.SchemeColor IsNot Nothing Then
                 If workFoRef.SchemeColor.Value <> answerFoRef.SchemeColor.Value Then
                     Return False
                 End If
