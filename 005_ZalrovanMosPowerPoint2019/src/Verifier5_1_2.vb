@@ -15,6 +15,9 @@ Public Class Verifier5_1_2
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim workSlide As PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
+        If workSlide Is Nothing OrElse workSlide.GraphicFrames.FirstOrDefault Is Nothing Then
+            Return False
+        End If
         Dim answerSlide As PowerPoint2016Wrapper.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSliteTitle)
         ' Only the first graphic frame on the slide is examined, and it must hold a chart.
         Dim workChart As PowerPoint2016Wrapper.Charts.ChartSpace = workSlide.GraphicFrames.FirstOrDefault.Graphic.GraphicData.Chart
