@@ -39,7 +39,7 @@ Public Class Verifier5_1_3
         End If
         '子用シーケンス要素のタイミング情報を取得する
         Dim workTimeNodeList As PowerPoint2016Wrapper.Presentation.TimeNodeList = workTiming.TimeNodeList
-        If workTiming Is Nothing Then
+        If workTimeNodeList Is Nothing Then
             Return False
         End If
         Dim answerTimeNodeList As PowerPoint2016Wrapper.Presentation.TimeNodeList = answerTiming.TimeNodeList
@@ -216,27 +216,26 @@ Public Class Verifier5_1_3
             Return False
         End If
         Dim workSCon As PowerPoint2016Wrapper.Presentation.StartConditionList = workCommonTimeNode.StartConditionList
-        ' Returns True before the children, presets and target are examined. A learner node
-        ' without start conditions therefore passes on fill alone.
-        If workSCon Is Nothing Then
-            Return True
-        End If
-        Dim answerSCon As PowerPoint2016Wrapper.Presentation.StartConditionList = answerCommonTimeNode.StartConditionList
-        If Not workSCon.Count = answerSCon.Count Then
-            Return False
-        End If
-        ' Only delays are compared here; events and trigger nodes are not.
-        For index As Integer = 0 To workSCon.Count - 1
-            Dim workCon As PowerPoint2016Wrapper.Presentation.Condition = workSCon(index)
-            Dim answerCon As PowerPoint2016Wrapper.Presentation.Condition = answerSCon(index)
-            If workCon.Delay Is Nothing Xor answerCon.Delay Is Nothing Then
+        ' A learner node without start conditions skips the delay comparison; the children,
+        ' presets and target are still examined.
+        If workSCon IsNot Nothing Then
+            Dim answerSCon As PowerPoint2016Wrapper.Presentation.StartConditionList = answerCommonTimeNode.StartConditionList
+            If Not workSCon.Count = answerSCon.Count Then
                 Return False
-            ElseIf answerCon.Delay IsNot Nothing Then
-                If workCon.Delay.Equals(answerCon.Delay) = False Then
-                    Return False
-                End If
             End If
-        Next
+            ' Only delays are compared here; events and trigger nodes are not.
+            For index As Integer = 0 To workSCon.Count - 1
+                Dim workCon As PowerPoint2016Wrapper.Presentation.Condition = workSCon(index)
+                Dim answerCon As PowerPoint2016Wrapper.Presentation.Condition = answerSCon(index)
+                If workCon.Delay Is Nothing Xor answerCon.Delay Is Nothing Then
+                    Return False
+                ElseIf answerCon.Delay IsNot Nothing Then
+                    If workCon.Delay.Equals(answerCon.Delay) = False Then
+                        Return False
+                    End If
+                End If
+            Next
+        End If
         Dim workCTnList As PowerPoint2016Wrapper.Presentation.ChildTimeNodeList = workCommonTimeNode.ChildTimeNodeList
         If workCTnList Is Nothing Then
             Return False
