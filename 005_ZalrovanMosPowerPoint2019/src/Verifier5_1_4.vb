@@ -23,7 +23,8 @@ Public Class Verifier5_1_4
         Dim slide As Presentation.Slide = MyBase.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         ' スライドの背景のテクスチャが「花束」柄であることを検証
-        If slide.CommonSlideData.Background Is Nothing _
+        If slide Is Nothing _
+            OrElse slide.CommonSlideData.Background Is Nothing _
             OrElse slide.CommonSlideData.Background.BackgroundProperties Is Nothing _
             OrElse slide.CommonSlideData.Background.BackgroundProperties.BlipFill Is Nothing Then
             Return False
@@ -35,7 +36,10 @@ Public Class Verifier5_1_4
             Return False
         End If
 
-        Dim size As Long = blip.ImagePart.PackagePart.GetStream.Length
+        Dim size As Long
+        Using imageStream = blip.ImagePart.PackagePart.GetStream
+            size = imageStream.Length
+        End Using
 
         If Not MeanImageSizes.Contains(size) Then
             Return False
