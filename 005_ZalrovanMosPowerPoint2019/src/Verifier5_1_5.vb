@@ -18,8 +18,8 @@ Public Class Verifier5_1_5
         ' This starts above any real offset so the first ink object always replaces it, and it
         ' then keeps the smallest left edge.
         Dim xLocation As Long = 9999999999
-        ' Unlike the X start, this keeps the largest top offset among all ink objects.
-        Dim yLocation As Long = 0
+        ' Like the X start, this keeps the smallest top offset among all ink objects.
+        Dim yLocation As Long = 9999999999
         Dim xAdd As Long = 0
         Dim yAdd As Long = 0
 
@@ -103,7 +103,7 @@ Public Class Verifier5_1_5
                 xLocation = transform2D.Offset.X.Value
             End If
 
-            If yLocation < transform2D.Offset.Y.Value Then
+            If yLocation > transform2D.Offset.Y.Value Then
                 yLocation = transform2D.Offset.Y.Value
             End If
 
