@@ -18,6 +18,9 @@ Public Class Verifier5_2_1
         ' that ended the check.
         LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod, "5-2-1-1 問題ファイルスライド取得", System.Diagnostics.TraceEventType.Information)
         Dim workSlide As Presentation.Slide = MyBase.WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
+        If workSlide Is Nothing Then
+            Return False
+        End If
 
         LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod, "5-2-1-2 解答ファイルスライド取得", System.Diagnostics.TraceEventType.Information)
         Dim answerSlide As Presentation.Slide = MyBase.AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
@@ -34,6 +37,10 @@ Public Class Verifier5_2_1
 
         LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod, "5-2-1-5 解答ファイルPicture取得", System.Diagnostics.TraceEventType.Information)
         Dim answerPicture As Presentation.Picture = answerSlide.ShapeTree.Pictures.FirstOrDefault
+
+        If workPicture.BlipFill.SourceRectangle Is Nothing Then
+            Return False
+        End If
 
         LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod, "5-2-1-6 問題ファイルBlipFill.RotateWithShape：" & workPicture.BlipFill.RotateWithShape.Value, System.Diagnostics.TraceEventType.Information)
         LogUtility.WriteEntry(System.Reflection.MethodBase.GetCurrentMethod, "5-2-1-7 解答ファイルBlipFill.RotateWithShape：" & answerPicture.BlipFill.RotateWithShape.Value, System.Diagnostics.TraceEventType.Information)
