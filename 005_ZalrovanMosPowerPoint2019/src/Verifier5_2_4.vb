@@ -25,7 +25,7 @@ Public Class Verifier5_2_4
         Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSliteTitle)
 
-        If workSlide.GraphicFrames Is Nothing Then Return False
+        If workSlide Is Nothing OrElse workSlide.GraphicFrames Is Nothing Then Return False
 
         ' スマートアートの判定
         ' 1.まず対象のスマートアート図形を取得
