@@ -75,7 +75,10 @@ Public Class Verifier5_3_1
             If workOuterShadow.RotateWithShape Xor answerOuterShadow.RotateWithShape Then Return False
 
 
-            If workOuterShadow.PresetColor.Alpha.Value <> answerOuterShadow.PresetColor.Alpha.Value Then Return False
+            If IsExistEither(workOuterShadow.PresetColor, answerOuterShadow.PresetColor) Then Return False
+            If workOuterShadow.PresetColor IsNot Nothing Then
+                If workOuterShadow.PresetColor.Alpha.Value <> answerOuterShadow.PresetColor.Alpha.Value Then Return False
+            End If
 
             If IsExistEither(workOuterShadow.SchemeColor, answerOuterShadow.SchemeColor) Then Return False
             If workOuterShadow.SchemeColor IsNot Nothing Then
