@@ -30,7 +30,8 @@ Public Class Verifier5_4_1
 
         '設問の指示どおりの設定をもつスライドレイアウトの抽出
         Dim workSlideLayout = slideMaster.Source.SlideMasterPart.SlideLayoutParts _
-            .FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText)).SlideLayout
+            .FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText))?.SlideLayout
+        If workSlideLayout Is Nothing Then Return False
         ' The number comes from the layout part's file name, not from the layout's position in
         ' the master, so a layout stored as slideLayout8.xml fails here.
         Dim slideLayoutIndex = GetSlideLayoutIndex(workSlideLayout)
@@ -43,7 +44,7 @@ Public Class Verifier5_4_1
         If workTitleShape Is Nothing Then Return False
         Dim workTitleParaP = workTitleShape.TextBody.ListStyle.Level1ParagraphProperties
         Dim workTitleDefRunP = workTitleParaP.Descendants(Of A.DefaultRunProperties)().FirstOrDefault()
-        If workTitleDefRunP Is Nothing Then Return False
+        If workTitleDefRunP Is Nothing OrElse workTitleDefRunP.FontSize Is Nothing Then Return False
         ' Font size is stored in hundredths of a point, so 4800 means 48 pt.
         If Not workTitleDefRunP.FontSize.Value = 4800 Then Return False
 
