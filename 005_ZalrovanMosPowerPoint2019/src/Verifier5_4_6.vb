@@ -71,10 +71,10 @@ Public Class Verifier5_4_6
 
         ' Both start and end must match, so trimming one end differently from the answer
         ' fails.
-        If Not workMediaTrimNode.Media.MediaTrim.Start.Equals(answerMediaTrimNode.Media.MediaTrim.Start) Then
+        If Not Object.Equals(workMediaTrimNode.Media.MediaTrim.Start, answerMediaTrimNode.Media.MediaTrim.Start) Then
             Return False
         End If
-        If Not workMediaTrimNode.Media.MediaTrim.End.Equals(answerMediaTrimNode.Media.MediaTrim.End) Then
+        If Not Object.Equals(workMediaTrimNode.Media.MediaTrim.End, answerMediaTrimNode.Media.MediaTrim.End) Then
             Return False
         End If
 
