@@ -26,7 +26,8 @@ Public Class Verifier5_5_1
         If Not MeanSubTitleText.Equals(WorkDocument.SubTitle) Then Return False
 
         '会社名の検証
-        If Not MeanCompanyText.Equals(WorkDocument.Document.ExtendedFilePropertiesPart.Properties.Company.Text) Then Return False
+        If WorkDocument.Document.ExtendedFilePropertiesPart.Properties.Company Is Nothing OrElse
+            Not MeanCompanyText.Equals(WorkDocument.Document.ExtendedFilePropertiesPart.Properties.Company.Text) Then Return False
 
         Return True
     End Function
