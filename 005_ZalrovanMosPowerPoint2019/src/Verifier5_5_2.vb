@@ -21,6 +21,9 @@ Public Class Verifier5_5_2
         ' Only the first picture on the slide is checked, so other pictures on the slide never
         ' affect the result.
         Dim pic = sl.ShapeTree.Pictures.FirstOrDefault()
+        If pic Is Nothing Then
+            Return False
+        End If
         Dim blipExtList = pic.BlipFill.Blip.BlipExtensionList
 
         ' blipExtの中のa:satModが200000か
@@ -41,7 +44,7 @@ Public Class Verifier5_5_2
         End If
 
         ' プリセット図形の種類
-        If Not sp.PresetGeometry.Source.Preset.InnerText.Equals("roundRect") Then
+        If sp.PresetGeometry Is Nothing OrElse Not sp.PresetGeometry.Source.Preset.InnerText.Equals("roundRect") Then
             Return False
         End If
         ' The outline must exist before its width, cap and fill are read. Width 76200 EMU equals 6
@@ -66,7 +69,7 @@ Public Class Verifier5_5_2
         End If
 
         ' 色
-        If Not sp.OutLine.SolidFill.RgbColorModelHex.Value.Equals("EAEAEA") Then
+        If sp.OutLine.SolidFill.RgbColorModelHex Is Nothing OrElse Not sp.OutLine.SolidFill.RgbColorModelHex.Value.Equals("EAEAEA") Then
             Return False
         End If
         '図形の回転
