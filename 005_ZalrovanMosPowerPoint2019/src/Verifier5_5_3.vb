@@ -16,6 +16,10 @@ Public Class Verifier5_5_3
         Dim sl As PowerPoint2016Wrapper.Presentation.Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim slAnS As PowerPoint2016Wrapper.Presentation.Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
+        If sl Is Nothing Then
+            Return False
+        End If
+
         ' 回答NO.1　スライドの表示状態を確認する
         If sl.Show <> slAnS.Show Then
             Return False
