@@ -237,7 +237,7 @@ Public Class Verifier5_5_4
         End If
 
         ' Volume is in thousandths of a percent, so 80000 means 80%.
-        If audioFinalElement.CommonMediaNode.Volume.Value <> 80000 Then
+        If audioFinalElement.CommonMediaNode.Volume Is Nothing OrElse audioFinalElement.CommonMediaNode.Volume.Value <> 80000 Then
             Return False
         End If
         ' スライド数
