@@ -19,6 +19,7 @@ Public Class Verifier5_6_2
         ' allowed, and any other placeholder on the learner's slide fails the check.
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
 
         'タイトル とコンテンツ のレイアウト（タイトルのみのレイアウト）なので　title,body がない
         If workSlide.ShapeTree.Where(
@@ -47,7 +48,7 @@ Public Class Verifier5_6_2
         'タイトルあり となっている
         Dim workTitles = GetXmlNodeListByTagName(workExtendedPart, "a:t")
         ' Only the first a:t text in the chart part is checked, and it must read exactly "ヒストグラム".
-        If Not workTitles(0).InnerText.Equals("ヒストグラム") Then
+        If workTitles.Count = 0 OrElse Not workTitles(0).InnerText.Equals("ヒストグラム") Then
             Return False '取得したグラフ情報で判定する
         End If
 
