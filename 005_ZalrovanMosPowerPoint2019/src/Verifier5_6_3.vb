@@ -27,7 +27,7 @@ Public Class Verifier5_6_3
         End If
         Dim slideMaster = slideMasters.FirstOrDefault
         ' The layout is matched by its display name, which must equal this constant exactly.
-        Dim slideLayout = slideMaster.Source.SlideMasterPart.SlideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText)).SlideLayout
+        Dim slideLayout = slideMaster.Source.SlideMasterPart.SlideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name IsNot Nothing AndAlso sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText))?.SlideLayout
         If slideLayout Is Nothing Then
             Return False
         End If
@@ -38,10 +38,10 @@ Public Class Verifier5_6_3
             p.NonVisualShapeProperties.NonVisualDrawingProperties IsNot Nothing AndAlso
             p.NonVisualShapeProperties.NonVisualDrawingProperties.Name.Value.Equals("Content Placeholder 2"))
         ' The placeholder is found by its shape name, so a renamed placeholder is not found.
-        Dim solidFill As SolidFill = placeHolder.ShapeProperties.Elements(Of SolidFill).FirstOrDefault()
+        Dim solidFill As SolidFill = placeHolder?.ShapeProperties?.Elements(Of SolidFill).FirstOrDefault()
         ' Background1 counts only with no lumMod or lumOff, so a lighter or darker shade of the
         ' background colour fails.
-        If solidFill Is Nothing OrElse
+        If solidFill Is Nothing OrElse solidFill.SchemeColor Is Nothing OrElse
             Not (solidFill.SchemeColor.Val.Value.Equals(SchemeColorValues.Background1) And
                     solidFill.SchemeColor.Descendants(Of LuminanceOffset).Count = 0 And
                     solidFill.SchemeColor.Descendants(Of LuminanceModulation).Count = 0) Then
