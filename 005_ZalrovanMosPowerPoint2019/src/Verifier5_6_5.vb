@@ -43,6 +43,9 @@ Public Class Verifier5_6_5
             If s.AlternateContent.Choice.Transition Is Nothing Then
                 Return False
             End If
+            If s.AlternateContent.Choice.Transition.WipeTransition Is Nothing Then
+                Return False
+            End If
             'WipeTransition Direction の設定されているか
             If s.AlternateContent.Choice.Transition.WipeTransition.Direction Is Nothing Then
                 Return False
