@@ -52,7 +52,8 @@ Public Class Verifier5_6_6
         ' compared.
         For i As Integer = 0 To workFirstRow.TableCells.Count - 1
             Dim workTextAlign As DocumentFormat.OpenXml.Drawing.TextAlignmentTypeValues =
-              workFirstRow.TableCells(i).TextBody.Paragraphs.FirstOrDefault().ParagraphProperties.Alignment
+              If(workFirstRow.TableCells(i).TextBody.Paragraphs.FirstOrDefault().ParagraphProperties?.Alignment,
+                 DocumentFormat.OpenXml.Drawing.TextAlignmentTypeValues.Left)
             Dim answerTextAlign As DocumentFormat.OpenXml.Drawing.TextAlignmentTypeValues =
               answerFirstRow.TableCells(i).TextBody.Paragraphs.FirstOrDefault().ParagraphProperties.Alignment
 
