@@ -456,8 +456,11 @@ Public Class Verifier5_3_5
 
         Next
 
-        ' Lights are paired by their position in document order, and the answer's light count sets
-        ' how many pairs are checked.
+        ' Lights are paired by their position in document order, and both models must have the
+        ' same number of lights.
+        If AnswerPtLightList.Count <> WorkPtLightList.Count Then
+            Return False
+        End If
         For index As Integer = 0 To AnswerPtLightList.Count - 1
             If AnswerPtLightList(index).Am3d_PtLightClr.Equals(WorkPtLightList(index).Am3d_PtLightClr) = False Then
                 Return False
