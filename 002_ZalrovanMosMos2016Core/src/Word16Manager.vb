@@ -938,7 +938,7 @@ Public Class Word16Manager
         Dim index As Integer = 0
         Dim filePathString As String = filePath(index)
 
-        While filePathString.StartsWith("""")
+        While filePathString.StartsWith("""") AndAlso Not (filePathString.Length > 1 AndAlso filePathString.EndsWith(""""))
 
             index += 1
 
