@@ -97,6 +97,10 @@ Public Class User32APIUtility
     Private Shared Function SHGetStockIconInfo(ByVal siid As UInt32, ByVal uFlags As UInt32, ByRef sii As SHSTOCKICONINFO) As Integer
     End Function
 
+    <DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
     ''' <summary>
     ''' User32 の SendMessage 関数
     ''' </summary>
@@ -168,7 +172,7 @@ Public Class User32APIUtility
 
     ''' <summary>
     ''' Behaves like Shell32APIUtility.GetShieldIcon: Nothing before Vista, an exception on a
-    ''' failing HRESULT, and a handle the Icon does not own.
+    ''' failing HRESULT, and an owning copy of the stock icon, whose handle is destroyed.
     ''' </summary>
     Public Shared Function GetShieldIcon(smallSize As Boolean) As System.Drawing.Icon
         If Environment.OSVersion.Platform <> PlatformID.Win32NT OrElse _
@@ -187,7 +191,9 @@ Public Class User32APIUtility
             Marshal.ThrowExceptionForHR(hr)
         End If
 
-        Return System.Drawing.Icon.FromHandle(sii.hIcon)
+        Dim icon As System.Drawing.Icon = CType(System.Drawing.Icon.FromHandle(sii.hIcon).Clone(), System.Drawing.Icon)
+        DestroyIcon(sii.hIcon)
+        Return icon
     End Function
     ''' <summary>
     ''' GWL_ and GWLP_ indices are negative, and the DWLP_ values are byte offsets into a dialog's
