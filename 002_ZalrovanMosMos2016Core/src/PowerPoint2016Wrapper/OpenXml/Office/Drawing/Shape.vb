@@ -91,14 +91,14 @@ Namespace PowerPoint2016Wrapper.OpenXml.Office.Drawing
         End Property
 
         ''' <summary>
-        ''' Lists only runs that are direct children of the shape element, not runs inside the text
-        ''' body. A new list is built on each read.
+        ''' Lists every run within the shape element, in document order, runs inside the text body
+        ''' included. A new list is built on each read.
         ''' </summary>
         Public ReadOnly Property RunTexts As List(Of String)
             Get
                 Dim list = New List(Of String)
 
-                For Each run In Source.Elements(Of DocumentFormat.OpenXml.Drawing.Run)()
+                For Each run In Source.Descendants(Of DocumentFormat.OpenXml.Drawing.Run)()
                     list.Add(run.InnerText)
                 Next
 
