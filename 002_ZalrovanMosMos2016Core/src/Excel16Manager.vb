@@ -136,6 +136,7 @@ Partial Public Class Excel16Manager
     ''' Excelアプリケーションの終了処理中にTrueになります
     ''' </summary>
     Private _isApplicationQuiting As Boolean = False
+    Private _isClosingWorkbook As Boolean = False
 
 #End Region
 
@@ -553,8 +554,11 @@ Partial Public Class Excel16Manager
             Thread.Sleep(200)
             ' A COM failure here is ignored, and the entry is still removed below, so the file
             ' is not retried.
+            _isClosingWorkbook = True
             workBook.Close(Missing.Value, Missing.Value, Missing.Value)
         Catch ex As COMException
+        Finally
+            _isClosingWorkbook = False
         End Try
 
         _files.Remove(filePath)
@@ -818,7 +822,7 @@ Partial Public Class Excel16Manager
     Private Sub _application_WorkbookBeforeClose(ByVal Wb As Excel.Workbook, ByRef Cancel As Boolean)
 
         'application終了中の場合、確認メッセージボックスをスキップする。
-        If Me._isApplicationQuiting Then
+        If Me._isApplicationQuiting OrElse Me._isClosingWorkbook Then
             Return
         End If
         If IsSuppressClosingMessage = False Then
