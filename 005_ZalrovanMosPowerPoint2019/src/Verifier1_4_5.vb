@@ -76,11 +76,12 @@ Public Class Verifier1_4_5
         Dim aNextCon As PowerPoint2016Wrapper.Presentation.NextConditionList
         aNextCon = aniData.TimeNodeList.ParallelTimeNode.CommonTimeNode.ChildTimeNodeList.SequenceTimeNode.NextConditionList
 
-        ' An empty condition list fails, and the first condition must fire on OnPrevious.
+        ' An empty condition list fails, and the first condition must fire on OnNext, as the
+        ' application writes it in the next-condition list.
         If aNextCon.FirstOrDefault() Is Nothing Then
 
             Return False
-        ElseIf aNextCon.FirstOrDefault().Event <> Presentation.TriggerEventValues.OnPrevious Then
+        ElseIf aNextCon.FirstOrDefault().Event <> Presentation.TriggerEventValues.OnNext Then
 
             Return False
         End If
