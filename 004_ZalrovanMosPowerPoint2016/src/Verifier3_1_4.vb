@@ -13,6 +13,7 @@ Public Class Verifier3_1_4
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim slide As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If slide Is Nothing Then Return False
         Dim shape As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.Shape = slide.ShapeTree(1)
         ' Turned into text because the effect's shape target id is compared against it as a
         ' string.

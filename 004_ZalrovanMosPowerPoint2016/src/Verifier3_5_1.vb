@@ -18,6 +18,7 @@ Public Class Verifier3_5_1
 
         ' 引き取り手順2：スライド10内にある図形の配置が、回答ファイルと一致していることを確認
         Dim wS = Me.WorkDocument.Slides.GetBySlideTitle("千年の都「京都」") ' 10
+        If wS Is Nothing Then Return False
         Dim aSlide = Me.AnswerDocument.Slides.GetBySlideTitle("千年の都「京都」")
 
         ' Only the first picture on each slide is compared.

@@ -15,7 +15,7 @@ Public Class Verifier3_5_5
         Dim slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
 
         ' A slide without comments cannot hold the reply, so the task fails at once.
-        If slide.CommentList Is Nothing OrElse slide.CommentList.Count = 0 Then
+        If slide Is Nothing OrElse slide.CommentList Is Nothing OrElse slide.CommentList.Count = 0 Then
             Return False
         End If
 

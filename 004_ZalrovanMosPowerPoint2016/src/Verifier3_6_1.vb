@@ -20,7 +20,7 @@ Public Class Verifier3_6_1
         Dim slide = Me.WorkDocument.Slides.GetBySlideTitle(SlideTitle)
 
         'タイミング指定がないので終了
-        If slide.Timing Is Nothing Then
+        If slide Is Nothing OrElse slide.Timing Is Nothing Then
             Return False
         End If
 

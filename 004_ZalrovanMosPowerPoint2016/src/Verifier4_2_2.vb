@@ -23,6 +23,7 @@ Public Class Verifier4_2_2
         Dim answerSlide As Slide
 
         workSlide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
         answerSlide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         'テーブルの数

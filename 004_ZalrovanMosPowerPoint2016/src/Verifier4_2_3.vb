@@ -21,6 +21,7 @@ Public Class Verifier4_2_3
         Dim answerSlide As Slide
 
         workSlide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
         answerSlide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         '

@@ -24,6 +24,9 @@ Public Class Verifier4_3_4
 
         ' スライドタイトル定数から比較対象のスライドを取得
         Dim targetWorkSlid As Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If targetWorkSlid Is Nothing Then
+            Return False
+        End If
         Dim targetAnsSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         ' プレースホルダーの数量が異なれば不正

@@ -25,7 +25,8 @@ Public Class Verifier4_5_1
         'スライドタイトルをキーにオフセットチェックをする
         For Each title As String In CheckSizeSlideTitles
             ' Only the first graphic frame on each listed slide is checked.
-            Dim shape As PowerPoint2016Wrapper.Presentation.Transform = Me.WorkDocument.Slides.GetBySlideTitle(title).GraphicFrames.FirstOrDefault().Transform
+            Dim shape As PowerPoint2016Wrapper.Presentation.Transform = Me.WorkDocument.Slides.GetBySlideTitle(title)?.GraphicFrames.FirstOrDefault().Transform
+            If shape Is Nothing Then Return False
             'オフセットチェック
             If shape.Offset.X < 0L Then Return False
             If shape.Offset.Y < 0L Then Return False
@@ -45,6 +46,7 @@ Public Class Verifier4_5_2
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim self As PowerPoint2016Wrapper.Presentation.Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If self Is Nothing Then Return False
         Dim actual As PowerPoint2016Wrapper.Presentation.Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         '図形の数が違うならその生成が正しくなかったということ
         If self.GraphicFrames.Count <> actual.GraphicFrames.Count Then Return False
@@ -78,6 +80,7 @@ Public Class Verifier4_5_3
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim self As PowerPoint2016Wrapper.Presentation.Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If self Is Nothing Then Return False
         Dim actual As PowerPoint2016Wrapper.Presentation.Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         '図形の数が違うならその生成が正しくなかったということ
         If self.ShapeTree.Count <> actual.ShapeTree.Count Then Return False
@@ -128,6 +131,7 @@ Public Class Verifier4_5_4
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim self As PowerPoint2016Wrapper.Presentation.Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If self Is Nothing Then Return False
         Dim actual As PowerPoint2016Wrapper.Presentation.Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         '図形の数が違うならその生成が正しくなかったということ
         If self.GraphicFrames.Count <> actual.GraphicFrames.Count Then Return False
@@ -155,6 +159,7 @@ Public Class Verifier4_5_5
 
     Protected Overrides Function VerifyInner() As Boolean
         Dim self As PowerPoint2016Wrapper.Presentation.Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If self Is Nothing Then Return False
         Dim actual As PowerPoint2016Wrapper.Presentation.Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         ' The comment count must match. After that, only the first comment's text is compared.

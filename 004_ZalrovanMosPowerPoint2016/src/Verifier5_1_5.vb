@@ -13,6 +13,9 @@ Public Class Verifier5_1_5
 
         ' 見出しに設定されている内容を比較
         Dim workMeanSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
+        If workMeanSlide Is Nothing Then
+            Return False
+        End If
         Dim answerMeanSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
 
         ' Every timing node is collected in document order, container nodes included, so the

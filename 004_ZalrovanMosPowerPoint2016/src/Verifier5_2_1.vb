@@ -14,6 +14,9 @@ Public Class Verifier5_2_1
 
         ' 見出しに設定されている内容を比較
         Dim workMeanSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
+        If workMeanSlide Is Nothing Then
+            Return False
+        End If
         Dim answerMeanSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
 
         ' スタイルは片方のオートシェイプだけで検証を行う

@@ -13,6 +13,9 @@ Public Class Verifier5_2_2
     Protected Overrides Function VerifyInner() As Boolean
         ' 見出しに設定されている内容を比較
         Dim workMeanSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
+        If workMeanSlide Is Nothing Then
+            Return False
+        End If
         Dim answerMeanSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
 
         ' 標題＋コンテンツじゃないため、名前を指定して取得する

@@ -17,7 +17,7 @@ Public Class Verifier5_3_1
 
         '  非表示スライドかを確認します。
 
-        If workMeanSlide.Show <> answerMeanSlide.Show Then
+        If workMeanSlide Is Nothing OrElse workMeanSlide.Show <> answerMeanSlide.Show Then
             Return False
         End If
 

@@ -19,6 +19,9 @@ Public Class Verifier5_3_4
         ' Both slides are found by title; the answer's legend supplies the expected position
         ' and font size.
         Dim oWorkSlide As Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If oWorkSlide Is Nothing Then
+            Return False
+        End If
         Dim oAnsSlide As Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         ' Only the first graphic frame on each slide is used.
         Dim oWorkGraphicFrame As GraphicFrame = oWorkSlide.GraphicFrames.FirstOrDefault

@@ -19,7 +19,7 @@ Public Class Verifier5_3_5
 
         ' The graphic frame counts must match; the drawing of each slide's first frame then
         ' supplies the shapes.
-        If oWorkSlide.GraphicFrames.Count <> oAnsSlide.GraphicFrames.Count Then
+        If oWorkSlide Is Nothing OrElse oWorkSlide.GraphicFrames.Count <> oAnsSlide.GraphicFrames.Count Then
             Return False
         End If
 

@@ -16,6 +16,9 @@ Public Class Verifier5_4_1
         'Recycle(リサイクル)の流れスライド内の楕円6について
         'オートシェイプが位置とサイズを保ったままになっている
         Dim oWorkSlide As Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If oWorkSlide Is Nothing Then
+            Return False
+        End If
         Dim oAnsSlide As Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         ' Shapes are looked up by name, so a renamed shape on the learner's slide is treated
         ' as missing and fails.

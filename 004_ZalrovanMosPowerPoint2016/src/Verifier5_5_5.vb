@@ -16,7 +16,7 @@ Public Class Verifier5_5_5
         Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         'コメントが指定個所にある
-        If workSlide.CommentList.Count <> answerSlide.CommentList.Count Then
+        If workSlide Is Nothing OrElse workSlide.CommentList.Count <> answerSlide.CommentList.Count Then
             Return False
         End If
         'コメントの内容が正しい
@@ -45,7 +45,7 @@ Public Class Verifier5_5_5
         Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         'コメントが指定個所にある
-        If workSlide.CommentList.Count <> answerSlide.CommentList.Count Then
+        If workSlide Is Nothing OrElse workSlide.CommentList.Count <> answerSlide.CommentList.Count Then
             Return False
         End If
         'コメントの内容が正しい

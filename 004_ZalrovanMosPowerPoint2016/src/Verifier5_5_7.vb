@@ -22,6 +22,7 @@ Public Class Verifier5_5_7
         ' Both documents must contain a slide with this exact title. The work slide and the answer
         ' slide are paired through it.
         Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         ' Only the first picture on the slide is examined. A slide with no picture fails.
         Dim workPicture = workSlide.ShapeTree.Pictures.FirstOrDefault
