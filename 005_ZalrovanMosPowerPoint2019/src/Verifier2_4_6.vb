@@ -15,6 +15,9 @@ Public Class Verifier2_4_6
             ' Both the Choice and the Fallback branch of the transition's AlternateContent are
             ' checked.
             Dim alternateContent = workSlide.AlternateContent()
+            If alternateContent Is Nothing Then
+                Return False
+            End If
 
             ' pp2013では、<mc:AlternateContent>内に<mc:Choice>と<mc:Fallback>があり、
             ' それぞれ妥当になるらしい

@@ -28,6 +28,7 @@ Public Class Verifier5_4_5
 
             ' The transition is read through mc:AlternateContent. Choice and Fallback each
             ' hold a copy, and both must carry the timings checked below.
+            If workSlide.AlternateContent Is Nothing Then Return False
             Dim workSlideTransition = WorkDocument.Slides(n).AlternateContent.Choice.Transition
             Dim answerSlideTransition = AnswerDocument.Slides(n).AlternateContent.Choice.Transition
             If Not String.Equals(workSlideTransition.Duration,
