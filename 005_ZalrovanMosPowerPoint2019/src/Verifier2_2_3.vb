@@ -16,6 +16,9 @@ Public Class Verifier2_2_3
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
+        If workSlide Is Nothing Then
+            Return False
+        End If
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSliteTitle)
 
         Dim workCalloutShape As Shape = workSlide.ShapeTree.GetShapeByName(MeanShapeName)

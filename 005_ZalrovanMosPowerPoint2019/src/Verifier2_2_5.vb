@@ -15,6 +15,9 @@ Public Class Verifier2_2_5
     Private Const MeanTitleText = "過去5年間の受診状況"
     Protected Overrides Function VerifyInner() As Boolean
         Dim w_targetSlide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If w_targetSlide Is Nothing Then
+            Return False
+        End If
         Dim a_targetSlide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         ' The counts must match first, because only the first comment of each list is compared

@@ -26,6 +26,9 @@ Public Class Verifier2_3_3
     ''' </summary>
     Protected Overrides Function VerifyInner() As Boolean
         Dim workDocSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
+        If workDocSlide Is Nothing Then
+            Return False
+        End If
         Dim answerDocSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSliteTitle)
 
         'スライド上の図形の存在確認

@@ -18,6 +18,9 @@ Public Class Verifier2_3_5
     ''' </summary>
     Protected Overrides Function VerifyInner() As Boolean
         Dim workDocSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workDocSlide Is Nothing Then
+            Return False
+        End If
         Dim answerDocSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         '変更するスライドオブジェクトで指定したスライドの図形数が、正解スライドで指定したスライドの図形数と一致することを確認する

@@ -16,6 +16,9 @@ Public Class Verifier4_2_2
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim workSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then
+            Return False
+        End If
         Dim answerSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         Dim workShape As Presentation.Shape = workSlide.ShapeTree.GetShapeByName(MeanShapeName)

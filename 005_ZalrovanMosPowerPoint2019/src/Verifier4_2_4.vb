@@ -14,6 +14,9 @@ Public Class Verifier4_2_4
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim workSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then
+            Return False
+        End If
         Dim answerSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         'グラフィックフレーム数一致

@@ -15,6 +15,9 @@ Public Class Verifier4_4_6
 	Protected Overrides Function VerifyInner() As Boolean
 
 		Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
+		If workSlide Is Nothing Then
+			Return False
+		End If
 
 		' A slide with no timing has no animations, so it cannot match.
 		If workSlide.Timing Is Nothing Then

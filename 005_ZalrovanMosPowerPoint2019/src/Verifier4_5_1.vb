@@ -24,6 +24,9 @@ Public Class Verifier4_5_1
 
 		'該当するスライドを取得します。
 		Dim workSlide As PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
+		If workSlide Is Nothing Then
+			Return False
+		End If
 		Dim answerSlide As PowerPoint2016Wrapper.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(SlideTitle)
 
 

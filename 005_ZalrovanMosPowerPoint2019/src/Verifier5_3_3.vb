@@ -29,6 +29,7 @@ Public Class Verifier5_3_3
 
         ' 対象スライドを取得し、総段数および文字出力の内容をチェック
         Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         ' TextBodyを取得

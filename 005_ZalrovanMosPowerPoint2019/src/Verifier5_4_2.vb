@@ -15,6 +15,7 @@ Public Class Verifier5_4_2
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         Dim workShape = workSlide.ShapeTree.GetShapeByName(MeanShapeName)

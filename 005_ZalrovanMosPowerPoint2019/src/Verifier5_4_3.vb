@@ -16,6 +16,7 @@ Public Class Verifier5_4_3
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         ' The frame counts must match, but only the first frame on each side is compared
         ' below.

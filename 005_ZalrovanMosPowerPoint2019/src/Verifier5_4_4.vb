@@ -14,6 +14,7 @@ Public Class Verifier5_4_4
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then Return False
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         'ｵﾌﾞｼﾞｪｸﾄごと
