@@ -29,6 +29,9 @@ Public Class Verifier3_1_3
     Protected Overrides Function VerifyInner() As Boolean
         ''対象スライドを取得
         Dim workSlide As Slide = WorkDocument.Slides.GetByCenteredTitle(MeanCenteredTitleText)
+        If workSlide Is Nothing Then
+            Return False
+        End If
 
         ''タイトルプレースホルダーを取得
         Dim titlePlaceholder As Shape = workSlide.ShapeTree.FirstOrDefault(Function(sp) sp.PlaceHolderType = PlaceholderValues.CenteredTitle)

@@ -141,7 +141,7 @@ Public Class Verifier3_5_3
         Dim WorkSlide As PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
         Dim AnswerSlide As PowerPoint2016Wrapper.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
 
-        If WorkSlide.GraphicFrames.Count <> AnswerSlide.GraphicFrames.Count Then Return False
+        If WorkSlide Is Nothing OrElse WorkSlide.GraphicFrames.Count <> AnswerSlide.GraphicFrames.Count Then Return False
 
         ' The last graphic frame on each slide is taken as the chart. The equal frame counts
         ' checked above keep the two slides aligned.

@@ -31,6 +31,7 @@ Public Class Verifier4_3_2
         '
         ' Pictureの数を比較
         '
+        If workSlide Is Nothing Then Return False
         If workSlide.ShapeTree.Pictures.Count <> answerSlide.ShapeTree.Pictures.Count Then Return False
 
         Dim workPicture As Picture

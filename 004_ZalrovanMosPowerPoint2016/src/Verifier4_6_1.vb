@@ -23,7 +23,7 @@ Public Class Verifier4_6_1
         Dim answerSlide = Me.AnswerDocument.Slides.GetBySlideTitle(Verifier4_6_1.SlideTitle)
 
         ' 起動するアニメーションに設定されているGroupShape要素のAnimationIdを取得します。
-        If workSlide.ShapeTree.GroupShapes Is Nothing Then
+        If workSlide Is Nothing OrElse workSlide.ShapeTree.GroupShapes Is Nothing Then
             Return False
         End If
 

@@ -26,7 +26,7 @@ Public Class Verifier4_6_2
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(SlideTitle)
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(SlideTitle)
         ' 回答用ファイル作成時のアニメーション対象のグラフィック図を取得
-        If (workSlide.GraphicFrames Is Nothing) Then
+        If (workSlide Is Nothing OrElse workSlide.GraphicFrames Is Nothing) Then
             Return False
         End If
 

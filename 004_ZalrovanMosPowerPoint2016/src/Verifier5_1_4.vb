@@ -15,6 +15,9 @@ Public Class Verifier5_1_4
 
         Dim workMeanSlide As Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
         Dim answerMeanSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
+        If workMeanSlide Is Nothing Then
+            Return False
+        End If
 
         ' Only the first text box of each slide is checked. When a slide has several, shape
         ' tree order decides which one that is.

@@ -31,6 +31,9 @@ Public Class Verifier5_3_3
         ' Only the learner's slide is read, found by title; the expected position and scale
         ' are fixed in this class.
         Dim oWorkSlide As Slide = Me.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If oWorkSlide Is Nothing Then
+            Return False
+        End If
         ' Only the first graphic frame on the slide is examined.
         Dim oGraphicFrame As GraphicFrame = oWorkSlide.GraphicFrames.FirstOrDefault
         If oGraphicFrame Is Nothing Then

@@ -24,7 +24,7 @@ Public Class Verifier5_6_2
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(Verifier5_6_2.SlideTitle)
 
         '比較対象のsp取得
-        If workSlide.GraphicFrames Is Nothing Then Return False
+        If workSlide Is Nothing OrElse workSlide.GraphicFrames Is Nothing Then Return False
         Dim oWorkGraphicFrame = workSlide.GraphicFrames.FirstOrDefault()
         ' This animation id is the one that the build list's ShapeId must equal further down.
         Dim oWorkAniId = oWorkGraphicFrame.AnimationId
