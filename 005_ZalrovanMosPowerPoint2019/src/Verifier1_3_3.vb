@@ -18,6 +18,7 @@ Public Class Verifier1_3_3
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
+        If workSlide Is Nothing Then Return False
         If Not workSlide.ShapeTree.Count = answerSlide.ShapeTree.Count Then Return False
 
         For index As Integer = 0 To workSlide.ShapeTree.Count - 1

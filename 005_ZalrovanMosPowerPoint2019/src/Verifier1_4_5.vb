@@ -17,7 +17,7 @@ Public Class Verifier1_4_5
         Dim answerSlide As PowerPoint2016Wrapper.Presentation.Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         ' A different picture count fails at once, before any media node is read.
-        If targetSlide.ShapeTree.Pictures.Count <> answerSlide.ShapeTree.Pictures.Count Then
+        If targetSlide Is Nothing OrElse targetSlide.ShapeTree.Pictures.Count <> answerSlide.ShapeTree.Pictures.Count Then
             Return False
         End If
         Dim targetPicture As PowerPoint2016Wrapper.Presentation.Picture = targetSlide.ShapeTree.Pictures.FirstOrDefault()

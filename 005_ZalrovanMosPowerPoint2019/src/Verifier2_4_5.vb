@@ -17,7 +17,7 @@ Public Class Verifier2_4_5
 
         ' The slides must have the same number of graphic frames. After that, only the first
         ' frame's table is compared.
-        If workSlide.GraphicFrames.Count <> answerSlide.GraphicFrames.Count Then
+        If workSlide Is Nothing OrElse workSlide.GraphicFrames.Count <> answerSlide.GraphicFrames.Count Then
             Return False
         End If
 

@@ -18,6 +18,9 @@ Public Class Verifier5_1_1
     Protected Overrides Function VerifyInner() As Boolean
         Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(MeanSliteTitle)
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSliteTitle)
+        If workSlide Is Nothing Then
+            Return False
+        End If
 
         ' The shape is picked by its position in the shape tree, not by name. Extra or
         ' reordered shapes in the learner's slide mean a different shape is compared.

@@ -29,6 +29,7 @@ Public Class Verifier5_3_1
         ' 作業対象のスライドを取得
         Dim workSlide As Slide = WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
+        If workSlide Is Nothing Then Return False
 
         '1.対象のスライド上にある、最初の図(Picture)を取得
         '2.図の効果（影）の設定が答えと一致するか
