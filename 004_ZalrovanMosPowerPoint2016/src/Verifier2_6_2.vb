@@ -18,7 +18,7 @@ Public Class Verifier2_6_2
         End If
 
         ' 写真を取得する
-        Dim picture = slide.ShapeTree.Pictures.FirstOrDefault()
+        Dim picture = slide.ShapeTree.Pictures?.FirstOrDefault()
         If picture Is Nothing Then
             Return False
         End If
@@ -33,7 +33,7 @@ Public Class Verifier2_6_2
 
         'アニメーションが適切に設定されているか。
         Dim timeNodeList = timing.TimeNodeList
-        If timing Is Nothing Then
+        If timeNodeList Is Nothing Then
             Return False
         End If
         Dim parallelTimeNode = timeNodeList.ParallelTimeNode
@@ -84,7 +84,7 @@ Public Class Verifier2_6_2
         End If
         Dim workParallelTimeNode2 = workChildTimeNodeList2.FirstOrDefault()
         Dim workCommonTimeNode3 = workParallelTimeNode2.CommonTimeNode
-        If workCommonTimeNode2 Is Nothing Then
+        If workCommonTimeNode3 Is Nothing Then
             Return False
         ElseIf workCommonTimeNode3.Fill <> P.TimeNodeFillValues.Hold Then
             Return False
@@ -95,7 +95,7 @@ Public Class Verifier2_6_2
         End If
         Dim workParallelTimeNode3 = workChildTimeNodeList3.FirstOrDefault()
         Dim workCommonTimeNode4 = workParallelTimeNode3.CommonTimeNode
-        If workCommonTimeNode2 Is Nothing Then
+        If workCommonTimeNode4 Is Nothing Then
             Return False
         ElseIf workCommonTimeNode4.Fill <> P.TimeNodeFillValues.Hold Then
             Return False

@@ -35,7 +35,7 @@ Public Class Verifier2_7_2
             Return False
         End If
         Dim timeNodeList As TimeNodeList = wrapperTiming.TimeNodeList
-        If wrapperTiming Is Nothing Then
+        If timeNodeList Is Nothing Then
             Return False
         End If
         ' The path is fixed: root parallel node, then main sequence, then the first child
@@ -93,7 +93,7 @@ Public Class Verifier2_7_2
         End If
         Dim parallelTimeNode_4 As ParallelTimeNode = childTimeNodeList_3.FirstOrDefault
         Dim commonTimeNode_4 As CommonTimeNode = parallelTimeNode_4.CommonTimeNode
-        If commonTimeNode_3 Is Nothing Then
+        If commonTimeNode_4 Is Nothing Then
             Return False
         End If
         If commonTimeNode_4.Fill <> TimeNodeFillValues.Hold Then
@@ -105,7 +105,7 @@ Public Class Verifier2_7_2
         End If
         Dim parallelTimeNode_5 As ParallelTimeNode = childTimeNodeList_4.FirstOrDefault
         Dim commonTimeNode_5 As CommonTimeNode = parallelTimeNode_5.CommonTimeNode
-        If commonTimeNode_3 Is Nothing Then
+        If commonTimeNode_5 Is Nothing Then
             Return False
         End If
         If commonTimeNode_5.Fill <> TimeNodeFillValues.Hold Then

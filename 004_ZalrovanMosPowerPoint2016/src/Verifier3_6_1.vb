@@ -20,7 +20,7 @@ Public Class Verifier3_6_1
         Dim slide = Me.WorkDocument.Slides.GetBySlideTitle(SlideTitle)
 
         'タイミング指定がないので終了
-        If slide Is Nothing OrElse slide.Timing Is Nothing Then
+        If slide Is Nothing OrElse slide.Timing Is Nothing OrElse slide.Timing.TimeNodeList Is Nothing Then
             Return False
         End If
 
@@ -47,9 +47,12 @@ Public Class Verifier3_6_1
         Dim tempShapeList As New List(Of String)
         ' The expected order is title, picture, then content placeholder. Shapes are found by
         ' these exact names, so renaming them in the practice file breaks the check.
-        tempShapeList.Add(slide.ShapeTree.GetShapeByName("タイトル 1").AnimationId)
-        tempShapeList.Add(slide.ShapeTree.GetPictureByName("図 7").AnimationId)
-        tempShapeList.Add(slide.ShapeTree.GetShapeByName("コンテンツ プレースホルダ 2").AnimationId)
+        tempShapeList.Add(slide.ShapeTree.GetShapeByName("タイトル 1")?.AnimationId)
+        tempShapeList.Add(slide.ShapeTree.GetPictureByName("図 7")?.AnimationId)
+        tempShapeList.Add(slide.ShapeTree.GetShapeByName("コンテンツ プレースホルダ 2")?.AnimationId)
+        If tempShapeList.Contains(Nothing) Then
+            Return False
+        End If
 
         '取得したリストの数
         Dim tagetCount As Integer = tempShapeList.Count

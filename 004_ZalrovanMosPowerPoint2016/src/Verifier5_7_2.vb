@@ -27,6 +27,9 @@ Public Class Verifier5_7_2
             End If
             ' アニメーションの取得
             Dim workAni As Timing = workSlide.Timing
+            If (workAni Is Nothing) Then
+                Return False
+            End If
             ' 図景の取得
             Dim workGfxShapeTgt As DocumentFormat.OpenXml.Presentation.ShapeTarget = _
                 workAni.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget) _

@@ -23,6 +23,9 @@ Public Class Verifier3_1_2
 
         Dim answerTiming As Timing = answerSlide.Timing
         Dim workTimeNodes As TimeNodeList = workTiming.TimeNodeList
+        If workTimeNodes Is Nothing Then
+            Return False
+        End If
         Dim answerTimeNodes As TimeNodeList = answerTiming.TimeNodeList
         ' Both documents are read at the same node id, so the answer's animation must also be at
         ' id 5.

@@ -20,7 +20,7 @@ Public Class Verifier4_4_6
 		End If
 
 		' A slide with no timing has no animations, so it cannot match.
-		If workSlide.Timing Is Nothing Then
+		If workSlide.Timing Is Nothing OrElse workSlide.Timing.TimeNodeList Is Nothing Then
 			Return False
 		End If
 

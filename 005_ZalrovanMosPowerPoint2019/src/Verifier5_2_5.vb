@@ -51,6 +51,9 @@ Public Class Verifier5_2_5
 
             'タイミングを取得
             Dim workTiming As Timing = workSlide.Timing
+            If workTiming Is Nothing Then
+                Return False
+            End If
 
             '図形ターゲットを取得し、目的のスマートアート図形のアニメーション設定があるかどうか判断する
             Dim workShapeTarget As Pres.ShapeTarget = (From spTgt As Pres.ShapeTarget In workTiming.Source.Descendants(Of Pres.ShapeTarget)()
