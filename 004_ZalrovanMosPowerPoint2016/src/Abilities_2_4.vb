@@ -30,7 +30,7 @@ Public Class Verifier2_4_1
 
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
-        Dim workPicture = workSlide.ShapeTree.Pictures.FirstOrDefault
+        Dim workPicture = workSlide.ShapeTree.Pictures?.FirstOrDefault()
 
         If workPicture Is Nothing Then
             Return False

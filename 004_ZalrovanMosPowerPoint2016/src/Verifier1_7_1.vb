@@ -25,7 +25,7 @@ Public Class Verifier1_7_1
         End If
 
         'ファイル名で検索
-        Dim matchedAudio = workSlide.ShapeTree.Pictures.FirstOrDefault(
+        Dim matchedAudio = workSlide.ShapeTree.Pictures?.FirstOrDefault(
             Function(p)
                 ' Pictures without non-visual properties are skipped. The name must equal the
                 ' audio file name exactly, case included.

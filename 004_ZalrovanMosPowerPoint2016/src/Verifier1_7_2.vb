@@ -23,7 +23,7 @@ Public Class Verifier1_7_2
         End If
 
         '対象となる図形を取得
-        Dim targetPicture As PowerPoint2016Wrapper.Presentation.Picture = answerSlide.ShapeTree.Pictures().FirstOrDefault
+        Dim targetPicture As PowerPoint2016Wrapper.Presentation.Picture = answerSlide.ShapeTree.Pictures()?.FirstOrDefault()
         If targetPicture Is Nothing Then
             Return False
         End If

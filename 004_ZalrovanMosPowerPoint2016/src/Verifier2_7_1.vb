@@ -18,7 +18,7 @@ Public Class Verifier2_7_1
         Dim answerSlide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
 
         ' Only the first picture on each slide is compared.
-        Dim workPicture = slide.ShapeTree.Pictures.FirstOrDefault()
+        Dim workPicture = slide.ShapeTree.Pictures?.FirstOrDefault()
         If workPicture Is Nothing Then
             Return False
         End If

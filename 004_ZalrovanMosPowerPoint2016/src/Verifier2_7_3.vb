@@ -46,7 +46,7 @@ Public Class Verifier2_7_3
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
 
         ''ビデオを取得
-        Dim workVideo As Picture = workSlide.ShapeTree.Pictures.FirstOrDefault
+        Dim workVideo As Picture = workSlide.ShapeTree.Pictures?.FirstOrDefault()
 
         ''ビデオが存在しない場合
         If workVideo Is Nothing Then

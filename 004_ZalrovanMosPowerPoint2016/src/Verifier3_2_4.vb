@@ -13,7 +13,7 @@ Public Class Verifier3_2_4
 		' fails.
 		If slide.ShapeTree.Count() <> 2 Then Return False
 
-		Dim pic = slide.ShapeTree.Pictures.FirstOrDefault()
+		Dim pic = slide.ShapeTree.Pictures?.FirstOrDefault()
 		If pic Is Nothing Then Return False
 		If pic.ShapeProperties Is Nothing Then Return False
 		If pic.ShapeProperties.EffectList Is Nothing Then Return False

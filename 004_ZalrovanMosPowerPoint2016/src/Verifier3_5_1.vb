@@ -22,7 +22,8 @@ Public Class Verifier3_5_1
         Dim aSlide = Me.AnswerDocument.Slides.GetBySlideTitle("千年の都「京都」")
 
         ' Only the first picture on each slide is compared.
-        Dim wPic = wS.ShapeTree.Pictures.FirstOrDefault()
+        Dim wPic = wS.ShapeTree.Pictures?.FirstOrDefault()
+        If wPic Is Nothing Then Return False
         Dim aPic = aSlide.ShapeTree.Pictures.FirstOrDefault()
 
         Dim wXfrm = wPic.ShapeProperties.Transform2D 'A:xfrm

@@ -16,7 +16,7 @@ Public Class Verifier5_2_3
         Dim AnswerMeanSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSlideTitle)
 
         ' スライド中の図の数
-        If WorkMeanSlide Is Nothing OrElse WorkMeanSlide.ShapeTree.Pictures.Count <> AnswerMeanSlide.ShapeTree.Pictures.Count Then
+        If WorkMeanSlide Is Nothing OrElse WorkMeanSlide.ShapeTree.Pictures Is Nothing OrElse WorkMeanSlide.ShapeTree.Pictures.Count <> AnswerMeanSlide.ShapeTree.Pictures.Count Then
             Return False
         End If
 

@@ -49,7 +49,7 @@ Public Class Verifier5_5_2
         Next
 
         'グループの中にコピー画像
-        If workGroupShape.Pictures.Count <> answerGroupShape.Pictures.Count Then
+        If workGroupShape.Pictures Is Nothing OrElse workGroupShape.Pictures.Count <> answerGroupShape.Pictures.Count Then
             Return False
         End If
         ' Pictures inside the group are allowed, but their number and their names must match the

@@ -25,7 +25,7 @@ Public Class Verifier5_5_7
         If workSlide Is Nothing Then Return False
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         ' Only the first picture on the slide is examined. A slide with no picture fails.
-        Dim workPicture = workSlide.ShapeTree.Pictures.FirstOrDefault
+        Dim workPicture = workSlide.ShapeTree.Pictures?.FirstOrDefault()
         If workPicture Is Nothing Then Return False
 
         Dim answerPicture = answerSlide.ShapeTree.Pictures.FirstOrDefault

@@ -28,7 +28,7 @@ Public Class Verifier1_6_6
 
 		' Extract the required figures from the specified slide.
 		' 指定したスライド内から必要な図を抽出する
-		Dim workPicture = workSlide.ShapeTree.Pictures.FirstOrDefault()
+		Dim workPicture = workSlide.ShapeTree.Pictures?.FirstOrDefault()
 		If workPicture Is Nothing Then
 			Return False
 		End If

@@ -27,7 +27,7 @@ Public Class Verifier2_1_2
 
 		' 図説明と累積しないスタイルが指定されていること
 		' 図が指定どおりの大きさ、位置にあること
-		Dim workPicture = workSlide.ShapeTree.Pictures.FirstOrDefault()
+		Dim workPicture = workSlide.ShapeTree.Pictures?.FirstOrDefault()
 		If workPicture Is Nothing Then
 			Return False
 		End If

@@ -22,6 +22,9 @@ Public Class Verifier2_2_6
         ' Only the first picture in the slide is considered. Its drawing id, as text, is what
         ' the effect's shape target must name.
         Dim w_pic = w_targetSlide.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.Picture).FirstOrDefault()
+        If w_pic Is Nothing Then
+            Return False
+        End If
         Dim pictureId As String = w_pic.NonVisualPictureProperties.NonVisualDrawingProperties.Id.ToString()
 
         ' The timing tree is walked level by level: the root parallel node, then the sequence

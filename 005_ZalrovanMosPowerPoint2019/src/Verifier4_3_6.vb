@@ -23,7 +23,7 @@ Public Class Verifier4_3_6
         End If
 
         '座標が異なっている場合
-        Dim wPicture = wSlide.ShapeTree.Pictures.FirstOrDefault()
+        Dim wPicture = wSlide.ShapeTree.Pictures?.FirstOrDefault()
         Dim aPicture = aSlide.ShapeTree.Pictures.FirstOrDefault()
 
         If wPicture Is Nothing Then

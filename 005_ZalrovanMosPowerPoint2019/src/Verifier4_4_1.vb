@@ -21,7 +21,7 @@ Public Class Verifier4_4_1
 
         Dim aSlide As Slide = Me.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
-        Dim wPicture = wSlide.ShapeTree.Pictures.FirstOrDefault()
+        Dim wPicture = wSlide.ShapeTree.Pictures?.FirstOrDefault()
         Dim aPicture = aSlide.ShapeTree.Pictures.FirstOrDefault()
         If wPicture Is Nothing Then
             Return False
