@@ -34,6 +34,7 @@ Public Class Verifier4_2_1
         Dim answerShape As Shape
 
         workShape = workSlide.ShapeTree.GetShapeByName(MeanShapeName)
+        If workShape Is Nothing Then Return False
         answerShape = answerSlide.ShapeTree.GetShapeByName(MeanShapeName)
 
         '

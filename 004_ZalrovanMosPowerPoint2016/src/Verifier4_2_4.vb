@@ -34,6 +34,7 @@ Public Class Verifier4_2_4
         Dim answerPicture As Picture
 
         workPicture = workSlide.ShapeTree.GetPictureByName(MeanPictureName)
+        If workPicture Is Nothing Then Return False
         answerPicture = answerSlide.ShapeTree.GetPictureByName(MeanPictureName)
 
         Dim workHyperlinkOnClick As HyperlinkOnClick

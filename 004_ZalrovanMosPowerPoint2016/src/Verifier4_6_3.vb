@@ -47,6 +47,9 @@ Public Class Verifier4_6_3
 
         '検証対象とする図形を取得する
         Dim workTargetShape = workSlide.ShapeTree.GetShapeByName(ShapeName)
+        If (workTargetShape Is Nothing) Then
+            Return False
+        End If
 
 
         'テキスト本文を取得する

@@ -21,6 +21,9 @@ Public Class Verifier5_2_2
         ' 標題＋コンテンツじゃないため、名前を指定して取得する
 
         Dim workMeanBodyPlaceHolder = workMeanSlide.ShapeTree.GetShapeByName("テキスト プレースホルダー 2")
+        If workMeanBodyPlaceHolder Is Nothing Then
+            Return False
+        End If
         ' The shape is found by name, so renaming it in either file breaks the lookup.
         Dim answerMeanBodyPlaceHolder = answerMeanSlide.ShapeTree.GetShapeByName("テキスト プレースホルダー 2")
 

@@ -22,6 +22,9 @@ Public Class Verifier2_2_3
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanSliteTitle)
 
         Dim workCalloutShape As Shape = workSlide.ShapeTree.GetShapeByName(MeanShapeName)
+        If workCalloutShape Is Nothing Then
+            Return False
+        End If
         Dim answerCalloutShape As Shape = answerSlide.ShapeTree.GetShapeByName(MeanShapeName)
 
         If Not workCalloutShape.Text.Equals(answerCalloutShape.Text) Then

@@ -22,6 +22,9 @@ Public Class Verifier4_2_2
         Dim answerSlide As Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         Dim workShape As Presentation.Shape = workSlide.ShapeTree.GetShapeByName(MeanShapeName)
+        If workShape Is Nothing Then
+            Return False
+        End If
         Dim answerShape As Presentation.Shape = answerSlide.ShapeTree.GetShapeByName(MeanShapeName)
 
         Dim workSolidFill As Drawing.SolidFill = workShape.ShapeProperties.SolidFill

@@ -33,7 +33,9 @@ Public Class Verifier5_3_3
         Dim answerSlide As Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         ' TextBodyを取得
-        Dim workTextBody As TextBody = workSlide.ShapeTree.GetShapeByName(MeanShapeName).TextBody
+        Dim workShape = workSlide.ShapeTree.GetShapeByName(MeanShapeName)
+        If workShape Is Nothing Then Return False
+        Dim workTextBody As TextBody = workShape.TextBody
         ' The shape is found by its exact name, so renaming the placeholder in either file
         ' changes what is compared. Column counts must be equal.
         Dim answerTextBody As TextBody = answerSlide.ShapeTree.GetShapeByName(MeanShapeName).TextBody
