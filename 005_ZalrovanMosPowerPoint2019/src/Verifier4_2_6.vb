@@ -20,6 +20,9 @@ Public Class Verifier4_2_6
             End If
 
             'スライドの切り替え効果の種類（プリセット）が一致している事を検査
+            If slide.AlternateContent.Choice.Transition.PresetTransition Is Nothing Then
+                Return False
+            End If
             If slide.AlternateContent.Choice.Transition.PresetTransition.Preset.Equals("peelOff") = False Then
                 Return False
             End If
