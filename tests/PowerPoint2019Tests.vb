@@ -60,6 +60,40 @@ Public Class PowerPoint2019Tests
         End Using
     End Sub
 
+    ' The slide "参考資料1" with a table of one column and two rows, its two cells merged into one (the first spans
+    ' two rows, the second is merged into it) or not.
+    Private Shared Sub WriteTable(path As String, merged As Boolean)
+        WriteDeck(path, "参考資料1")
+        Using document = Packaging.PresentationDocument.Open(path, True)
+            Dim slide = document.PresentationPart.SlideParts.First().Slide
+            Dim cell = Function(text As String) New A.TableCell(New A.TextBody(New A.BodyProperties(), New A.Paragraph(New A.Run(New A.Text(text)))), New A.TableCellProperties())
+            Dim first = cell("資料"), second = cell("")
+            If merged Then
+                first.RowSpan = 2
+                second.VerticalMerge = True
+            End If
+            slide.CommonSlideData.ShapeTree.Append(New P.GraphicFrame(
+                New P.NonVisualGraphicFrameProperties(New P.NonVisualDrawingProperties With {.Id = 3UI, .Name = "表 3"}, New P.NonVisualGraphicFrameDrawingProperties(), New P.ApplicationNonVisualDrawingProperties()),
+                New P.Transform(New A.Offset With {.X = 0, .Y = 0}, New A.Extents With {.Cx = 1000000, .Cy = 800000}),
+                New A.Graphic(New A.GraphicData(New A.Table(New A.TableGrid(New A.GridColumn With {.Width = 1000000}), New A.TableRow(first) With {.Height = 400000}, New A.TableRow(second) With {.Height = 400000})) With {.Uri = "http://schemas.openxmlformats.org/drawingml/2006/table"})))
+            slide.Save()
+        End Using
+    End Sub
+
+    ' 2-4-5 (a rule of 005, marked as [採点] marks it): the table's cells are merged as in the answer (the next
+    ' task's question, p2-4-6.pptx), their texts, row spans and vertical merges the answer's.
+    <Fact>
+    Public Sub TableCellsAreMergedAsInTheAnswer()
+        Using host As New ProgramHost(Project, Exe, prepare:=Sub(folder) WriteTable(IO.Path.Combine(folder, "Files", "Workbook", "Test2", "p2-4-6.pptx"), True))
+            Assert.True(host.Agent.WaitForForm("MenuForm"))
+            Dim work As String = IO.Path.Combine(NewTempFolder().FullName, "work.pptx")
+            WriteTable(work, True)
+            Assert.True(host.Agent.Verify(2, 4, 5, work))
+            WriteTable(work, False)
+            Assert.False(host.Agent.Verify(2, 4, 5, work))
+        End Using
+    End Sub
+
     ' Appends to a slide's shape tree (or a group in it) an ink drawing as PowerPoint stores one:
     ' mc:AlternateContent whose choice holds a p:contentPart naming (r:id) an InkML part of the slide, drawn
     ' with a pen of the given colour.

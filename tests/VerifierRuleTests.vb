@@ -62,14 +62,26 @@ Public Class VerifierRuleTests
         Return {shapes, after}
     End Function
 
-    Private Shared Function Title(text As String) As String
-        Return $"<p:sp><p:nvSpPr><p:cNvPr id=""2"" name=""Title""/><p:cNvSpPr/><p:nvPr><p:ph type=""title""/></p:nvPr></p:nvSpPr><p:spPr/><p:txBody><a:bodyPr/><a:p><a:r><a:t>{text}</a:t></a:r></a:p></p:txBody></p:sp>"
+    Private Shared Function Title(text As String, Optional type As String = "title") As String
+        Return $"<p:sp><p:nvSpPr><p:cNvPr id=""2"" name=""Title""/><p:cNvSpPr/><p:nvPr><p:ph type=""{type}""/></p:nvPr></p:nvSpPr><p:spPr/><p:txBody><a:bodyPr/><a:p><a:r><a:t>{text}</a:t></a:r></a:p></p:txBody></p:sp>"
     End Function
 
-    Private Shared Function Picture(name As String, Optional media As Boolean = False) As String
-        Dim extension As String = If(media, "<p:extLst><p:ext uri=""{DAA4B4D4-6D71-4841-9C94-3DE7FCFB9230}""><p14:media r:embed=""{media}""/></p:ext></p:extLst>", "")
+    ' A picture; with media, one naming the deck's media part, whose p14:media holds the given fade.
+    Private Shared Function Picture(name As String, Optional media As Boolean = False, Optional fade As String = "") As String
+        Dim extension As String = If(media, "<p:extLst><p:ext uri=""{DAA4B4D4-6D71-4841-9C94-3DE7FCFB9230}""><p14:media r:embed=""{media}"">" & fade & "</p14:media></p:ext></p:extLst>", "")
         Return $"<p:pic><p:nvPicPr><p:cNvPr id=""4"" name=""{name}""/><p:cNvPicPr/><p:nvPr>{extension}</p:nvPr></p:nvPicPr><p:blipFill/><p:spPr/></p:pic>"
     End Function
+
+    ' A deck of eight slides with one custom show of the given slides (numbered from 1).
+    Private Shared Sub WriteCustomShow(path As String, name As String, ParamArray slides As Integer())
+        WriteDeck(path, "1", "2", "3", "4", "5", "6", "7", "8")
+        Using document = Packaging.PresentationDocument.Open(path, True)
+            Dim presentation = document.PresentationPart.Presentation
+            Dim ids = presentation.SlideIdList.Elements(Of P.SlideId)().Select(Function(id) id.RelationshipId.Value).ToList()
+            presentation.CustomShowList = New P.CustomShowList(New P.CustomShow(New P.SlideList(slides.Select(Function(n) New P.SlideListEntry With {.Id = ids(n - 1)}).ToArray())) With {.Name = name, .Id = 0UI})
+            presentation.Save()
+        End Using
+    End Sub
 #End Region
 
     ' Verifier1_5_1: the slide found by its title, its timing tree (a muted video node) and the picture the node
@@ -118,6 +130,43 @@ Public Class VerifierRuleTests
         Dim answer As Action(Of String) = Sub(path) WriteSlides(path, Slide(Title("ビデオ教材（例）")))
         Assert.True(Verify("3-2-5", "p3-2-f.pptx", answer, Sub(path) WriteSlides(path, Slide(Title("ビデオ教材（例）") & Picture("video", media:=True)))))
         Assert.False(Verify("3-2-5", "p3-2-f.pptx", answer, Sub(path) WriteSlides(path, Slide(Title("ビデオ教材（例）") & Picture("video")))))
+    End Sub
+
+    ' Verifier2_5_5: the deck's one custom show, found by its name, lists slides 1, 2, 3, 5, 6, 7 and 8 in that
+    ' order; a show that stops short of the list fails.
+    <Fact>
+    Public Sub TheCustomShowListsEveryChosenSlideInOrder()
+        Dim answer As Action(Of String) = Sub(path) WriteDeck(path, "マイバッグ")
+        Assert.True(Verify("2-5-5", "p2-5-6.pptx", answer, Sub(path) WriteCustomShow(path, "マイバッグ（短縮版）", 1, 2, 3, 5, 6, 7, 8)))
+        Assert.False(Verify("2-5-5", "p2-5-6.pptx", answer, Sub(path) WriteCustomShow(path, "マイバッグ（短縮版）", 1, 2, 3)))
+    End Sub
+
+    ' Verifier3_5_7: every slide advances after 5 seconds (advTm 5000) in the transition PowerPoint 2010 chooses.
+    <Fact>
+    Public Sub EverySlideAdvancesAfterFiveSeconds()
+        Dim timed = Function(name As String, time As String) Slide(Title(name),
+            $"<mc:AlternateContent><mc:Choice Requires=""p14""><p:transition spd=""slow"" p14:dur=""1250"" advTm=""{time}""><p:fade/></p:transition></mc:Choice><mc:Fallback><p:transition spd=""slow"" advTm=""{time}""><p:fade/></p:transition></mc:Fallback></mc:AlternateContent>")
+        Dim answer As Action(Of String) = Sub(path) WriteDeck(path, "京都")
+        Assert.True(Verify("3-5-7", "p3-5-f.pptx", answer, Sub(path) WriteSlides(path, timed("京都", "5000"), timed("奈良", "5000"))))
+        Assert.False(Verify("3-5-7", "p3-5-f.pptx", answer, Sub(path) WriteSlides(path, timed("京都", "5000"), timed("奈良", "3000"))))
+    End Sub
+
+    ' Verifier4_3_2: on the slide with the centred title, the audio's fades and show-when-stopped are the answer's,
+    ' and the main sequence, advancing on the next event as PowerPoint writes it, plays the audio after the
+    ' previous effect.
+    <Fact>
+    Public Sub TheAudioPlaysAfterThePreviousEffect()
+        Dim audio = Function(nodeType As String) Slide(Title("ライフプラニング　キャンペーン", "ctrTitle") & Picture("audio", media:=True, fade:="<p14:fade inDur=""1000"" outDur=""2000""/>"),
+            "<p:timing><p:tnLst><p:par><p:cTn id=""1"" dur=""indefinite"" restart=""never"" nodeType=""tmRoot""><p:childTnLst><p:seq concurrent=""1"" nextAc=""seek""><p:cTn id=""2"" dur=""indefinite"" nodeType=""mainSeq""><p:childTnLst>" &
+            "<p:par><p:cTn id=""3"" fill=""hold""><p:stCondLst><p:cond delay=""indefinite""/></p:stCondLst><p:childTnLst><p:par><p:cTn id=""4"" fill=""hold""><p:stCondLst><p:cond delay=""0""/></p:stCondLst><p:childTnLst>" &
+            $"<p:par><p:cTn id=""5"" presetID=""1"" presetClass=""mediacall"" presetSubtype=""0"" fill=""hold"" nodeType=""{nodeType}""><p:stCondLst><p:cond delay=""0""/></p:stCondLst></p:cTn></p:par>" &
+            "</p:childTnLst></p:cTn></p:par></p:childTnLst></p:cTn></p:par></p:childTnLst></p:cTn>" &
+            "<p:prevCondLst><p:cond evt=""onPrev"" delay=""0""><p:tgtEl><p:sldTgt/></p:tgtEl></p:cond></p:prevCondLst><p:nextCondLst><p:cond evt=""onNext"" delay=""0""><p:tgtEl><p:sldTgt/></p:tgtEl></p:cond></p:nextCondLst></p:seq>" &
+            "<p:audio><p:cMediaNode showWhenStopped=""0""><p:cTn id=""6"" fill=""hold"" display=""0""><p:stCondLst><p:cond delay=""indefinite""/></p:stCondLst></p:cTn><p:tgtEl><p:spTgt spid=""4""/></p:tgtEl></p:cMediaNode></p:audio>" &
+            "</p:childTnLst></p:cTn></p:par></p:tnLst></p:timing>")
+        Dim answer As Action(Of String) = Sub(path) WriteSlides(path, audio("afterEffect"))
+        Assert.True(Verify("4-3-2", "p4-3-3.pptx", answer, Sub(path) WriteSlides(path, audio("afterEffect"))))
+        Assert.False(Verify("4-3-2", "p4-3-3.pptx", answer, Sub(path) WriteSlides(path, audio("clickEffect"))))
     End Sub
 
     ' IsSuccess lets a verifier's exception through: real mode's marking counts such a task as failed,
