@@ -111,7 +111,7 @@ Partial Public Class PowerPoint16Manager
 				' Only the RPC code kills PowerPoint. Every other error is swallowed, here and in
 				' the other setters.
 				Select Case coe.HResult
-					Case &H800706BA
+					Case RPC_NOT_FOUND
 						ForceKill()
 				End Select
 			End Try
@@ -134,7 +134,7 @@ Partial Public Class PowerPoint16Manager
 				CType(Application, PowerPoint._Application).Left = value
 			Catch coe As Exception
 				Select Case coe.HResult
-					Case &H800706BA
+					Case RPC_NOT_FOUND
 						ForceKill()
 				End Select
 			End Try
@@ -157,7 +157,7 @@ Partial Public Class PowerPoint16Manager
 				CType(Application, PowerPoint._Application).Width = _width
 			Catch coe As Exception
 				Select Case coe.HResult
-					Case &H800706BA
+					Case RPC_NOT_FOUND
 						ForceKill()
 				End Select
 			End Try
@@ -180,7 +180,7 @@ Partial Public Class PowerPoint16Manager
 				CType(Application, PowerPoint._Application).Height = _height
 			Catch coe As Exception
 				Select Case coe.HResult
-					Case &H800706BA
+					Case RPC_NOT_FOUND
 						ForceKill()
 				End Select
 			End Try
@@ -210,7 +210,7 @@ Partial Public Class PowerPoint16Manager
 				End Select
 			Catch e As Exception
 				Select Case e.HResult
-					Case &H800706BA
+					Case RPC_NOT_FOUND
 						ForceKill()
 				End Select
 			End Try
@@ -308,7 +308,7 @@ Partial Public Class PowerPoint16Manager
 						Throw New FileNotFoundException()
 				End Select
 				Throw
-			ElseIf (ex.HResult = &H800706BA) Then
+			ElseIf (ex.HResult = RPC_NOT_FOUND) Then
 				ForceKill()
 			Else
 				Throw
@@ -331,7 +331,7 @@ Partial Public Class PowerPoint16Manager
 						Throw New FileNotFoundException()
 				End Select
 				Throw
-			ElseIf (ex.HResult = &H800706BA) Then
+			ElseIf (ex.HResult = RPC_NOT_FOUND) Then
 				ForceKill()
 			Else
 				Throw
@@ -401,9 +401,7 @@ Partial Public Class PowerPoint16Manager
 				Dim processId As Integer
 				Dim threadId As Integer = User32APIUtility.GetWindowThreadProcessId(New IntPtr(Me.HWnd), processId)
 				Dim proc As Process = Process.GetProcessById(processId)
-				Dim WM_CHAR As UInteger = &H102
-				Dim VK_ESCAPE As IntPtr = New IntPtr(&H1B)
-				User32APIUtility.SendMessage(New IntPtr(Me.HWnd), WM_CHAR, VK_ESCAPE, New IntPtr(0))
+				User32APIUtility.SendMessage(New IntPtr(Me.HWnd), User32APIUtility.WindowsMessageCodes.WM_CHAR, New IntPtr(User32APIUtility.VirtualKeyCodes.VK_ESCAPE), New IntPtr(0))
 			End If
 			' A presentation with a VBA project is saved as a macro-enabled file beside the
 			' original, so deck.pptx becomes deck.pptm in the same folder. _files keeps the
@@ -534,7 +532,7 @@ Partial Public Class PowerPoint16Manager
 			CType(Application, PowerPoint._Application).Activate()
 		Catch coe As Exception
 			Select Case coe.HResult
-				Case &H800706BA
+				Case RPC_NOT_FOUND
 					ForceKill()
 			End Select
 		End Try
