@@ -11,7 +11,7 @@ Public Class MenuForm
 
     Private Const WM_MOUSEACTIVATE As Integer = &H21
 
-    Private Const WA_NOACTIVATE As Integer = 3
+    Private Const MA_NOACTIVATE As Integer = 3
 
     ''' <summary>
     ''' This matches SetUpdateButtonText so that method can be passed to Invoke.
@@ -569,7 +569,7 @@ Public Class MenuForm
                 Case WM_MOUSEACTIVATE
                     ' アクティブ化を拒否してMouseActive処理を終了させる
                     ' TopMost可変パターンによりフォームアクティブが抑制される不都合を回避
-                    m.Result = New IntPtr(WA_NOACTIVATE)
+                    m.Result = New IntPtr(MA_NOACTIVATE)
                     Return
             End Select
         End If
