@@ -366,8 +366,8 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
 	''' <remarks></remarks>
 	Protected Function IsSameStringWithoutHidden(ByVal workSheetIndex As Integer, ByVal answerSheetIndex As Integer, ByVal row0 As Integer, ByVal columnLetter0 As String, ByVal row1 As Integer, ByVal columnLetter1 As String, Optional sheetIndexType As SheetIndexType = SheetIndexType.Document) As Boolean
 		'' 表示されている行の番号を記録しておく
-		Dim workHiddenRows As New List(Of Integer)
-		Dim answerHiddenRows As New List(Of Integer)
+		Dim workVisibleRows As New List(Of Integer)
+		Dim answerVisibleRows As New List(Of Integer)
 		For i As Integer = row0 To row1
 			' GetRow takes the raw sheet index, while the cell reads below add sheetIndexType
 			' to it. Both must point at the same sheet for the visibility lists to match the
@@ -377,25 +377,25 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
 
 			If workRow IsNot Nothing Then
 				If (workRow.Hidden Is Nothing) OrElse (workRow.Hidden.Value = False) Then
-					workHiddenRows.Add(i)
+					workVisibleRows.Add(i)
 				End If
 			End If
 			If answerRow IsNot Nothing Then
 				If (answerRow.Hidden Is Nothing) OrElse (answerRow.Hidden.Value = False) Then
-					answerHiddenRows.Add(i)
+					answerVisibleRows.Add(i)
 				End If
 			End If
 		Next
 		'' 非表示の行を除いて行数が異なる場合、一致しないと判断
-		If answerHiddenRows.Count <> workHiddenRows.Count Then
+		If answerVisibleRows.Count <> workVisibleRows.Count Then
 			Return False
 		End If
 		' Visible rows are paired by position, not by row number. If work rows 2 and 4 are
 		' visible and answer rows 3 and 4 are visible, then work 2 is compared with answer 3,
 		' and work 4 with answer 4.
-		For i As Integer = 0 To workHiddenRows.Count - 1
-			Dim workRowIndex As Integer = workHiddenRows(i)
-			Dim answerRowIndex As Integer = answerHiddenRows(i)
+		For i As Integer = 0 To workVisibleRows.Count - 1
+			Dim workRowIndex As Integer = workVisibleRows(i)
+			Dim answerRowIndex As Integer = answerVisibleRows(i)
 			Dim column0 As Integer = SpreadsheetDocument.GetColumnNumberFromLetter(columnLetter0)
 			Dim column1 As Integer = SpreadsheetDocument.GetColumnNumberFromLetter(columnLetter1)
 			For c As Integer = column0 To column1

@@ -242,12 +242,12 @@ Public Class DataSetUtility
     Public Shared Function NewAnswerDataSet(dataSource As MosDataSet, tasks As List(Of MosDataSet.TaskRow)) As MosDataSet
         Dim returnValue As MosDataSet = dataSource.Copy
         Dim deleteShouldTaskRows As New List(Of MosDataSet.TaskRow)
-        Dim deleteShouldAnswerMethodRows As New List(Of MosDataSet.AnswerMethodRow)
+        Dim keptAnswerMethodRows As New List(Of MosDataSet.AnswerMethodRow)
         Dim numberedAnswerMethodRows As New List(Of MosDataSet.AnswerMethodRow)
         Dim addedAnswerMethodRows As New List(Of MosDataSet.AnswerMethodRow)
         Dim answerMethodNumber As Integer = 0
         For Each task As MosDataSet.TaskRow In returnValue.Task
-            Dim willDeleteTaskRow As Boolean = False
+            Dim willKeepTaskRow As Boolean = False
             For Each item In tasks
                 ' Each Id in tasks must exist in the copy; otherwise task2 is Nothing and the
                 ' comparison throws.
@@ -299,14 +299,14 @@ Public Class DataSetUtility
                         numberedAnswerMethodRows.Add(answerMethod)
                     End If
                     addedAnswerMethodRows.Add(answerMethod)
-                    deleteShouldAnswerMethodRows.Add(answerMethod)
+                    keptAnswerMethodRows.Add(answerMethod)
                 Next
                 ' True means the task is selected and kept. Exit For makes duplicate entries
                 ' in tasks match only once.
-                willDeleteTaskRow = True
+                willKeepTaskRow = True
                 Exit For
             Next
-            If willDeleteTaskRow Then
+            If willKeepTaskRow Then
             Else
                 deleteShouldTaskRows.Add(task)
             End If
@@ -315,7 +315,7 @@ Public Class DataSetUtility
         ' after the loops so the tables are not changed while being enumerated.
         Dim realDeleteShouldAnswerMethodRows As New List(Of MosDataSet.AnswerMethodRow)
         Dim existsAnswerMethodIdList As New List(Of Integer)
-        For Each item In deleteShouldAnswerMethodRows
+        For Each item In keptAnswerMethodRows
             If item.RowState = DataRowState.Detached Then Continue For
             existsAnswerMethodIdList.Add(item.Id)
         Next

@@ -146,8 +146,8 @@ Public Class FileUtility
             ' Going through WorkPath makes sure Work exists before Backup is built inside it.
             Dim currentWorkDir As DirectoryInfo = WorkPath
             'バックアップフォルダパスを構築する。
-            Dim sWorkPath As String = Path.Combine(currentWorkDir.FullName, BackupPathName)
-            Dim backupDirectory As New DirectoryInfo(sWorkPath)
+            Dim sBackupPath As String = Path.Combine(currentWorkDir.FullName, BackupPathName)
+            Dim backupDirectory As New DirectoryInfo(sBackupPath)
 
             If Not backupDirectory.Exists Then
                 'バックアップフォルダが存在しない場合、新規にフォルダを作成する。
@@ -169,8 +169,8 @@ Public Class FileUtility
             ' Resources lives inside Work, so RemoveAllInWork also empties it.
             Dim currentWorkDir As DirectoryInfo = WorkPath
             'リソースフォルダパスを構築する。
-            Dim sWorkPath As String = Path.Combine(currentWorkDir.FullName, ResourcesPathName)
-            Dim resourceDirectory As New DirectoryInfo(sWorkPath)
+            Dim sResourcePath As String = Path.Combine(currentWorkDir.FullName, ResourcesPathName)
+            Dim resourceDirectory As New DirectoryInfo(sResourcePath)
 
             If Not resourceDirectory.Exists Then
                 'リソースフォルダが存在しない場合、新規にフォルダを作成する。
@@ -1170,14 +1170,14 @@ Public Class FileUtility
         ' or in task SavedFileName values into the project folder. The originals are deleted
         ' afterwards. A missing project folder makes GetFiles throw.
         Dim directory As DirectoryInfo = GetProjectDirectory(project)
-        Dim dic As New Collections.Generic.List(Of FileInfo)
+        Dim documentFiles As New Collections.Generic.List(Of FileInfo)
 
         'Workフォルダ内ファイルについて処理する。
         For Each file As FileInfo In directory.GetFiles
             'ファイルの適した収納先を取得する。
             'MyPictures については os より取得することで 日本語環境への配慮は行える。
             Dim savePath As DirectoryInfo = GetDocumentDirectory(file)
-            dic.Add(New FileInfo(Path.Combine(savePath.FullName, file.Name)))
+            documentFiles.Add(New FileInfo(Path.Combine(savePath.FullName, file.Name)))
         Next
 
         'Result.dat より 収納されていたファイルも処理する。
@@ -1188,11 +1188,11 @@ Public Class FileUtility
             'ファイルの適した収納先を取得する。
             'MyPictures については os より取得することで 日本語環境への配慮は行える。
             Dim savePath As DirectoryInfo = GetDocumentDirectory(file)
-            dic.Add(New FileInfo(Path.Combine(savePath.FullName, file.Name)))
+            documentFiles.Add(New FileInfo(Path.Combine(savePath.FullName, file.Name)))
         Next
 
         'ファイルをProjectフォルダ内へコピーする。
-        For Each file As FileInfo In dic
+        For Each file As FileInfo In documentFiles
             ' All copies finish before any delete. A copy that throws leaves every original in
             ' place.
             CopyToProjectFolder(file, project)
@@ -1203,11 +1203,11 @@ Public Class FileUtility
             ' The Try encloses the whole loop, so the first failed delete silently skips the rest.
             ' A path listed twice is deleted once, because the second object reads Exists after
             ' the first delete.
-            For Each pair As FileInfo In dic
-                If Not pair.Exists Then Continue For
+            For Each file As FileInfo In documentFiles
+                If Not file.Exists Then Continue For
                 'ReadOnly 属性 を解除する。
-                If pair.IsReadOnly Then pair.IsReadOnly = False
-                pair.Delete()
+                If file.IsReadOnly Then file.IsReadOnly = False
+                file.Delete()
             Next
         Catch ex As Exception
         End Try
@@ -1435,7 +1435,7 @@ Public Class FileUtility
     ''' <summary>
     ''' This deletes the live *.officeUI settings files, not the backup copies.
     ''' </summary>
-    Public Shared Sub DeleteBackupOfficeUiSettings()
+    Public Shared Sub DeleteOfficeUiSettings()
         For Each srcFile As FileInfo In GetOfficeUiSettingsDirectory().GetFiles("*" & OfficeUiExtension)
             srcFile.Delete()
         Next
@@ -1450,9 +1450,9 @@ Public Class FileUtility
         Dim baseDirectory As New DirectoryInfo(Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData))
 
         'Delete the existing xui file not restored in the home office directory.
-        DeleteBackupOfficeUiSettings()
-        For Each destFile As FileInfo In GetOfficeUiSettingsBackupDirectory.GetFiles("*" & OfficeUiExtension)
-            destFile.CopyTo(Path.Combine(GetOfficeUiSettingsDirectory.FullName, destFile.Name), True)
+        DeleteOfficeUiSettings()
+        For Each backupFile As FileInfo In GetOfficeUiSettingsBackupDirectory.GetFiles("*" & OfficeUiExtension)
+            backupFile.CopyTo(Path.Combine(GetOfficeUiSettingsDirectory.FullName, backupFile.Name), True)
         Next
     End Sub
 
@@ -1463,13 +1463,13 @@ Public Class FileUtility
     ''' <param name="to"></param>
     ''' <remarks></remarks>
     Public Shared Sub MoveResultData(ByVal from As DirectoryInfo, ByVal [to] As DirectoryInfo)
-        Dim backUpenabled As Boolean
+        Dim isResultFileToBinary As Boolean
         ' The resource must read exactly "True", case-sensitive. Any other value, including
         ' "true", also moves the per-result files.
-        backUpenabled = AssemblyUtility.GetResourceText(ResourceNames.IsResultFileToBinaly).Equals("True")
+        isResultFileToBinary = AssemblyUtility.GetResourceText(ResourceNames.IsResultFileToBinaly).Equals("True")
 
         'バイナリでファイル出力に切り替わった場合
-        If Not backUpenabled Then
+        If Not isResultFileToBinary Then
             'DocumentBody がテキストの場合、result.dat は保存されないため、
             'result.datを参照していたファイル群を移動先フォルダに移動する。
             For Each result As MosDataSet.TestResultRow In TestManager.Instance.DataSource.TestResult

@@ -145,7 +145,7 @@ Public Class TestManager
             ' clear the flag, so the next start backs them up again.
             If Not Me.CurrentTestContent.IsAlreadyBackupOfficeUiSettings Then
                 FileUtility.BackupOfficeUiSettings()
-                FileUtility.DeleteBackupOfficeUiSettings()
+                FileUtility.DeleteOfficeUiSettings()
                 Me.CurrentTestContent.IsAlreadyBackupOfficeUiSettings = True
             End If
 
@@ -1161,9 +1161,9 @@ Public Class TestManager
         If _hasDebugFile AndAlso _debugFilePath IsNot Nothing Then
             ' The debug file is renamed to the question file's name so the rest of the flow finds
             ' it as the question.
-            Dim chuckName = questionFile.Name
+            Dim questionFileName = questionFile.Name
             questionFile = FileUtility.CopyToMyDocument(_debugFilePath)
-            questionFile.MoveTo(Path.Combine(questionFile.DirectoryName, chuckName))
+            questionFile.MoveTo(Path.Combine(questionFile.DirectoryName, questionFileName))
         Else
             questionFile = FileUtility.CopyToMyDocument(questionFile)
         End If
