@@ -836,28 +836,28 @@ Partial Public Class Excel16Manager
 
     Protected Overrides Function IsAssociatedExtension(ByVal extension As String) As Boolean
 
-        Dim ex As String = FindAssociatedExecutableFile(extension)
-        If String.IsNullOrWhiteSpace(ex) Then
+        Dim associatedExecutableFile As String = FindAssociatedExecutableFile(extension)
+        If String.IsNullOrWhiteSpace(associatedExecutableFile) Then
             Return False
         End If
 
         ' The command line may quote a path that contains spaces. For example, "C:\Program
         ' Files\EXCEL.EXE" /dde splits into "C:\Program and Files\EXCEL.EXE", and the loop
         ' joins tokens until one ends with a quote.
-        Dim splitEx As String() = ex.Split(" "c)
-        If splitEx.Length < 1 Then
+        Dim split As String() = associatedExecutableFile.Split(" "c)
+        If split.Length < 1 Then
             Return False
         End If
 
         Dim index As Integer = 0
-        Dim path As String = splitEx(index)
+        Dim path As String = split(index)
         Do While path.StartsWith("""") AndAlso Not (path.Length > 1 AndAlso path.EndsWith(""""))
             index = index + 1
-            If splitEx.Length < index + 1 Then
+            If split.Length < index + 1 Then
                 Return False
             End If
             path &= Space(1)
-            path &= splitEx(index)
+            path &= split(index)
 
             If path.EndsWith("""") Then
                 Exit Do

@@ -12,7 +12,7 @@ Public Class FlatMenuControl
     ''' <summary>
     ''' Transparent lets the parent's background show through again.
     ''' </summary>
-    Private Sub PreviewButton_MouseLeave(sender As Object, e As EventArgs) Handles MyBase.MouseLeave, TextLabel.MouseLeave, DescriptionLabel.MouseLeave, IconPictureBox.MouseLeave
+    Private Sub Control_MouseLeave(sender As Object, e As EventArgs) Handles MyBase.MouseLeave, TextLabel.MouseLeave, DescriptionLabel.MouseLeave, IconPictureBox.MouseLeave
         MyBase.BackColor = Color.Transparent
     End Sub
 

@@ -408,7 +408,7 @@ Public Class MenuForm
 
     End Sub
 
-    Private delegatesByTaskButtonClickType As Dictionary(Of TaskButtonClickType, MarkResultForm.Tabs)
+    Private tabsByTaskButtonClickType As Dictionary(Of TaskButtonClickType, MarkResultForm.Tabs)
 
     ''' <summary>
     ''' タスクボタンがクリックされたときのイベントハンドラです。
@@ -418,10 +418,10 @@ Public Class MenuForm
     Private Sub MainTestResultDetailPanel_TaskButtonClicked(sender As Object, e As TaskButtonClickEventArgs) Handles MainTestResultDetailPanel.TaskButtonClicked
 
         ' The map is built once, on the first task-button click.
-        If Me.delegatesByTaskButtonClickType Is Nothing Then
-            Me.delegatesByTaskButtonClickType = New Dictionary(Of TaskButtonClickType, MarkResultForm.Tabs)
-            Me.delegatesByTaskButtonClickType.Add(TaskButtonClickType.ViewAnswer, MarkResultForm.Tabs.StanderdAnswer)
-            Me.delegatesByTaskButtonClickType.Add(TaskButtonClickType.ViewMovie, MarkResultForm.Tabs.StanderdAnswerMovie)
+        If Me.tabsByTaskButtonClickType Is Nothing Then
+            Me.tabsByTaskButtonClickType = New Dictionary(Of TaskButtonClickType, MarkResultForm.Tabs)
+            Me.tabsByTaskButtonClickType.Add(TaskButtonClickType.ViewAnswer, MarkResultForm.Tabs.StanderdAnswer)
+            Me.tabsByTaskButtonClickType.Add(TaskButtonClickType.ViewMovie, MarkResultForm.Tabs.StanderdAnswerMovie)
         End If
 
         Dim tasks = e.SelectedTasks

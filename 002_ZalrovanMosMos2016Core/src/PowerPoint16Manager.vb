@@ -644,26 +644,26 @@ Partial Public Class PowerPoint16Manager
 		' For example, "C:\Office Dir\POWERPNT.EXE" /s gives "C:\Office plus Dir\POWERPNT.EXE",
 		' hence C:\Office Dir\POWERPNT.EXE. An unquoted command uses the first token. A quote that
 		' never closes returns False.
-		Dim replaceFrom As Integer = 0
-		Dim replaceExePath = split(replaceFrom)
+		Dim index As Integer = 0
+		Dim exePath = split(index)
 		Do
-			If (replaceExePath.StartsWith("""") AndAlso Not (replaceExePath.Length > 1 AndAlso replaceExePath.EndsWith(""""))) Then
-				replaceFrom = replaceFrom + 1
-				If (split.Length < (replaceFrom + 1)) Then
+			If (exePath.StartsWith("""") AndAlso Not (exePath.Length > 1 AndAlso exePath.EndsWith(""""))) Then
+				index = index + 1
+				If (split.Length < (index + 1)) Then
 					Return False
 				End If
-				replaceExePath = replaceExePath & Space(1)
-				replaceExePath = replaceExePath & split(replaceFrom)
+				exePath = exePath & Space(1)
+				exePath = exePath & split(index)
 			Else
 				Exit Do
 			End If
-			If (replaceExePath.EndsWith("""")) Then
+			If (exePath.EndsWith("""")) Then
 				Exit Do
 			End If
 		Loop
-		replaceExePath = replaceExePath.Trim(""""c)
+		exePath = exePath.Trim(""""c)
 
-		Dim executableFile As New FileInfo(replaceExePath)
+		Dim executableFile As New FileInfo(exePath)
 		If (Not executableFile.Exists) Then
 			Return False
 		End If
@@ -845,8 +845,7 @@ Partial Public Class PowerPoint16Manager
 	''' <returns></returns>
 	''' <remarks></remarks>
 	Protected Overrides Function NewDefaultStatus() As AbstractStatus
-		Dim windowsState As New PowerPoint16Status(100, MsoTriState.msoTrue)
-		Return windowsState
+		Return New PowerPoint16Status(100, MsoTriState.msoTrue)
 	End Function
 
 	Public ReadOnly Property LastStatus() As PowerPoint16Status

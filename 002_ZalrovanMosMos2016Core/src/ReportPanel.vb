@@ -384,7 +384,7 @@ Public Class ReportPanel
     ''' <summary>
     ''' Handles Click despite its name.
     ''' </summary>
-    Private Sub ViewMovieImageButtonLabel_Load(sender As Object, e As EventArgs) Handles ViewMovieImageButtonLabel.Click
+    Private Sub ViewMovieImageButtonLabel_Click(sender As Object, e As EventArgs) Handles ViewMovieImageButtonLabel.Click
         Dim taskRow As MosDataSet.TaskRow = GetCheckedList().FirstOrDefault()
 
         If taskRow Is Nothing Then

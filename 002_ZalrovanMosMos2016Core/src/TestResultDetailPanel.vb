@@ -40,7 +40,7 @@ Public Class TestResultDetailPanel
     ''' <summary>
     ''' メインレポートの問題表示ボタンが押された場合に発生します。
     ''' </summary>
-    Private Sub MainReportPanel_QuestionButtonClickd(sender As Object, e As TaskButtonClickEventArgs) Handles MainReportPanel.TaskButtonClicked
+    Private Sub MainReportPanel_TaskButtonClicked(sender As Object, e As TaskButtonClickEventArgs) Handles MainReportPanel.TaskButtonClicked
         RaiseEvent TaskButtonClicked(Me, e)
     End Sub
 

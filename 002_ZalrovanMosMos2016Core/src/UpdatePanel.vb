@@ -81,11 +81,11 @@ Public Class UpdatePanel
     End Sub
 
     Private Sub Navigate(ByVal dataSource As MosDataSet,
-                         ByVal format As String,
+                         ByVal xslt As String,
                          ByVal output As FileInfo)
-        ' The format string is parsed as XML and applied to the data set to write the HTML file
-        ' that the browser then opens.
-        Using reader As XmlReader = XmlReader.Create(New StringReader(format))
+        ' The XSLT is parsed and applied to the data set to write the HTML file that the browser
+        ' then opens.
+        Using reader As XmlReader = XmlReader.Create(New StringReader(xslt))
             DataSetUtility.OutputHtmlFile(dataSource, reader, output)
         End Using
         Me.UpdateInfoWebBrowser.Navigate(output.FullName)

@@ -1194,15 +1194,15 @@ Public Class Word16Manager
 
         ' The static lists are built once and reused on later calls. Returns True as soon as
         ' the base overload reports a window for either class name.
-        Static ignoreUnderWindowClassNames As List(Of String) = _
+        Static dialogClassNames As List(Of String) = _
          New List(Of String)(New String() {"bosa_sdm_msword", "NUIDialog"})
 
-        Static ignoreTitles As List(Of String) = _
+        Static dialogTitles As List(Of String) = _
          New List(Of String)(New String() {"新しい行頭文字の定義", "検索と置換"})
 
-        For Each className As String In ignoreUnderWindowClassNames
+        For Each className As String In dialogClassNames
 
-            If HasNonModalWindow(className, ignoreTitles) Then
+            If HasNonModalWindow(className, dialogTitles) Then
                 Return True
             End If
 
