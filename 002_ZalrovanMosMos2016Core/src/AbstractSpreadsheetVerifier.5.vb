@@ -85,13 +85,13 @@ Partial Public MustInherit Class AbstractSpreadsheetVerifier
     ''' <summary>
     ''' ロックされたセル範囲が等しいかどうか
     ''' </summary>
-    ''' <param name="WorkSelectedRanges"></param>
-    ''' <param name="AnswerSelectedRanges"></param>
+    ''' <param name="workProtectedRanges"></param>
+    ''' <param name="answerProtectedRanges"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Protected Function IsSameProtectedRange(ByVal WorkSelectedRanges As DocumentFormat.OpenXml.Spreadsheet.ProtectedRanges, ByVal AnswerSelectedRanges As DocumentFormat.OpenXml.Spreadsheet.ProtectedRanges) As Boolean
-        Dim workProtectedRangeList As IEnumerable(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRange) = WorkSelectedRanges.Descendants(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRange)()
-        Dim answerProtectedRangeList As IEnumerable(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRange) = AnswerSelectedRanges.Descendants(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRange)()
+    Protected Function IsSameProtectedRange(ByVal workProtectedRanges As DocumentFormat.OpenXml.Spreadsheet.ProtectedRanges, ByVal answerProtectedRanges As DocumentFormat.OpenXml.Spreadsheet.ProtectedRanges) As Boolean
+        Dim workProtectedRangeList As IEnumerable(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRange) = workProtectedRanges.Descendants(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRange)()
+        Dim answerProtectedRangeList As IEnumerable(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRange) = answerProtectedRanges.Descendants(Of DocumentFormat.OpenXml.Spreadsheet.ProtectedRange)()
         ' Ranges are paired by position after the counts match. The same ranges listed in a
         ' different order therefore fail.
         If Not workProtectedRangeList.Count = answerProtectedRangeList.Count Then Return False

@@ -8,7 +8,7 @@ Public Class AttentionForm
         AttentionWebBrowser.Navigate(fullPath)
         AttentionWebBrowser.Refresh()
 
-        ' MEMO:（課題41）スクロールバーのチラつきの改善
+        ' MEMO:スクロールバーのチラつきの改善
         ' ⇒スクロールバーのチラつきの原因は、Navigate時にWebBrowserコントロールが、
         '   前回スクロールした位置をキープしていた為と判断。
         '   Navigate後にスクロール位置を一番上にする事でチラつきは解消した。

@@ -525,16 +525,16 @@ Public Class SpreadsheetDocument
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetValueses(ByVal sheetIndex As Integer) As List(Of DocumentFormat.OpenXml.Drawing.Charts.Values)
-        Dim axisDatas As New List(Of DocumentFormat.OpenXml.Drawing.Charts.Values)
+        Dim seriesValues As New List(Of DocumentFormat.OpenXml.Drawing.Charts.Values)
         Dim plotAreas As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Charts.PlotArea) = Me.GetPlotAreas(sheetIndex)
         If plotAreas Is Nothing OrElse plotAreas.Count = 0 Then Return Nothing
         For Each pa As DocumentFormat.OpenXml.Drawing.Charts.PlotArea In plotAreas
             ' Series values are nested like category data, hence Descendants.
             Dim datas As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Charts.Values) = pa.Descendants(Of DocumentFormat.OpenXml.Drawing.Charts.Values)()
             If datas Is Nothing OrElse datas.Count = 0 Then Continue For
-            axisDatas.AddRange(datas)
+            seriesValues.AddRange(datas)
         Next
-        Return axisDatas
+        Return seriesValues
     End Function
 
     ''' <summary>
@@ -563,7 +563,7 @@ Public Class SpreadsheetDocument
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetBarCharts(ByVal sheetIndex As Integer) As List(Of DocumentFormat.OpenXml.Drawing.Charts.BarChart)
-        Dim axisDatas As New List(Of DocumentFormat.OpenXml.Drawing.Charts.BarChart)
+        Dim barCharts As New List(Of DocumentFormat.OpenXml.Drawing.Charts.BarChart)
         Dim plotAreas As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Charts.PlotArea) = Me.GetPlotAreas(sheetIndex)
         If plotAreas Is Nothing OrElse plotAreas.Count = 0 Then Return Nothing
         For Each pa As DocumentFormat.OpenXml.Drawing.Charts.PlotArea In plotAreas
@@ -571,9 +571,9 @@ Public Class SpreadsheetDocument
             ' line parts of one chart therefore show up in separate lists.
             Dim datas As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Charts.BarChart) = pa.Elements(Of DocumentFormat.OpenXml.Drawing.Charts.BarChart)()
             If datas Is Nothing OrElse datas.Count = 0 Then Continue For
-            axisDatas.AddRange(datas)
+            barCharts.AddRange(datas)
         Next
-        Return axisDatas
+        Return barCharts
     End Function
 
     ''' <summary>
@@ -583,15 +583,15 @@ Public Class SpreadsheetDocument
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetLineCharts(ByVal sheetIndex As Integer) As List(Of DocumentFormat.OpenXml.Drawing.Charts.LineChart)
-        Dim axisDatas As New List(Of DocumentFormat.OpenXml.Drawing.Charts.LineChart)
+        Dim lineCharts As New List(Of DocumentFormat.OpenXml.Drawing.Charts.LineChart)
         Dim plotAreas As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Charts.PlotArea) = Me.GetPlotAreas(sheetIndex)
         If plotAreas Is Nothing OrElse plotAreas.Count = 0 Then Return Nothing
         For Each pa As DocumentFormat.OpenXml.Drawing.Charts.PlotArea In plotAreas
             Dim datas As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Charts.LineChart) = pa.Elements(Of DocumentFormat.OpenXml.Drawing.Charts.LineChart)()
             If datas Is Nothing OrElse datas.Count = 0 Then Continue For
-            axisDatas.AddRange(datas)
+            lineCharts.AddRange(datas)
         Next
-        Return axisDatas
+        Return lineCharts
     End Function
 
     ''' <summary>
@@ -601,15 +601,15 @@ Public Class SpreadsheetDocument
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetAreaCharts(ByVal sheetIndex As Integer) As List(Of DocumentFormat.OpenXml.Drawing.Charts.AreaChart)
-        Dim axises As New List(Of DocumentFormat.OpenXml.Drawing.Charts.AreaChart)
+        Dim areaCharts As New List(Of DocumentFormat.OpenXml.Drawing.Charts.AreaChart)
         Dim plotAreas As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Charts.PlotArea) = Me.GetPlotAreas(sheetIndex)
         If plotAreas Is Nothing OrElse plotAreas.Count = 0 Then Return Nothing
         For Each pa As DocumentFormat.OpenXml.Drawing.Charts.PlotArea In plotAreas
             Dim datas As IEnumerable(Of DocumentFormat.OpenXml.Drawing.Charts.AreaChart) = pa.Elements(Of DocumentFormat.OpenXml.Drawing.Charts.AreaChart)()
             If datas Is Nothing OrElse datas.Count = 0 Then Continue For
-            axises.AddRange(datas)
+            areaCharts.AddRange(datas)
         Next
-        Return axises
+        Return areaCharts
     End Function
 
     ''' <summary>
@@ -1083,12 +1083,7 @@ Public Class SpreadsheetDocument
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetCellProtection(ByVal sheetIndex As Integer, ByVal row As Integer, ByVal column As Integer) As Protection
-        '列参照からセル スタイルのインデックスを取得する方法
-        '  ⇒2010/11/02
-        'コンテンツ正式公開版にて廃止
-        '  ⇒2011/02/10
         '適用を考慮する対象の Protection を返す
-        '  ⇒2011/09/28
         Dim cf As CellFormat = Me.GetCellFormat(sheetIndex, row, column)
         If cf Is Nothing Then Return Nothing
 
@@ -1242,9 +1237,7 @@ Public Class SpreadsheetDocument
                 ' so the cell counts as standard.
                 If r Is Nothing Then Return True
                 If r.StyleIndex Is Nothing OrElse (Not r.StyleIndex.HasValue) Then Return True
-                '@ BUG #78:日付のセルなのに採点図で赤くならない
-                '　⇒ 表示形式が設定されている場合、標準書式ではない
-                '@ 修正日 : 2010/09/17
+                '表示形式が設定されている場合、標準書式ではない
                 Dim cf As CellFormat = Me.StyleSheet.CellFormats.Descendants(Of CellFormat).ElementAt(r.StyleIndex.Value)
                 ' GetNumberingFormat finds only custom formats listed in numFmts. Built-in
                 ' formats such as id 14 have no entry there, so the id is also compared with
@@ -1260,9 +1253,7 @@ Public Class SpreadsheetDocument
                 ' cs is reused for the name test at the end of the method.
                 cs = Me.GetCellStyle(c.Style.Value)
 
-                '@ BUG #78:日付のセルなのに採点図で赤くならない
-                '　⇒ 表示形式が設定されている場合、標準書式ではない
-                '@ 修正日 : 2010/09/17
+                '表示形式が設定されている場合、標準書式ではない
                 Dim cf As CellFormat = Me.StyleSheet.CellFormats.Descendants(Of CellFormat).ElementAt(c.Style.Value)
                 ' Same number format test as for rows, this time with the column's format.
                 Dim nf As NumberingFormat = Me.GetNumberingFormat(cf)
@@ -1275,8 +1266,8 @@ Public Class SpreadsheetDocument
         ' style. When there is no cell element, xf is Nothing and this test is skipped.
         Dim xf As CellFormat = Me.GetCellFormat(sheetIndex, row, columnIndex)
         If xf IsNot Nothing Then
-            Dim cf As NumberingFormat = Me.GetNumberingFormat(xf)
-            If cf IsNot Nothing Then Return False
+            Dim nf As NumberingFormat = Me.GetNumberingFormat(xf)
+            If nf IsNot Nothing Then Return False
             If xf.NumberFormatId.Value <> 0 Then Return False
         End If
 
@@ -2209,17 +2200,17 @@ Public Class SpreadsheetDocument
         ' Whole-column ranges such as A:C have no row digits, so only the columns are tested.
         ' Whole-row ranges such as 2:5 test only the rows. Example: B2 in A1:B5 gives x = 2
         ' and y = 2, inside both bounds.
-        Dim isRange1 As Boolean = (Not String.IsNullOrEmpty(col0))
-        Dim isRange2 As Boolean = (Not String.IsNullOrEmpty(row0))
+        Dim hasColumns As Boolean = (Not String.IsNullOrEmpty(col0))
+        Dim hasRows As Boolean = (Not String.IsNullOrEmpty(row0))
 
-        If isRange2 Then
+        If hasRows Then
             Dim r0 As Integer = CInt(row0)
             Dim r1 As Integer = CInt(row1)
             If y < r0 Then Return False
             If y > r1 Then Return False
         End If
 
-        If isRange1 Then
+        If hasColumns Then
             Dim c0 As Integer = CInt(GetColumnNumberFromLetter(col0))
             Dim c1 As Integer = CInt(GetColumnNumberFromLetter(col1))
             If x < c0 Then Return False

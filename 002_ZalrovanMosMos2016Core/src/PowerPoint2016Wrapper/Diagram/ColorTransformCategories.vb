@@ -12,8 +12,8 @@ Public Class ColorTransformCategories
 
     Public Sub New(document As PresentationDocument, source As DocumentFormat.OpenXml.Drawing.Diagrams.ColorTransformCategories)
         MyBase.New(document, source)
-        For Each point In source.Elements(Of DocumentFormat.OpenXml.Drawing.Diagrams.ColorTransformCategory)()
-            Me.Add(New ColorTransformCategory(document, point))
+        For Each category In source.Elements(Of DocumentFormat.OpenXml.Drawing.Diagrams.ColorTransformCategory)()
+            Me.Add(New ColorTransformCategory(document, category))
         Next
     End Sub
 End Class

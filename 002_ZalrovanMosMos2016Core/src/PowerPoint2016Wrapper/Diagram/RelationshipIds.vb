@@ -37,12 +37,12 @@ Public Class RelationshipIds
         ' is of another type.
         Dim colorsPart = GetPart(Of DiagramColorsPart)(slide, colorsRelId)
         Dim dataPart = GetPart(Of DiagramDataPart)(slide, dataRelId)
-        Dim layoutDefinition = GetPart(Of DiagramLayoutDefinitionPart)(slide, layoutRelId)
+        Dim layoutPart = GetPart(Of DiagramLayoutDefinitionPart)(slide, layoutRelId)
         Dim stylePart = GetPart(Of DiagramStylePart)(slide, styleRelId)
 
         _colorsDefinition = New ColorsDefinition(document, colorsPart.ColorsDefinition)
         _dataModel = New DataModelRoot(document, dataPart.DataModelRoot)
-        _layoutDefinition = New LayoutDefinition(document, layoutDefinition.LayoutDefinition)
+        _layoutDefinition = New LayoutDefinition(document, layoutPart.LayoutDefinition)
         _styleDefinition = New StyleDefinition(document, stylePart.StyleDefinition)
 
         ' Example: a layout part at /ppt/diagrams/layout3.xml gives 3, so the drawing sought is

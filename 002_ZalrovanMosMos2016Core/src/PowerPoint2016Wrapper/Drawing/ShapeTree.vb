@@ -1,14 +1,14 @@
 Imports DocumentFormat.OpenXml.Packaging
-Imports PowerPoint = DocumentFormat.OpenXml.Office.Drawing
+Imports Dsp = DocumentFormat.OpenXml.Office.Drawing
 
 Namespace PowerPoint2016Wrapper.Drawing
     ''' <summary>
     ''' Only direct children of the Shape type are wrapped. Other elements in the tree are skipped.
     ''' </summary>
     Public Class ShapeTree
-        Inherits Wrapper(Of PowerPoint.ShapeTree)
+        Inherits Wrapper(Of Dsp.ShapeTree)
 
-        Public Sub New(ByVal document As PresentationDocument, source As PowerPoint.ShapeTree)
+        Public Sub New(ByVal document As PresentationDocument, source As Dsp.ShapeTree)
             MyBase.New(document, source)
 
             Initialize(Source)
@@ -25,10 +25,10 @@ Namespace PowerPoint2016Wrapper.Drawing
             End Get
         End Property
 
-        Private Sub Initialize(source As PowerPoint.ShapeTree)
+        Private Sub Initialize(source As Dsp.ShapeTree)
             Dim shapeList = New List(Of OpenXml.Office.Drawing.Shape)
 
-            For Each x In source.Elements(Of PowerPoint.Shape)
+            For Each x In source.Elements(Of Dsp.Shape)
                 shapeList.Add(New OpenXml.Office.Drawing.Shape(Document, x))
             Next
 

@@ -37,8 +37,8 @@ Namespace PowerPoint2016Wrapper.Drawing
                 If _tableCells Is Nothing Then
                     _tableCells = New List(Of TableCell)
 
-                    For Each [property] In Source.Elements(Of DocumentFormat.OpenXml.Drawing.TableCell)()
-                        _tableCells.Add(New TableCell(Document, [property]))
+                    For Each cell In Source.Elements(Of DocumentFormat.OpenXml.Drawing.TableCell)()
+                        _tableCells.Add(New TableCell(Document, cell))
                     Next
                 End If
 

@@ -34,11 +34,11 @@ Namespace PowerPoint2016Wrapper.Presentation
       End Sub
 
       Public Function Compare(ByVal x As Slide, ByVal y As Slide) As System.Int32 Implements System.Collections.Generic.IComparer(Of Slide).Compare
-        Dim relIdX As String = x.Source.SlidePart.Uri.ToString()
-        Dim relIdY As String = y.Source.SlidePart.Uri.ToString()
+        Dim uriX As String = x.Source.SlidePart.Uri.ToString()
+        Dim uriY As String = y.Source.SlidePart.Uri.ToString()
 
-        Dim idX As UInteger = _document.Presentation.SlideIdList(relIdX)
-        Dim idY As UInteger = _document.Presentation.SlideIdList(relIdY)
+        Dim idX As UInteger = _document.Presentation.SlideIdList(uriX)
+        Dim idY As UInteger = _document.Presentation.SlideIdList(uriY)
 
         ' The position decides the order, not the id. With Values 256, 259, 257, the slide with id
         ' 259 sorts second even though 257 is smaller.

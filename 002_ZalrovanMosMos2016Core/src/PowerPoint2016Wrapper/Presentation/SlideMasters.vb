@@ -56,10 +56,10 @@ Namespace PowerPoint2016Wrapper.Presentation
             ''' index 0 gives nix = 1, niy = 0, so x sorts after y.
             ''' </summary>
             Public Function Compare(x As SlideMaster, y As SlideMaster) As Integer Implements IComparer(Of SlideMaster).Compare
-                Dim idx As String = x.Source.SlideMasterPart.Uri.ToString
-                Dim idy As String = y.Source.SlideMasterPart.Uri.ToString
-                Dim nx As UInteger = _document.Presentation.SlideMasterIdList(idx)
-                Dim ny As UInteger = _document.Presentation.SlideMasterIdList(idy)
+                Dim uriX As String = x.Source.SlideMasterPart.Uri.ToString
+                Dim uriY As String = y.Source.SlideMasterPart.Uri.ToString
+                Dim nx As UInteger = _document.Presentation.SlideMasterIdList(uriX)
+                Dim ny As UInteger = _document.Presentation.SlideMasterIdList(uriY)
                 Dim nix As Integer = _document.Presentation.SlideMasterIdList.Values.IndexOf(nx)
                 Dim niy As Integer = _document.Presentation.SlideMasterIdList.Values.IndexOf(ny)
                 Return nix.CompareTo(niy)
