@@ -249,7 +249,7 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
             Dim answerTitle As String = answerSlide.SlideTitle
             ' An untitled slide matches only an untitled slide at the same position. Titles
             ' are compared ordinally, so case and whitespace count.
-            If CBool(workTitle Is Nothing) Xor CBool(answerTitle Is Nothing) Then
+            If (workTitle Is Nothing) Xor (answerTitle Is Nothing) Then
                 Return False
             End If
             If workTitle IsNot Nothing AndAlso answerTitle IsNot Nothing Then
@@ -279,7 +279,7 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
             Dim workSlide As pptspr.Slide = workSlides.GetBySlideTitle(title)
             Dim answerSlide As pptspr.Slide = answerSlides.GetBySlideTitle(title)
 
-            If CBool(workSlide Is Nothing) Xor CBool(answerSlide Is Nothing) Then
+            If (workSlide Is Nothing) Xor (answerSlide Is Nothing) Then
                 Return False
             End If
             If workSlide Is Nothing AndAlso answerSlide Is Nothing Then
@@ -377,7 +377,7 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
         Dim workTableStyle As pptdrw.TableStyleEntry = workTable.TableProperties.TableStyle
         Dim answerTableStyle As pptdrw.TableStyleEntry = answerTable.TableProperties.TableStyle
 
-        If CBool(workTableStyle Is Nothing) Xor CBool(answerTableStyle Is Nothing) Then
+        If (workTableStyle Is Nothing) Xor (answerTableStyle Is Nothing) Then
             Return False
         End If
         ' Neither table naming a style counts as the same style.
@@ -481,7 +481,7 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
     ''' <returns></returns>
     ''' <remarks></remarks>
     Protected Function IsSameTableColumnWidth(ByVal workTable As A.Table, ByVal answerTable As A.Table, Optional ByVal permissibleRange As Integer = 500) As Boolean
-        If CBool(workTable.TableGrid Is Nothing) Xor CBool(answerTable.TableGrid Is Nothing) Then Return False
+        If (workTable.TableGrid Is Nothing) Xor (answerTable.TableGrid Is Nothing) Then Return False
         ' Tables with no grid on either side pass without any width check.
         If workTable.TableGrid Is Nothing AndAlso answerTable.TableGrid Is Nothing Then Return True
 
@@ -548,7 +548,7 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
     ''' <returns></returns>
     ''' <remarks></remarks>
     Protected Function IsSamePropertySet(ByVal workPropertySet As pptdgm.PropertySet, ByVal answerPropertySet As pptdgm.PropertySet) As Boolean
-        If CBool(workPropertySet Is Nothing) Xor CBool(answerPropertySet Is Nothing) Then Return False
+        If (workPropertySet Is Nothing) Xor (answerPropertySet Is Nothing) Then Return False
         ' Two slides without a diagram property set count as matching.
         If workPropertySet Is Nothing AndAlso answerPropertySet Is Nothing Then Return True
 
@@ -578,7 +578,7 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
     Protected Function IsSameSection(ByVal workPresentationExtension As P.PresentationExtension, ByVal answerPresentationExtension As P.PresentationExtension, ByVal sectionName As String) As Boolean
         Dim workSectionList As P2010.SectionList = workPresentationExtension.Elements(Of P2010.SectionList).FirstOrDefault
         Dim answerSectionList As P2010.SectionList = answerPresentationExtension.Elements(Of P2010.SectionList).FirstOrDefault
-        If CBool(workSectionList Is Nothing) Xor CBool(answerSectionList Is Nothing) Then
+        If (workSectionList Is Nothing) Xor (answerSectionList Is Nothing) Then
             Return False
         End If
         ' When neither file has sections, the result is True whatever sectionName is.
@@ -613,7 +613,7 @@ Public MustInherit Class AbstractPresentationDocumentVerifier
         'セクションの順番が異なればfalseを返す
         Dim workSectionList As P2010.SectionList = workPresentationExtension.Elements(Of P2010.SectionList).FirstOrDefault
         Dim answerSectionList As P2010.SectionList = answerPresentationExtension.Elements(Of P2010.SectionList).FirstOrDefault
-        If CBool(workSectionList Is Nothing) Xor CBool(answerSectionList Is Nothing) Then
+        If (workSectionList Is Nothing) Xor (answerSectionList Is Nothing) Then
             Return False
         End If
         ' No section list on either side passes.

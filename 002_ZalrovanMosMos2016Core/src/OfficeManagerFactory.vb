@@ -182,9 +182,8 @@ Public Class OfficeManagerFactory
 
     Public Shared Function IsAlreadyRunOfficeApplication(processName As String) As Boolean
         Dim prclist() As Process = Process.GetProcessesByName(processName)
-        ' True when at least one process with this name exists; the trailing "AndAlso True Or
-        ' False" leaves the result equal to the length check.
-        Return 0 < prclist.Length AndAlso True Or False
+        ' True when at least one process with this name exists.
+        Return 0 < prclist.Length
     End Function
 
 #End Region

@@ -15,7 +15,7 @@ Public Class PracticePanel
             Me._Section = sectionRow
             Me.Image = My.Resources.Resources.WorkItemGroup_24x
             Anchor = (AnchorStyles.Bottom Or AnchorStyles.Left)
-            ForeColor = Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer))
+            ForeColor = Color.FromArgb(64, 64, 64)
             Location = New System.Drawing.Point(361, 3)
             Name = String.Format(NameFormat, sectionRow.Number)
             Size = New System.Drawing.Size(90, 41)
@@ -110,8 +110,8 @@ Public Class PracticePanel
 
     Private Function NewSectionLabel() As Label
         Return New Label() With {
-             .Anchor = CType(((AnchorStyles.Top Or AnchorStyles.Bottom) Or AnchorStyles.Left), AnchorStyles),
-             .ForeColor = Color.FromArgb(CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer), CType(CType(64, Byte), Integer)),
+             .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left,
+             .ForeColor = Color.FromArgb(64, 64, 64),
              .Location = New Point(3, 0),
              .Name = "SectionLabel",
              .Size = New Size(92, 40),

@@ -95,7 +95,7 @@ Public Class Shell32APIUtility
         ' The flags are separate bits, so adding equals Or: small gives &H101 and large gives
         ' &H100.
         Dim hr As Integer = Shell32APIUtility.SHGetStockIconInfo(SIID_SHIELD, _
-                                                         CUInt(SHGSI_ICON + If(smallSize, SHGSI_SMALLICON, SHGSI_LARGEICON)), _
+                                                         SHGSI_ICON + If(smallSize, SHGSI_SMALLICON, SHGSI_LARGEICON), _
                                                          sii)
 
         If hr <> 0 Then

@@ -343,7 +343,7 @@ Public Class SpreadsheetDocument
         If part Is Nothing Then Return Nothing
         If part.SlicersParts Is Nothing Then Return Nothing
         ' Only the first slicers part of the sheet is read.
-        Return DirectCast(part.SlicersParts, IEnumerable(Of SlicersPart)).ElementAtOrDefault(0)
+        Return part.SlicersParts.ElementAtOrDefault(0)
     End Function
 
     ''' <summary>
@@ -353,9 +353,7 @@ Public Class SpreadsheetDocument
     ''' <remarks></remarks>
     Public Function GetSlicerCacheParts() As IEnumerable(Of SlicerCachePart)
         Dim wbPart As WorkbookPart = Document.WorkbookPart
-        Dim part As IEnumerable(Of SlicerCachePart) = wbPart.SlicerCacheParts
-        If part Is Nothing Then Return Nothing
-        Return part
+        Return wbPart.SlicerCacheParts
     End Function
 
     ''' <summary>
@@ -1720,7 +1718,7 @@ Public Class SpreadsheetDocument
     Public Function GetFont(ByVal xf As CellFormat) As Font
         If xf Is Nothing Then Return Nothing
         If xf.FontId Is Nothing Then Return Nothing
-        Return Me.GetFont(CUInt(xf.FontId.Value))
+        Return Me.GetFont(xf.FontId.Value)
     End Function
 
     ''' <summary>
@@ -2211,8 +2209,8 @@ Public Class SpreadsheetDocument
         End If
 
         If hasColumns Then
-            Dim c0 As Integer = CInt(GetColumnNumberFromLetter(col0))
-            Dim c1 As Integer = CInt(GetColumnNumberFromLetter(col1))
+            Dim c0 As Integer = GetColumnNumberFromLetter(col0)
+            Dim c1 As Integer = GetColumnNumberFromLetter(col1)
             If x < c0 Then Return False
             If x > c1 Then Return False
         End If

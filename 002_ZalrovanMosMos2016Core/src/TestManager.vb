@@ -1634,7 +1634,7 @@ Public Class TestManager
     Private Sub InitializeStartup_RealMode(tasks As List(Of MosDataSet.TaskRow))
         If 0 < tasks.Count Then
             For Each task In tasks
-                InitializeStartup(task, CBool(tasks.IndexOf(task) = 0))
+                InitializeStartup(task, tasks.IndexOf(task) = 0)
             Next
         End If
     End Sub

@@ -184,7 +184,7 @@ Public Class User32APIUtility
         sii.cbSize = CUInt(System.Runtime.InteropServices.Marshal.SizeOf(GetType(SHSTOCKICONINFO)))
 
         Dim hr As Integer = SHGetStockIconInfo(SIID_SHIELD, _
-                                                         CUInt(SHGSI_ICON + If(smallSize, SHGSI_SMALLICON, SHGSI_LARGEICON)), _
+                                                         SHGSI_ICON + If(smallSize, SHGSI_SMALLICON, SHGSI_LARGEICON), _
                                                          sii)
 
         If hr <> 0 Then

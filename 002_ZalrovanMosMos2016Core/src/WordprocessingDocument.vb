@@ -284,7 +284,7 @@ Partial Public Class WordprocessingDocument
         Return s
     End Function
     Function GetStyleByText(targetText As String, Optional isTextOnly As Boolean = False) As Style
-        Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = CType(Document.MainDocumentPart.StyleDefinitionsPart, StylesPart).Styles
+        Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = Document.MainDocumentPart.StyleDefinitionsPart.Styles
         If styles Is Nothing Then Return Nothing
         Dim paragraph As Paragraph = GetParagraph(targetText, False, isTextOnly)
         If paragraph Is Nothing Then Return Nothing
@@ -296,7 +296,7 @@ Partial Public Class WordprocessingDocument
         Return s
     End Function
     Function GetStyleByParagraph(paragraph As Paragraph) As Style
-        Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = CType(Document.MainDocumentPart.StyleDefinitionsPart, StylesPart).Styles
+        Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = Document.MainDocumentPart.StyleDefinitionsPart.Styles
         If styles Is Nothing Then Return Nothing
         Dim pProp As ParagraphProperties = paragraph.ParagraphProperties
         If pProp Is Nothing Then Return Nothing
@@ -306,7 +306,7 @@ Partial Public Class WordprocessingDocument
         Return s
     End Function
     Function GetStyleBySdtContent(sdtContent As SdtContentBlock) As Style
-        Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = CType(Document.MainDocumentPart.StyleDefinitionsPart, StylesPart).Styles
+        Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = Document.MainDocumentPart.StyleDefinitionsPart.Styles
         If styles Is Nothing Then Return Nothing
         ' The first w:rPr anywhere in the block decides, so later runs with other styles are
         ' ignored.
@@ -319,7 +319,7 @@ Partial Public Class WordprocessingDocument
     End Function
     Function GetStyleByRun(run As Run) As Style
         If run Is Nothing Then Return Nothing
-        Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = CType(Document.MainDocumentPart.StyleDefinitionsPart, StylesPart).Styles
+        Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = Document.MainDocumentPart.StyleDefinitionsPart.Styles
         If styles Is Nothing Then Return Nothing
         Dim runProp As RunProperties = run.RunProperties
         If runProp Is Nothing Then Return Nothing
@@ -374,8 +374,8 @@ Partial Public Class WordprocessingDocument
         ' Reads the document-wide default from w:docDefaults/w:pPrDefault/w:pPr and returns
         ' Nothing when that w:pPr is absent. The styles part, docDefaults and pPrDefault must
         ' all exist, or this throws.
-        If CType(StyleDefinitionsPart, StylesPart).Styles.DocDefaults.ParagraphPropertiesDefault.ParagraphPropertiesBaseStyle Is Nothing Then Return Nothing
-        Return CType(StyleDefinitionsPart, StylesPart).Styles.DocDefaults.ParagraphPropertiesDefault.ParagraphPropertiesBaseStyle.SpacingBetweenLines
+        If StyleDefinitionsPart.Styles.DocDefaults.ParagraphPropertiesDefault.ParagraphPropertiesBaseStyle Is Nothing Then Return Nothing
+        Return StyleDefinitionsPart.Styles.DocDefaults.ParagraphPropertiesDefault.ParagraphPropertiesBaseStyle.SpacingBetweenLines
     End Function
     ''' <summary>
     ''' Returns only spacing defined on the style itself; values inherited through w:basedOn or

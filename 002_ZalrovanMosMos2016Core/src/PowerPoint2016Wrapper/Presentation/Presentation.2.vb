@@ -588,7 +588,7 @@ Namespace PowerPoint2016Wrapper.Presentation
       Get
         ' An absent speed is reported as Medium, which cannot be told apart from an explicit
         ' Medium.
-        Return If(Source.Speed Is Nothing, CType(SP.TransitionSpeedValues.Medium, SP.TransitionSpeedValues), Source.Speed.Value)
+        Return If(Source.Speed Is Nothing, SP.TransitionSpeedValues.Medium, Source.Speed.Value)
       End Get
     End Property
 

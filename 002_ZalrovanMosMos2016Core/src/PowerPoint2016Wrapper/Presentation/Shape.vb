@@ -172,7 +172,7 @@ Namespace PowerPoint2016Wrapper.Presentation
                 ' All runs within the shape element are collected, in
                 ' document order. Each entry holds one run's inner text.
                 For Each run In Source.Descendants(Of DocumentFormat.OpenXml.Drawing.Run)()
-                    res.Add(CType(run, DocumentFormat.OpenXml.Drawing.Run).InnerText)
+                    res.Add(run.InnerText)
                 Next
                 Return res
             End Get
