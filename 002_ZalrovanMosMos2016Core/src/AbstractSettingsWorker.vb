@@ -28,9 +28,7 @@ Public MustInherit Class AbstractSettingsWorker
         Dim typeName As String = Me.GetType().ToString()
         Dim name As String = New List(Of String)(typeName.Split("."c)).Last()
 
-        Dim backupDir As DirectoryInfo = New DirectoryInfo(Path.Combine(FileUtility.BackupPath.FullName, name))
-
-        Return backupDir
+        Return New DirectoryInfo(Path.Combine(FileUtility.BackupPath.FullName, name))
     End Function
 
     ''' <summary>
@@ -44,9 +42,7 @@ Public MustInherit Class AbstractSettingsWorker
         ' The work folder is a sibling with a "_work" suffix, for example
         ' PowerPointSettingsWorker_work.
         name += "_work"
-        Dim backupDir As DirectoryInfo = New DirectoryInfo(Path.Combine(FileUtility.BackupPath.FullName, name))
-
-        Return backupDir
+        Return New DirectoryInfo(Path.Combine(FileUtility.BackupPath.FullName, name))
     End Function
 
     ''' <summary>

@@ -1281,9 +1281,7 @@ Public Class FileUtility
 
         ' The test number is padded to two digits, so test 3 gives "03". The second argument is
         ' always "01".
-        Dim fileName As String = String.Format(format, testIndex.ToString("00"), "01")
-
-        Return fileName
+        Return String.Format(format, testIndex.ToString("00"), "01")
     End Function
 
     ''' <summary>

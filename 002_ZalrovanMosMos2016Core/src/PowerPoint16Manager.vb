@@ -889,8 +889,7 @@ Partial Public Class PowerPoint16Manager
 				End While
 			End Using
 
-			Dim newMediaFileInfo As FileInfo = New FileInfo(mediaFilePath)
-			Return newMediaFileInfo
+			Return New FileInfo(mediaFilePath)
 		End Using
 	End Function
 

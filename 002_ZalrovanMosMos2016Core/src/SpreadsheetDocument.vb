@@ -255,8 +255,7 @@ Public Class SpreadsheetDocument
         If sh Is Nothing Then Return Nothing
         ' The implicit conversion throws if the relationship points to a chart sheet part.
         ' sheetIndex must therefore name a worksheet; GetOpenXmlPart returns either kind.
-        Dim part As WorksheetPart = wbPart.GetPartById(sh.Id)
-        Return part
+        Return wbPart.GetPartById(sh.Id)
     End Function
 
 #End Region 'ブック
@@ -1778,8 +1777,7 @@ Public Class SpreadsheetDocument
         Dim part As WorksheetPart = Me.GetWorkSheetPart(sheetIndex)
         If part Is Nothing Then Return Nothing
         ' Exact match on the merged range text, for example A1:C1.
-        Dim m As MergeCell = part.Worksheet.Descendants(Of MergeCell).Where(Function(c) c.Reference = ref).FirstOrDefault
-        Return m
+        Return part.Worksheet.Descendants(Of MergeCell).Where(Function(c) c.Reference = ref).FirstOrDefault
     End Function
 #End Region
 

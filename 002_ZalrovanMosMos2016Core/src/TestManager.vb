@@ -458,16 +458,13 @@ Public Class TestManager
     End Sub
 
     Private Function GetSettingsWorkerAllName() As String
-        Dim result = "SettingsWorkerAll"
-
-        Return result
+        Return "SettingsWorkerAll"
     End Function
 
     Private Function GetSettingsWorkerName(testRow As MosDataSet.TestRow) As String
         Dim testNumber As Integer = testRow.Number
         ' The test-wide worker name; for example, test 2 gives "SettingsWorker2".
-        Dim result = $"SettingsWorker{testNumber.ToString()}"
-        Return result
+        Return $"SettingsWorker{testNumber.ToString()}"
     End Function
 
     Private Function GetSettingsWorkerName(task As MosDataSet.TaskRow) As String
@@ -476,8 +473,7 @@ Public Class TestManager
         Dim number As Integer = task.Number
         ' For example, test 2, project 3, task 5 gives "SettingsWorker2_3_5". A missing worker
         ' comes back as Nothing and that step is skipped.
-        Dim result = $"SettingsWorker{testNumber.ToString()}_{projectNumber.ToString()}_{number.ToString()}"
-        Return result
+        Return $"SettingsWorker{testNumber.ToString()}_{projectNumber.ToString()}_{number.ToString()}"
     End Function
 
     Private Sub InitializeStartup(task As MosDataSet.TaskRow, withAll As Boolean)
@@ -526,16 +522,12 @@ Public Class TestManager
     End Sub
 
     Private Function GetStartupWorkerAllName() As String
-        Dim result = "StartupWorkerAll"
-
-        Return result
+        Return "StartupWorkerAll"
     End Function
 
     Private Function GetStartupWorkerName(testRow As MosDataSet.TestRow) As String
         Dim testNumber As Integer = testRow.Number
-        Dim result = $"StartupWorker{testNumber.ToString()}"
-
-        Return result
+        Return $"StartupWorker{testNumber.ToString()}"
     End Function
 
     Private Function GetStartupWorkerName(task As MosDataSet.TaskRow) As String
@@ -543,9 +535,7 @@ Public Class TestManager
         Dim number As Integer = task.Number
         ' Startup names leave out the project and pad the task number to two digits: test 2, task
         ' 5 gives "StartupWorker2_05".
-        Dim result = $"StartupWorker{testNumber.ToString()}_{number.ToString("00")}"
-
-        Return result
+        Return $"StartupWorker{testNumber.ToString()}_{number.ToString("00")}"
     End Function
 
     Friend Sub OutputAnswerMethodHtml(tasks As MosDataSet.TaskRow)

@@ -292,8 +292,7 @@ Partial Public Class WordprocessingDocument
         If pProp Is Nothing Then Return Nothing
         Dim styleId As ParagraphStyleId = pProp.ParagraphStyleId
         If styleId Is Nothing Then Return Nothing
-        Dim s As Style = styles.Descendants(Of Style)().Where(Function(c) c.StyleId.Value = styleId.Val.Value).FirstOrDefault()
-        Return s
+        Return styles.Descendants(Of Style)().Where(Function(c) c.StyleId.Value = styleId.Val.Value).FirstOrDefault()
     End Function
     Function GetStyleByParagraph(paragraph As Paragraph) As Style
         Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = Document.MainDocumentPart.StyleDefinitionsPart.Styles
@@ -302,8 +301,7 @@ Partial Public Class WordprocessingDocument
         If pProp Is Nothing Then Return Nothing
         Dim styleId As ParagraphStyleId = pProp.ParagraphStyleId
         If styleId Is Nothing Then Return Nothing
-        Dim s As Style = styles.Descendants(Of Style)().Where(Function(c) c.StyleId.Value = styleId.Val.Value).FirstOrDefault()
-        Return s
+        Return styles.Descendants(Of Style)().Where(Function(c) c.StyleId.Value = styleId.Val.Value).FirstOrDefault()
     End Function
     Function GetStyleBySdtContent(sdtContent As SdtContentBlock) As Style
         Dim styles As DocumentFormat.OpenXml.Wordprocessing.Styles = Document.MainDocumentPart.StyleDefinitionsPart.Styles
@@ -314,8 +312,7 @@ Partial Public Class WordprocessingDocument
         If runProp Is Nothing Then Return Nothing
         Dim runStyle As RunStyle = runProp.RunStyle
         If runStyle Is Nothing Then Return Nothing
-        Dim s As Style = styles.Descendants(Of Style)().Where(Function(c) c.StyleId.Value = runStyle.Val.Value).FirstOrDefault()
-        Return s
+        Return styles.Descendants(Of Style)().Where(Function(c) c.StyleId.Value = runStyle.Val.Value).FirstOrDefault()
     End Function
     Function GetStyleByRun(run As Run) As Style
         If run Is Nothing Then Return Nothing
@@ -325,8 +322,7 @@ Partial Public Class WordprocessingDocument
         If runProp Is Nothing Then Return Nothing
         Dim runStyle As RunStyle = runProp.RunStyle
         If runStyle Is Nothing Then Return Nothing
-        Dim s As Style = styles.Descendants(Of Style)().Where(Function(c) c.StyleId.Value = runStyle.Val.Value).FirstOrDefault()
-        Return s
+        Return styles.Descendants(Of Style)().Where(Function(c) c.StyleId.Value = runStyle.Val.Value).FirstOrDefault()
     End Function
 
     ''' <summary>
@@ -542,8 +538,7 @@ Partial Public Class WordprocessingDocument
     ''' Returns top-level body tables only; tables nested in cells are not included.
     ''' </summary>
     Function GetTables() As IEnumerable(Of Table)
-        Dim tables As IEnumerable(Of Table) = Document.MainDocumentPart.Document.Body.Elements(Of Table)()
-        Return tables
+        Return Document.MainDocumentPart.Document.Body.Elements(Of Table)()
     End Function
     ''' <summary>
     ''' Returns the first legacy VML shape in the body, in document order.
