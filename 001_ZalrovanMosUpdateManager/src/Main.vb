@@ -10,10 +10,10 @@ Public Class Main
 
     <STAThread>
     Public Shared Sub Run()
-        Dim settings As Logging.FileLogTraceListener = My.Application.Log.DefaultFileLogWriter
-        settings.AutoFlush = True
-        settings.TraceOutputOptions = TraceOptions.DateTime Or TraceOptions.Timestamp
-        settings = Nothing
+        Dim logWriter As Logging.FileLogTraceListener = My.Application.Log.DefaultFileLogWriter
+        logWriter.AutoFlush = True
+        logWriter.TraceOutputOptions = TraceOptions.DateTime Or TraceOptions.Timestamp
+        logWriter = Nothing
 
         If Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Length > 1 Then
             MessageBox.Show(My.Resources.MessageDoubleBoot, My.Application.Info.Title, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
