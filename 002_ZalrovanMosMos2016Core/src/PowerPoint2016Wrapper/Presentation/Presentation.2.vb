@@ -6,7 +6,6 @@ Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.P14
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.P15
 Imports SP = DocumentFormat.OpenXml.Presentation
-Imports ODF = DocumentFormat.OpenXml.Drawing
 Imports O2010S = DocumentFormat.OpenXml.Office2010.PowerPoint
 Imports O2013S = DocumentFormat.OpenXml.Office2013.PowerPoint
 
