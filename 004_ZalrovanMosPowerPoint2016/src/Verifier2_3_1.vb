@@ -1,7 +1,6 @@
 Imports System.Linq
 Imports Zalrovan.Mos.Mos2016.Core
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
-Imports DFPML = DocumentFormat.OpenXml.Presentation.WipeTransition
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 ''' <summary>
@@ -21,7 +20,7 @@ Public Class Verifier2_3_1
 
             ' Only direct children of the transition element are searched for the wipe
             ' element.
-            If sd.Transition.Source.Elements(Of DFPML)().FirstOrDefault() Is Nothing Then
+            If sd.Transition.Source.Elements(Of DocumentFormat.OpenXml.Presentation.WipeTransition)().FirstOrDefault() Is Nothing Then
                 Return False
             End If
 

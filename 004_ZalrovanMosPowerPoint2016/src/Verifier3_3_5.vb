@@ -1,6 +1,6 @@
 Imports Zalrovan.Mos.Mos2016.Core
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
-Imports DocX = DocumentFormat.OpenXml.Presentation
+Imports P = DocumentFormat.OpenXml.Presentation
 Imports DocA = DocumentFormat.OpenXml.Drawing
 
 Public Class Verifier3_3_5
@@ -16,7 +16,7 @@ Public Class Verifier3_3_5
         If ms.Count <> 1 Then Return False
 
         Dim m = ms.FirstOrDefault
-        Dim shp = m.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp) sp.PlaceHolderType = DocX.PlaceholderValues.Footer)
+        Dim shp = m.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp) sp.PlaceHolderType = P.PlaceholderValues.Footer)
         If shp Is Nothing Then Return False
 
         If shp.TextBody Is Nothing Then Return False

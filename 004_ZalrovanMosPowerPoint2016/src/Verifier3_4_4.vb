@@ -1,7 +1,6 @@
 Imports System.Collections.Generic
 Imports Zalrovan.Mos.Mos2016.Core
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
-Imports DocX = DocumentFormat.OpenXml.Presentation
 Imports DocA = DocumentFormat.OpenXml.Drawing
 
 Public Class Verifier3_4_4

@@ -3,7 +3,6 @@ Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 Imports Diagram = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Diagram
 Imports DocA = DocumentFormat.OpenXml.Drawing
 Imports DocAD = DocumentFormat.OpenXml.Drawing.Diagrams
-Imports DocX = DocumentFormat.OpenXml.Presentation
 
 Public Class Verifier3_5_1
     Inherits AbstractPresentationDocumentVerifier

@@ -1,7 +1,6 @@
 Imports System.Linq
 Imports Zalrovan.Mos.Mos2016.Core
 Imports DocumentFormat.OpenXml.Presentation
-Imports NotOpenXml = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 Public Class Verifier4_5_2
     Inherits AbstractPresentationDocumentVerifier
@@ -23,14 +22,14 @@ Public Class Verifier4_5_2
         End Get
     End Property
     Protected Overrides Function VerifyInner() As Boolean
-        Dim workSlide As NotOpenXml.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        Dim workSlide As PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         If workSlide Is Nothing Then Return False
-        Dim answerSlide As NotOpenXml.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
+        Dim answerSlide As PowerPoint2016Wrapper.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim alternateContents = workSlide.ShapeTree.Source.Descendants(Of DocumentFormat.OpenXml.AlternateContent)
         ' Every AlternateContent on the slide counts toward this total, so there must be exactly
         ' two and each must be a slide zoom.
         If alternateContents.Count <> 2 Then Return False
-        Dim titleFrame As NotOpenXml.Presentation.GraphicFrame = workSlide.GraphicFrames.FirstOrDefault
+        Dim titleFrame As PowerPoint2016Wrapper.Presentation.GraphicFrame = workSlide.GraphicFrames.FirstOrDefault
         Dim firstZoomSlideId As UInteger = 0
         Dim seenZoomSlideIdList As New List(Of UInteger)
         Dim zoomFrameTransformList As New List(Of Transform)

@@ -1,5 +1,4 @@
 Imports Zalrovan.Mos.Mos2016.Core
-Imports NonOpenXml = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 
 Public Class Verifier4_5_3
     Inherits AbstractPresentationDocumentVerifier
@@ -14,7 +13,7 @@ Public Class Verifier4_5_3
     Protected Overrides Function VerifyInner() As Boolean
         ' Each listed title must be present in the work file.
         For Each slideTitle As String In SlideTitles
-            Dim slide As NonOpenXml.Slide = WorkDocument.Slides.GetBySlideTitle(slideTitle)
+            Dim slide As PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(slideTitle)
             If slide Is Nothing Then Return False
         Next
         For Each slide In WorkDocument.Slides

@@ -1,7 +1,6 @@
 Imports System.Linq
 Imports DocumentFormat.OpenXml.Presentation
 Imports Zalrovan.Mos.Mos2016.Core
-Imports NotOpenXml = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 Public Class Verifier4_5_4
     Inherits AbstractPresentationDocumentVerifier
@@ -14,15 +13,15 @@ Public Class Verifier4_5_4
 
     Protected Overrides Function VerifyInner() As Boolean
 
-        Dim workSlide As NotOpenXml.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        Dim workSlide As PowerPoint2016Wrapper.Presentation.Slide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         If workSlide Is Nothing Then Return False
 
-        Dim answerSlide As NotOpenXml.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
+        Dim answerSlide As PowerPoint2016Wrapper.Presentation.Slide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
-        Dim workTiming As NotOpenXml.Presentation.Timing = workSlide.Timing
+        Dim workTiming As PowerPoint2016Wrapper.Presentation.Timing = workSlide.Timing
         ' Both slides need timing data, and a missing one on either side fails.
         If workTiming Is Nothing Then Return False
-        Dim answerTiming As NotOpenXml.Presentation.Timing = answerSlide.Timing
+        Dim answerTiming As PowerPoint2016Wrapper.Presentation.Timing = answerSlide.Timing
         If answerTiming Is Nothing Then Return False
 
         If IsSameAnimation(workTiming, answerTiming) = False Then Return False
@@ -30,7 +29,7 @@ Public Class Verifier4_5_4
         Return True
     End Function
 
-    Private Function IsSameAnimation(workTiming As NotOpenXml.Presentation.Timing, answerTiming As NotOpenXml.Presentation.Timing) As Boolean
+    Private Function IsSameAnimation(workTiming As PowerPoint2016Wrapper.Presentation.Timing, answerTiming As PowerPoint2016Wrapper.Presentation.Timing) As Boolean
         ' Only time nodes 1 and 5 are compared with the answer. Nodes 2 to 4 need only exist in
         ' the work file.
         Dim workTimNodeList = workTiming.TimeNodeList
@@ -64,7 +63,7 @@ Public Class Verifier4_5_4
         Return True
     End Function
 
-    Private Function IsSameCommonTimeNode1(workCommonTimeNode As NotOpenXml.Presentation.CommonTimeNode, answerCommonTimeNode As NotOpenXml.Presentation.CommonTimeNode) As Boolean
+    Private Function IsSameCommonTimeNode1(workCommonTimeNode As PowerPoint2016Wrapper.Presentation.CommonTimeNode, answerCommonTimeNode As PowerPoint2016Wrapper.Presentation.CommonTimeNode) As Boolean
 
         ' This fails when exactly one side has a duration. Two missing durations count as equal.
         If workCommonTimeNode.Duration Is Nothing Xor
@@ -88,7 +87,7 @@ Public Class Verifier4_5_4
         Return True
     End Function
 
-    Private Function IsSameCommonTimeNode5(workCommonTimeNode As NotOpenXml.Presentation.CommonTimeNode, answerCommonTimeNode As NotOpenXml.Presentation.CommonTimeNode) As Boolean
+    Private Function IsSameCommonTimeNode5(workCommonTimeNode As PowerPoint2016Wrapper.Presentation.CommonTimeNode, answerCommonTimeNode As PowerPoint2016Wrapper.Presentation.CommonTimeNode) As Boolean
 
         ' A different preset effect fails here, before any animate values are read.
         If workCommonTimeNode.PresetId <> answerCommonTimeNode.PresetId Then Return False

@@ -12,7 +12,7 @@ Public Class Verifier4_5_5
     ''' 必ず継承しなければいけないオーバーライドメソッドです。
     ''' </summary>
     ''' <returns>正答なら true を返却</returns>
-    ''' <remarks>共通の判定処理は MosVerifierBase.Verify() に記述されています。</remarks>
+    ''' <remarks>共通の判定処理は AbstractVerifier.IsSuccess に記述されています。</remarks>
     Protected Overrides Function VerifyInner() As Boolean
         ' The chart slide is found by its title text in both documents, so if the learner renames
         ' the title, no slide is found and the check fails.

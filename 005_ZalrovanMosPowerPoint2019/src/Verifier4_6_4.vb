@@ -11,7 +11,7 @@ Public Class Verifier4_6_4
     ''' 必ず継承しなければいけないオーバーライドメソッドです。
     ''' </summary>
     ''' <returns>正答なら true を返却</returns>
-    ''' <remarks>共通の判定処理は MosVerifierBase.Verify() に記述されています。</remarks>
+    ''' <remarks>共通の判定処理は AbstractVerifier.IsSuccess に記述されています。</remarks>
     Protected Overrides Function VerifyInner() As Boolean
 
         Dim workSlide As P.Slide = WorkDocument.Slides.GetBySlideTitle(MeanSlideTitle)
