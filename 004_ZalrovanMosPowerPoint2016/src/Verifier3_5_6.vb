@@ -14,7 +14,7 @@ Public Class Verifier3_5_6
             Return False
         ElseIf Me.WorkOfficeManager.LastStatus.PrintOptions.PrintComments <> Office.MsoTriState.msoFalse Then
             Return False
-        ElseIf Me.WorkOfficeManager.LastStatus.PrintOptions.Collate <> True Then
+        ElseIf Me.WorkOfficeManager.LastStatus.PrintOptions.Collate <> MsoTriState.msoTrue Then
             Return False
         End If
 
@@ -35,7 +35,7 @@ Public Class Verifier3_5_6
             Return False
         ElseIf state.PrintOptions.PrintComments <> Office.MsoTriState.msoFalse Then
             Return False
-        ElseIf state.PrintOptions.Collate <> True Then
+        ElseIf state.PrintOptions.Collate <> MsoTriState.msoTrue Then
             Return False
         End If
 

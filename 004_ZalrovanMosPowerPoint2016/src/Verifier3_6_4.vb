@@ -2,13 +2,13 @@ Imports Zalrovan.Mos.Mos2016.Core
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 
 ''' <summary>
-''' Checks the last recorded print settings. FrameSlides must be -1 and the section index must be 2.
-''' The practice override and the real-test override apply the same two rules.
+''' Checks the last recorded print settings. FrameSlides must be msoTrue and the section index must
+''' be 2. The practice override and the real-test override apply the same two rules.
 ''' </summary>
 Public Class Verifier3_6_4
     Inherits AbstractPresentationDocumentVerifier
     Protected Overrides Function VerifyInner() As Boolean
-        If -1 <> Me.WorkOfficeManager.LastStatus.PrintOptions.FrameSlides Then
+        If PowerPoint16Manager.MsoTriState.msoTrue <> Me.WorkOfficeManager.LastStatus.PrintOptions.FrameSlides Then
             Return False
         End If
 
@@ -30,7 +30,7 @@ Public Class Verifier3_6_4
             Return False
         End If
 
-        If -1 <> officeManager.PrintOptions.FrameSlides Then
+        If PowerPoint16Manager.MsoTriState.msoTrue <> officeManager.PrintOptions.FrameSlides Then
             Return False
         End If
 

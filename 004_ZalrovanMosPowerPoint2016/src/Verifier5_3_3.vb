@@ -80,22 +80,22 @@ Public Class Verifier5_3_3
         ' 2340000 ± 1800 gives 2338200 to 2341800, both inclusive.
         If xfrm.Offset Is Nothing Then
             Return False
-        ElseIf (xfrm.Offset.X < 2338200 OrElse 2341800 < xfrm.Offset.X) Then
+        ElseIf (xfrm.Offset.X < OffsetX - PermissionRange OrElse OffsetX + PermissionRange < xfrm.Offset.X) Then
             Return False
         End If
         If xfrm.Extents Is Nothing Then
             Return False
         End If
         Dim width As Long = oOleObj.ImageWidth.Value
-        ' Width must be 1.5 times the OLE image width, within 1800 either way. VB "/" divides
-        ' as floating point, so width 1000001 expects 1500001.5 and accepts 1498201.5 to
-        ' 1501801.5.
-        If (xfrm.Extents.Cx < (width * 15) / 10 - 1800 OrElse (width * 15) / 10 + 1800 < xfrm.Extents.Cx) Then
+        ' Width must be 1.5 times the OLE image width, within PermissionRange (1800) either way.
+        ' VB "/" divides as floating point, so width 1000001 expects 1500001.5 and accepts
+        ' 1498201.5 to 1501801.5.
+        If (xfrm.Extents.Cx < (width * 15) / 10 - PermissionRange OrElse (width * 15) / 10 + PermissionRange < xfrm.Extents.Cx) Then
             Return False
         End If
         Dim height As Long = oOleObj.ImageHeight.Value
         ' Height follows the same 1.5 times rule as width.
-        If (xfrm.Extents.Cy < (height * 15) / 10 - 1800 OrElse (height * 15) / 10 + 1800 < xfrm.Extents.Cy) Then
+        If (xfrm.Extents.Cy < (height * 15) / 10 - PermissionRange OrElse (height * 15) / 10 + PermissionRange < xfrm.Extents.Cy) Then
             Return False
         End If
 
