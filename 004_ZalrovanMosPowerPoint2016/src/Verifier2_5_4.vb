@@ -78,12 +78,9 @@ Public Class Verifier2_5_4
         If relIds.DataModel.PointList Is Nothing Then Return Nothing
 
         Dim w_pointList As PointList = relIds.DataModel.PointList
-        Dim w_constListCollection As ConnectionList = relIds.DataModel.ConnectionList
 
-        Dim w_point = w_pointList.Where(Function(p)
-                                            Return p.Type = DocumentFormat.OpenXml.Drawing.Diagrams.PointValues.Document
-                                        End Function).FirstOrDefault()
-
-        Return w_point
+        Return w_pointList.Where(Function(p)
+                                     Return p.Type = DocumentFormat.OpenXml.Drawing.Diagrams.PointValues.Document
+                                 End Function).FirstOrDefault()
     End Function
 End Class

@@ -18,10 +18,7 @@ Public Class Verifier3_1_6
 		Dim presentationExtension = _
 			Me.AnswerDocument.Presentation.ExtensionList.Elements(Of DocumentFormat.OpenXml.Presentation.PresentationExtension)().FirstOrDefault()
 
-		Dim ret As Boolean = IsSameSectionList(presentationExtensionExpect, presentationExtension, Nothing)
-		If ret = False Then Return False
-
-		Return True
+		Return IsSameSectionList(presentationExtensionExpect, presentationExtension, Nothing)
 	End Function
 
 End Class

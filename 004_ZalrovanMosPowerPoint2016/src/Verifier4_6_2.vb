@@ -133,7 +133,6 @@ Public Class Verifier4_6_2
         End If
 
         'ビルドリストのビルドアイテムの[spid]属性のIDにより、アニメーションを適用するグラフィックフレームの特定
-        Dim workAnswerBuildList = workAnswerTiming.BuildList
         ' Without a graphic build entry, no build order is set for the diagram.
         If (workBuildList.BuildGraphics Is Nothing) Then
             Return False

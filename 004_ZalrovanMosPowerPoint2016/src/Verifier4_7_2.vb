@@ -54,9 +54,7 @@ Public Class Verifier4_7_2
         If workSp.ShapeProperties.Transform2D Is Nothing Then Return False
 
         Dim shapeRectangle = GetShapeRectangle(workSp.ShapeProperties.Transform2D)
-        Dim notContainedRect = Not Tolerance.Contains(shapeRectangle)
-
-        If notContainedRect Then Return False
+        If Not Tolerance.Contains(shapeRectangle) Then Return False
 
         Return True
     End Function

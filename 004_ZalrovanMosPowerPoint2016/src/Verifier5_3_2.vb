@@ -1,7 +1,6 @@
 Imports Zalrovan.Mos.Mos2016.Core
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
-Imports DocFG = DocumentFormat.OpenXml
 Imports Pml = DocumentFormat.OpenXml.Presentation
 
 ''' <summary>
@@ -80,8 +79,8 @@ Public Class Verifier5_3_2
         End If
 
         ' Only the first sound action under each transition is compared.
-        Dim workSoundAction As Pml.SoundAction = DirectCast(workTransition.Source, DocFG.OpenXmlElement).Elements(Of Pml.SoundAction)().FirstOrDefault()
-        Dim ansSoundAction As Pml.SoundAction = DirectCast(answerTransition.Source, DocFG.OpenXmlElement).Elements(Of Pml.SoundAction)().FirstOrDefault()
+        Dim workSoundAction As Pml.SoundAction = workTransition.Source.Elements(Of Pml.SoundAction)().FirstOrDefault()
+        Dim ansSoundAction As Pml.SoundAction = answerTransition.Source.Elements(Of Pml.SoundAction)().FirstOrDefault()
         If (workSoundAction Is Nothing) <> (ansSoundAction Is Nothing) Then
             Return False
         End If
@@ -94,9 +93,8 @@ Public Class Verifier5_3_2
             If workSoundAction.StartSoundAction.Sound Is Nothing Then
                 Return False
             End If
-            ' Sounds match by name only; DirectCast throws if either sound is not an embedded
-            ' WAV file type.
-            If Not IsSameVal_OpenXmlSimpleType(DirectCast(workSoundAction.StartSoundAction.Sound, Pml.EmbeddedWavAudioFileType).Name, DirectCast(ansSoundAction.StartSoundAction.Sound, Pml.EmbeddedWavAudioFileType).Name, Nothing) Then
+            ' Sounds match by name only.
+            If Not IsSameVal_OpenXmlSimpleType(workSoundAction.StartSoundAction.Sound.Name, ansSoundAction.StartSoundAction.Sound.Name, Nothing) Then
                 Return False
             End If
         End If

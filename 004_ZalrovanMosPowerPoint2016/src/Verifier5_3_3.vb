@@ -1,7 +1,6 @@
 Imports Zalrovan.Mos.Mos2016.Core
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
-Imports DocFG = DocumentFormat.OpenXml
 Imports Pml = DocumentFormat.OpenXml.Presentation
 Imports Dml = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Drawing
 
@@ -54,7 +53,7 @@ Public Class Verifier5_3_3
         End If
         ' The OLE object is read from the fallback branch, and the picture that shows the
         ' workbook is taken from inside it.
-        Dim oOleObj As Pml.OleObject = DirectCast(oAltFallback.Source, DocFG.OpenXmlElement).Elements(Of Pml.OleObject).FirstOrDefault
+        Dim oOleObj As Pml.OleObject = oAltFallback.Source.Elements(Of Pml.OleObject).FirstOrDefault
         If oOleObj Is Nothing Then
             Return False
         End If

@@ -1,7 +1,6 @@
 Imports Zalrovan.Mos.Mos2016.Core
 Imports Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation
 Imports Chrt = Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Charts
-Imports DocFG = DocumentFormat.OpenXml
 Imports OxDrawing = DocumentFormat.OpenXml.Drawing
 
 ''' <summary>
@@ -72,11 +71,11 @@ Public Class Verifier5_3_4
 
         ' Font size comes from the first DefaultRunProperties found at any depth under the
         ' legend.
-        Dim workDefRunprops As OxDrawing.DefaultRunProperties = DirectCast(workLegend.Source, DocFG.OpenXmlElement).Descendants(Of OxDrawing.DefaultRunProperties).FirstOrDefault
+        Dim workDefRunprops As OxDrawing.DefaultRunProperties = workLegend.Source.Descendants(Of OxDrawing.DefaultRunProperties).FirstOrDefault
         If workDefRunprops Is Nothing Then
             Return False
         End If
-        Dim ansDefRunprops As OxDrawing.DefaultRunProperties = DirectCast(answerLegend.Source, DocFG.OpenXmlElement).Descendants(Of OxDrawing.DefaultRunProperties).FirstOrDefault
+        Dim ansDefRunprops As OxDrawing.DefaultRunProperties = answerLegend.Source.Descendants(Of OxDrawing.DefaultRunProperties).FirstOrDefault
 
         If Not IsSameVal_OpenXmlSimpleType(workDefRunprops.FontSize, ansDefRunprops.FontSize, Nothing) Then
             Return False

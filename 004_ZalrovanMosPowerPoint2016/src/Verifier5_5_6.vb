@@ -21,9 +21,7 @@ Public Class Verifier5_5_6
             Return False
         End If
 
-        ' Collate is converted with CInt before the comparison, so only the exact msoTrue value
-        ' passes.
-        If CInt(workLastStatus.PrintOptions.Collate) = Mos2016.Core.PowerPoint16Manager.MsoTriState.msoTrue Then
+        If workLastStatus.PrintOptions.Collate = Mos2016.Core.PowerPoint16Manager.MsoTriState.msoTrue Then
         Else
             Return False
         End If
@@ -53,7 +51,7 @@ Public Class Verifier5_5_6
             Return False
         End If
 
-        If CInt(workLastStatus.PrintOptions.Collate) = Mos2016.Core.PowerPoint16Manager.MsoTriState.msoTrue Then
+        If workLastStatus.PrintOptions.Collate = Mos2016.Core.PowerPoint16Manager.MsoTriState.msoTrue Then
         Else
             Return False
         End If

@@ -108,8 +108,8 @@ Public Class Verifier1_4_3
 
             ' Slide ids are turned into slide titles instead of being compared as numbers, so the
             ' two files may use different ids for the same slide.
-            Dim titleWork As String = Me.WorkDocument.Slides.GetById(CType(slideIdListEntryWork.Id, UInt32)).SlideTitle
-            Dim titleModel As String = Me.AnswerDocument.Slides.GetById(CType(slideIdListEntryAnswer.Id, UInt32)).SlideTitle
+            Dim titleWork As String = Me.WorkDocument.Slides.GetById(slideIdListEntryWork.Id).SlideTitle
+            Dim titleModel As String = Me.AnswerDocument.Slides.GetById(slideIdListEntryAnswer.Id).SlideTitle
             If Not (String.Equals(titleWork, titleModel)) Then
                 Return False
             End If

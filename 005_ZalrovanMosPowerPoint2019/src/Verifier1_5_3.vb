@@ -44,13 +44,13 @@ Public Class Verifier1_5_3
 
         ' Only the first motion effect whose first ShapeTarget points at this shape is used. Any
         ' further motion effects on the same shape are ignored.
-        Dim workAnimMotion As DocumentFormat.OpenXml.Presentation.AnimateMotion = CType(workSlideFrom.Timing, Wrapper(Of DocumentFormat.OpenXml.Presentation.Timing)).Source.Descendants(Of DocumentFormat.OpenXml.Presentation.AnimateMotion).FirstOrDefault(Function(am) am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault IsNot Nothing AndAlso am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault.ShapeId.Value.Equals(workAnimeId))
+        Dim workAnimMotion As DocumentFormat.OpenXml.Presentation.AnimateMotion = workSlideFrom.Timing.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.AnimateMotion).FirstOrDefault(Function(am) am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault IsNot Nothing AndAlso am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault.ShapeId.Value.Equals(workAnimeId))
 
         If workAnimMotion Is Nothing Then
             Return False
         End If
 
-        Dim answerAnimMotion = CType(answerSlideFrom.Timing, Wrapper(Of DocumentFormat.OpenXml.Presentation.Timing)).Source.Descendants(Of DocumentFormat.OpenXml.Presentation.AnimateMotion).FirstOrDefault(Function(am) am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault IsNot Nothing AndAlso am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault.ShapeId.Value.Equals(answerAnimeId))
+        Dim answerAnimMotion = answerSlideFrom.Timing.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.AnimateMotion).FirstOrDefault(Function(am) am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault IsNot Nothing AndAlso am.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget).FirstOrDefault.ShapeId.Value.Equals(answerAnimeId))
         If Not IsSameAnimMotion(workAnimMotion, answerAnimMotion) Then
             Return False
         End If

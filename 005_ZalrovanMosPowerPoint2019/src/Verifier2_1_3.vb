@@ -53,9 +53,7 @@ Public Class Verifier2_1_3
 
 		Dim oSMa = oSlideMasters.FirstOrDefault()
 		Dim oSlideLayoutParts = oSMa.Source.SlideMasterPart.SlideLayoutParts
-		Dim oSlideLayout As DocumentFormat.OpenXml.Presentation.SlideLayout = oSlideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(pSlideLayoutName))?.SlideLayout
-
-		Return oSlideLayout
+		Return oSlideLayoutParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(pSlideLayoutName))?.SlideLayout
 	End Function
 
 	''' <summary>

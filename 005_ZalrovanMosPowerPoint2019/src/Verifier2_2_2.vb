@@ -109,13 +109,11 @@ Public Class Verifier2_2_2
     End Function
 
     Private Function GetMediaFile(picture As Picture) As P14.Media
-        Dim workPicture As Picture = picture
-
-        If workPicture.NonVisualPictureProperties Is Nothing Then
+        If picture.NonVisualPictureProperties Is Nothing Then
             Return Nothing
         End If
 
-        Dim workNonVisualPictureProperties As NonVisualPictureProperties = workPicture.NonVisualPictureProperties
+        Dim workNonVisualPictureProperties As NonVisualPictureProperties = picture.NonVisualPictureProperties
 
         Dim workApplicationNonVisualDrawingProperties As ApplicationNonVisualDrawingProperties = workNonVisualPictureProperties.ApplicationNonVisualDrawingProperties
 

@@ -69,7 +69,7 @@ Public Class Verifier2_3_6
         ' case.
         Dim workSlide2 As Slide = WorkDocument.Slides.GetBySlideTitle(TargetSlideTitle)
         'URLが指すスライド
-        Dim workSlidePage As Integer = DirectCast(WorkDocument.Slides, List(Of Slide)).IndexOf(workSlide2) + 1
+        Dim workSlidePage As Integer = WorkDocument.Slides.IndexOf(workSlide2) + 1
 
         '図（最終行）の検証
         Dim workShape As Shape = workSlide1.ShapeTree.FirstOrDefault(Function(s) s.Text.Contains(TargetSlideTitle))
@@ -170,7 +170,7 @@ Public Class Verifier2_3_6
         End If
         Dim workSlide2 As Slide = WorkDocument.Slides.GetBySlideTitle(TargetSlideTitle)
         'URLが指すスライド
-        Dim workSlidePage As Integer = DirectCast(WorkDocument.Slides, List(Of Slide)).IndexOf(workSlide2) + 1
+        Dim workSlidePage As Integer = WorkDocument.Slides.IndexOf(workSlide2) + 1
 
         '図（最終行）の検証
         Dim workShape As Shape = workSlide1.ShapeTree.FirstOrDefault(Function(s) s.Text.Contains(TargetSlideTitle))

@@ -361,20 +361,17 @@ Public Class Verifier3_6_5
         ' The key is seeded with an empty string so it exists even when no objViewport is present.
         WorkCameraCollection.Add("am3dObjViewport", String.Empty)
         For Each item As Xml.XmlNode In workObjViewportNodeList
-            Dim work_objViewport = item
             ' An element's OuterXml is never whitespace, so any objViewport sets the value to
             ' "False". Only presence is compared, not contents: both absent gives "" vs "" and
             ' passes, both present gives "False" vs "False" and passes, one of each fails.
-            WorkCameraCollection("am3dObjViewport") = String.IsNullOrWhiteSpace(work_objViewport.OuterXml).ToString()
+            WorkCameraCollection("am3dObjViewport") = String.IsNullOrWhiteSpace(item.OuterXml).ToString()
         Next
 
         Dim answerObjViewportNodeList = AnswerXmlDoc.GetElementsByTagName("am3d:objViewport")
 
         AnswerCameraCollection.Add("am3dObjViewport", String.Empty)
         For Each item As Xml.XmlNode In answerObjViewportNodeList
-            Dim answer_objViewport = item
-
-            AnswerCameraCollection("am3dObjViewport") = String.IsNullOrWhiteSpace(answer_objViewport.OuterXml).ToString()
+            AnswerCameraCollection("am3dObjViewport") = String.IsNullOrWhiteSpace(item.OuterXml).ToString()
         Next
         If Not AnswerCameraCollection("am3dObjViewport").Equals(WorkCameraCollection("am3dObjViewport")) Then
             Return False

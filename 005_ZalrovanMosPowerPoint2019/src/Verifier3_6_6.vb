@@ -19,13 +19,13 @@ Public Class Verifier3_6_6
         End If
 
         '指定した部分のスライドだけ表示が指定されているか
-        If CType(showProperties.Source, DocumentFormat.OpenXml.OpenXmlElement).Elements(Of DocumentFormat.OpenXml.Presentation.BrowseSlideMode).FirstOrDefault() Is Nothing Then
+        If showProperties.Source.Elements(Of DocumentFormat.OpenXml.Presentation.BrowseSlideMode).FirstOrDefault() Is Nothing Then
             Return False
         End If
         Dim slideRange As DocumentFormat.OpenXml.Presentation.SlideRange
 
 
-        slideRange = CType(showProperties.Source, DocumentFormat.OpenXml.OpenXmlElement).Elements(Of DocumentFormat.OpenXml.Presentation.SlideRange).FirstOrDefault()
+        slideRange = showProperties.Source.Elements(Of DocumentFormat.OpenXml.Presentation.SlideRange).FirstOrDefault()
 
 
         If slideRange Is Nothing Then
@@ -39,12 +39,12 @@ Public Class Verifier3_6_6
             Return False
         End If
         'UseTimings属性が存在しなければ機能が満たされていない
-        If CType(showProperties.Source, DocumentFormat.OpenXml.Presentation.ShowProperties).UseTimings Is Nothing Then
+        If showProperties.Source.UseTimings Is Nothing Then
             Return False
         End If
         ' Timings must be written explicitly as false. An absent attribute has already failed at
         ' the check above.
-        If (CType(showProperties.Source, DocumentFormat.OpenXml.Presentation.ShowProperties).UseTimings.Value = True) Then
+        If (showProperties.Source.UseTimings.Value = True) Then
             Return False
         End If
         Return True

@@ -21,7 +21,7 @@ Public Class Verifier4_1_6
 
         ' The entry at index 1 of the shape tree is taken as the animated shape. Its id, as text,
         ' is what an effect's target must equal.
-        Dim workShapeId As String = DirectCast(workSlide.ShapeTree(1), Presentation.Shape).NonVisualShapeProperties.NonVisualDrawingProperties.Id.ToString
+        Dim workShapeId As String = workSlide.ShapeTree(1).NonVisualShapeProperties.NonVisualDrawingProperties.Id.ToString
 
         ' Each level from the timing element down to the main sequence must exist. A missing level
         ' fails the check instead of throwing.

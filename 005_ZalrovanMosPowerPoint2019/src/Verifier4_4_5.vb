@@ -350,15 +350,13 @@ Public Class Verifier4_4_5
 		' Seeding the key keeps the comparison below from throwing when the model has no viewport.
 		workdic3dCamera.Add("am3dObjViewport", String.Empty)
 		For Each workNodeV As XmlNode In workNodeviewport
-			Dim nodeV As XmlNode = workNodeV
-			workdic3dCamera("am3dObjViewport") = String.IsNullOrWhiteSpace(nodeV.OuterXml).ToString()
+			workdic3dCamera("am3dObjViewport") = String.IsNullOrWhiteSpace(workNodeV.OuterXml).ToString()
 		Next
 
 		Dim answerNodeviewPort As XmlNodeList = answerXmlDocument.GetElementsByTagName("am3d:objViewport")
 		answerdic3dCamera.Add("am3dObjViewport", String.Empty)
 		For Each answerNodeV As XmlNode In answerNodeviewPort
-			Dim nodeA2 As XmlNode = answerNodeV
-			answerdic3dCamera("am3dObjViewport") = String.IsNullOrWhiteSpace(nodeA2.OuterXml).ToString()
+			answerdic3dCamera("am3dObjViewport") = String.IsNullOrWhiteSpace(answerNodeV.OuterXml).ToString()
 
 		Next
 

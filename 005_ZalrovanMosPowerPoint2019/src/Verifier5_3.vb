@@ -370,17 +370,15 @@ Public Class Verifier5_3_5
         WorkUnknowns.Add("am3dObjViewport", String.Empty)
         ' 取得対象のXmlNodeを取得
         For Each WorkUnkhown3DModelViewport As Xml.XmlNode In WorkUnkhown3DModel_Viewport
-            Dim NodeObjViewport As Xml.XmlNode = WorkUnkhown3DModelViewport
             ' IsNullOrWhiteSpace on an existing element's OuterXml yields "False", so this entry
             ' is "False" when at least one am3d:objViewport exists and stays empty when none does.
             ' The check compares presence only, not the element's attributes.
-            WorkUnknowns("am3dObjViewport") = String.IsNullOrWhiteSpace(NodeObjViewport.OuterXml).ToString
+            WorkUnknowns("am3dObjViewport") = String.IsNullOrWhiteSpace(WorkUnkhown3DModelViewport.OuterXml).ToString
         Next
         AnswerUnknowns.Add("am3dObjViewport", String.Empty)
         ' 取得対象のXmlNodeを取得
         For Each AnswerUnknown3DModelViewport As Xml.XmlNode In AnswerUnkhown3DModel_Viewport
-            Dim NodeObjViewport As Xml.XmlNode = AnswerUnknown3DModelViewport
-            AnswerUnknowns("am3dObjViewport") = String.IsNullOrWhiteSpace(NodeObjViewport.OuterXml).ToString
+            AnswerUnknowns("am3dObjViewport") = String.IsNullOrWhiteSpace(AnswerUnknown3DModelViewport.OuterXml).ToString
         Next
         If AnswerUnknowns("am3dObjViewport").Equals(WorkUnknowns("am3dObjViewport")) = False Then
             Return False
