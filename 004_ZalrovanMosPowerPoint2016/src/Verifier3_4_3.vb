@@ -30,7 +30,7 @@ Public Class Verifier3_4_3
     Private Const MeanSlideTitle As String = "雨降って地固まる" '7
 
     Protected Overrides Function VerifyInner() As Boolean
-        ' 引き取り手順1： スライド7内の図形にスタイル「パステル- 青、淡色 3、破線 - アクセント4」が適用されていることを確認 [★変更済]
+        ' 引き取り手順1： スライド7内の図形にスタイル「パステル- 青、淡色 3、破線 - アクセント4」が適用されていることを確認
         ' 	※「塗りつぶしの色」≪オレンジ、アクセント 2≫、「影」≪オフセット（下）≫、「フォントの色」≪黒、テキスト 1、白+基本色 15%≫に設定されていることを確認
         ' 	※ サイズが、幅= 20.46cm×20.46cm程度であることを確認
         '     ※ 水平方向の位置がスライド中央であることを確認
@@ -66,7 +66,6 @@ Public Class Verifier3_4_3
     ''' scheme colour values must match.
     ''' </summary>
     Private Function IsSameStyle(workStyle As PowerPoint2016Wrapper.Presentation.ShapeStyle, answerStyle As PowerPoint2016Wrapper.Presentation.ShapeStyle) As Boolean
-        '10.24 マージ親子対応したfalse無しバージョンに変更
         Dim w = workStyle.LineReference
         Dim a = answerStyle.LineReference
         ' True when exactly one side is Nothing, which is a mismatch.

@@ -13,7 +13,7 @@ Public Class Verifier3_4_4
         New String() {"四字熟語", "ことわざ"})
 
     Protected Overrides Function VerifyInner() As Boolean
-        ' 引き取り手順1： スライド8， 12について、「スライドタイトル」が設定されていない状態になっていることを確認 ★変更済
+        ' 引き取り手順1： スライド8， 12について、「スライドタイトル」が設定されていない状態になっていることを確認
 
         ' Workにスライドタイトル／中央揃えの題名がSlideTitlesに含まれるスライドがある。
         For Each title In Verifier3_4_4.SlideTitles
@@ -21,7 +21,7 @@ Public Class Verifier3_4_4
             If slide Is Nothing Then Return False
         Next
 
-        ' 引き取り手順2：スライド8，12は表示設定を「非表示」とする。 ★変更済
+        ' 引き取り手順2：スライド8，12は表示設定を「非表示」とする。
         For Each slide In Me.WorkDocument.Slides
             ' SlideTitle takes precedence over CenteredTitle. A slide with neither is not
             ' checked for visibility.

@@ -9,7 +9,7 @@ Public Class Verifier3_5_1
 
 
     Protected Overrides Function VerifyInner() As Boolean
-        ' 引き取り手順1： スライドサイズが「ワイド画面 (16:9)」に設定されていることを確認 ★保留
+        ' 引き取り手順1： スライドサイズが「ワイド画面 (16:9)」に設定されていることを確認
         Dim wSize = Me.WorkDocument.Document.PresentationPart.Presentation.SlideSize
         Dim aSize = Me.AnswerDocument.Document.PresentationPart.Presentation.SlideSize
         ' The slide size type must equal the answer file's.

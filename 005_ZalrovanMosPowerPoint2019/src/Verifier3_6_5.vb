@@ -220,7 +220,7 @@ Public Class Verifier3_6_5
             Return False
         End If
 
-        '第３回試験、問題37でパラメーターを追加
+        'am3d:trans のパラメーター
         Dim workAm3D_MeterPerModelUnit_D As String = String.Empty
         Dim workAm3D_MeterPerModelUnit_N As String = String.Empty
         Dim workAm3D_PreTrans_DZ As String = String.Empty
@@ -354,8 +354,7 @@ Public Class Verifier3_6_5
         End If
 
 
-        '第４回試験新規パラメーター
-        'Question35で追加
+        'am3d:objViewport のパラメーター
         Dim workObjViewportNodeList = WorkXmlDoc.GetElementsByTagName("am3d:objViewport")
 
         ' The key is seeded with an empty string so it exists even when no objViewport is present.
@@ -377,7 +376,7 @@ Public Class Verifier3_6_5
             Return False
         End If
 
-        '第5回試験で環境光パラメーター追加
+        '環境光パラメーター
 
         Dim workObjambientLightNodeList = WorkXmlDoc.GetElementsByTagName("am3d:ambientLight")
 
@@ -424,7 +423,7 @@ Public Class Verifier3_6_5
         End If
 
 
-        '第5回試験で点光源パラメーター追加（５つ？）
+        '点光源パラメーター
         Dim wPtLightCollection As New List(Of Object3DPtLight)
         ' Point lights are paired by position in these lists, not by matching content.
         Dim aPtLightCollection As New List(Of Object3DPtLight)
