@@ -56,24 +56,24 @@ Public Class Verifier1_5_6
     ''' taken from the work document.
     ''' </summary>
     Protected Overrides Function VerifyInnerMistake() As Boolean
-        Dim clearedShape = WorkDocument.Slides.GetByCenteredTitle(MistakeSlideCenteredTitle)
+        Dim titleSlide = WorkDocument.Slides.GetByCenteredTitle(MistakeSlideCenteredTitle)
         ' Every body placeholder on the notes page must hold text, and an empty one fails. A
         ' notes page with no body placeholder passes.
-        If clearedShape Is Nothing OrElse clearedShape.NotesSlide Is Nothing Then
+        If titleSlide Is Nothing OrElse titleSlide.NotesSlide Is Nothing Then
             Return False
         End If
 
-        For Each noteShape In clearedShape.NotesSlide.ShapeTree.Where(Function(s) s.PlaceHolderType = PlaceholderValues.Body)
+        For Each noteShape In titleSlide.NotesSlide.ShapeTree.Where(Function(s) s.PlaceHolderType = PlaceholderValues.Body)
             If String.IsNullOrEmpty(noteShape.Text) Then
                 Return False
             End If
         Next
 
-        Dim answerShape = WorkDocument.Slides.GetBySlideNumber(MistakeSlideNumber)
-        If answerShape.NotesSlide Is Nothing Then
+        Dim secondSlide = WorkDocument.Slides.GetBySlideNumber(MistakeSlideNumber)
+        If secondSlide.NotesSlide Is Nothing Then
             Return False
         End If
-        For Each noteShape In answerShape.NotesSlide.ShapeTree.Where(Function(s) s.PlaceHolderType = PlaceholderValues.Body)
+        For Each noteShape In secondSlide.NotesSlide.ShapeTree.Where(Function(s) s.PlaceHolderType = PlaceholderValues.Body)
             If String.IsNullOrEmpty(noteShape.Text) Then
                 Return False
             End If

@@ -17,13 +17,13 @@ Public Class Verifier1_7_2
     Protected Overrides Function VerifyInner() As Boolean
 
         'タイトル・テキストにスライドを取得
-        Dim answerSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
-        If answerSlide Is Nothing Then
+        Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        If workSlide Is Nothing Then
             Return False
         End If
 
         '対象となる図形を取得
-        Dim targetPicture As PowerPoint2016Wrapper.Presentation.Picture = answerSlide.ShapeTree.Pictures()?.FirstOrDefault()
+        Dim targetPicture As PowerPoint2016Wrapper.Presentation.Picture = workSlide.ShapeTree.Pictures()?.FirstOrDefault()
         If targetPicture Is Nothing Then
             Return False
         End If

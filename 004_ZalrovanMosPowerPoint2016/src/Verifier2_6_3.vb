@@ -16,10 +16,10 @@ Public Class Verifier2_6_3
         If sUse.Count = 0 Then
             Return False
         End If
-        Dim workSlideMaster = sUse.FirstOrDefault()
-        Dim answerSlideMaster = Me.AnswerDocument.Presentation.ExtensionList.Elements(Of P.PresentationExtension)().FirstOrDefault()
+        Dim workPresentationExtension = sUse.FirstOrDefault()
+        Dim answerPresentationExtension = Me.AnswerDocument.Presentation.ExtensionList.Elements(Of P.PresentationExtension)().FirstOrDefault()
 
-        If Not Me.IsSameSectionList(workSlideMaster, answerSlideMaster, Nothing) Then
+        If Not Me.IsSameSectionList(workPresentationExtension, answerPresentationExtension, Nothing) Then
             Return False
         End If
 

@@ -13,12 +13,12 @@ Public Class Verifier3_1_6
 
 		' Only the first extension of each document is compared. The learner's file is passed
 		' first and the answer second.
-		Dim presentationExtensionExpect = presentationExtensions.FirstOrDefault()
+		Dim workPresentationExtension = presentationExtensions.FirstOrDefault()
 
-		Dim presentationExtension = _
+		Dim answerPresentationExtension = _
 			Me.AnswerDocument.Presentation.ExtensionList.Elements(Of DocumentFormat.OpenXml.Presentation.PresentationExtension)().FirstOrDefault()
 
-		Return IsSameSectionList(presentationExtensionExpect, presentationExtension, Nothing)
+		Return IsSameSectionList(workPresentationExtension, answerPresentationExtension, Nothing)
 	End Function
 
 End Class

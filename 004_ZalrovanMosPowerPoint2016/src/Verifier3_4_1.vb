@@ -53,31 +53,31 @@ Public Class Verifier3_4_1
             Dim ans = aPointList(i).Source
 
             'テキスト確認
-            Dim eRs = w.Descendants(Of DocA.Run)()
-            Dim wRs = ans.Descendants(Of DocA.Run)()
+            Dim workRuns = w.Descendants(Of DocA.Run)()
+            Dim answerRuns = ans.Descendants(Of DocA.Run)()
 
-            Dim eCount = eRs.Count
-            Dim wCount = wRs.Count
+            Dim workRunCount = workRuns.Count
+            Dim answerRunCount = answerRuns.Count
 
             ' Runs inside each point are also paired by index, so an extra or split run fails
             ' even when the joined text matches.
-            If Not eCount = wCount Then Return False
-            For j = 0 To eCount - 1
+            If Not workRunCount = answerRunCount Then Return False
+            For j = 0 To workRunCount - 1
 
                 '書式設定が一致する想定
-                Dim wR = eRs(j)
-                Dim ansR = wRs(j)
+                Dim workRun = workRuns(j)
+                Dim answerRun = answerRuns(j)
 
                 'スペルチェック
-                Dim wRss = wR.Descendants(Of DocA.RunProperties)()
+                Dim workRunProperties = workRun.Descendants(Of DocA.RunProperties)()
                 ' A run flagged with a spelling error fails the check even when its text
                 ' matches the answer.
-                If wRss.FirstOrDefault(Function(rp) rp.SpellingError IsNot Nothing AndAlso rp.SpellingError.Value) IsNot Nothing Then Return False
+                If workRunProperties.FirstOrDefault(Function(rp) rp.SpellingError IsNot Nothing AndAlso rp.SpellingError.Value) IsNot Nothing Then Return False
 
-                Dim eT = wR.InnerText
-                Dim wT = ansR.InnerText
+                Dim workText = workRun.InnerText
+                Dim answerText = answerRun.InnerText
                 ' Run text is compared by exact ordinal equality.
-                If Not eT.Equals(wT) Then Return False
+                If Not workText.Equals(answerText) Then Return False
             Next
         Next
 

@@ -41,23 +41,23 @@ Public Class Verifier3_4_3
 
         ' Takes the first shape whose preset geometry is DownArrow; shapes without shape
         ' properties or preset geometry are skipped.
-        Dim workhexagon = workSlide.ShapeTree.FirstOrDefault(Function(sp) sp.ShapeProperties IsNot Nothing AndAlso sp.ShapeProperties.PresetGeometry IsNot Nothing AndAlso sp.ShapeProperties.PresetGeometry.Preset = DocA.ShapeTypeValues.DownArrow)
-        If workhexagon Is Nothing Then Return False
+        Dim workDownArrow = workSlide.ShapeTree.FirstOrDefault(Function(sp) sp.ShapeProperties IsNot Nothing AndAlso sp.ShapeProperties.PresetGeometry IsNot Nothing AndAlso sp.ShapeProperties.PresetGeometry.Preset = DocA.ShapeTypeValues.DownArrow)
+        If workDownArrow Is Nothing Then Return False
         ' Contains requires the whole shape rectangle to lie inside the region, edges
         ' inclusive.
-        If Not Tolerance.Contains(workhexagon.Rectangle) Then Return False
+        If Not Tolerance.Contains(workDownArrow.Rectangle) Then Return False
 
         ' With "/" both centres are Doubles. With a centre of 6096000, a shape centre from
         ' 6094200 to 6097800 passes.
         Dim workCenter = Tolerance.X + Tolerance.Width / 2
-        Dim targetCenter = workhexagon.Rectangle.X + workhexagon.Rectangle.Width / 2
+        Dim targetCenter = workDownArrow.Rectangle.X + workDownArrow.Rectangle.Width / 2
         If targetCenter < workCenter - 1800 OrElse workCenter + 1800 < targetCenter Then Return False
 
         ' The answer shape is chosen by the same DownArrow rule.
-        Dim aThumb = answerSlide.ShapeTree.FirstOrDefault(Function(sp) sp.ShapeProperties IsNot Nothing AndAlso sp.ShapeProperties.PresetGeometry IsNot Nothing AndAlso sp.ShapeProperties.PresetGeometry.Preset = DocA.ShapeTypeValues.DownArrow)
+        Dim answerDownArrow = answerSlide.ShapeTree.FirstOrDefault(Function(sp) sp.ShapeProperties IsNot Nothing AndAlso sp.ShapeProperties.PresetGeometry IsNot Nothing AndAlso sp.ShapeProperties.PresetGeometry.Preset = DocA.ShapeTypeValues.DownArrow)
 
         ' Style comparison covers only the line, fill, effect and font references.
-        If Not Me.IsSameStyle(workhexagon.ShapeStyle, aThumb.ShapeStyle) Then Return False
+        If Not Me.IsSameStyle(workDownArrow.ShapeStyle, answerDownArrow.ShapeStyle) Then Return False
         Return True
     End Function
 

@@ -107,24 +107,24 @@ Public Class Verifier3_5_2
         If WorkMovieTimeNodeNodeByOnClickGroupSequenceTimeNodeCommonTimeNodeGroupChildCommonTimeNode Is Nothing Then Return False
         Dim WorkMovieTimeNodeNodeByOnClickGroupSequenceTimeNodeCommonTimeNodeGroupChildCommonTimeNodeStartConditionList As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.StartConditionList = WorkMovieTimeNodeNodeByOnClickGroupSequenceTimeNodeCommonTimeNodeGroupChildCommonTimeNode.StartConditionList
         If WorkMovieTimeNodeNodeByOnClickGroupSequenceTimeNodeCommonTimeNodeGroupChildCommonTimeNodeStartConditionList Is Nothing Then Return False
-        Dim TriggerOnShapeClickerExists As Boolean = False
+        Dim HasOnEndCondition As Boolean = False
         ' At least one start condition of the first click group must use the OnEnd event.
         ' Other conditions in the list are ignored.
         For Each Condition As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.Condition In WorkMovieTimeNodeNodeByOnClickGroupSequenceTimeNodeCommonTimeNodeGroupChildCommonTimeNodeStartConditionList
             If Condition.Event = DocumentFormat.OpenXml.Presentation.TriggerEventValues.OnEnd Then
-                TriggerOnShapeClickerExists = True
+                HasOnEndCondition = True
             End If
         Next
-        If TriggerOnShapeClickerExists = False Then Return False
+        If HasOnEndCondition = False Then Return False
         ' The video node is read from the on-click group's child list, next to the sequence
         ' node, and not from inside the main sequence.
         Dim WorkMovieTimeNodeNodeByOnClickGroupChildMovieTimeNodeNode As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.Video = WorkMovieTimeNodeNodeByOnClickGroupChildTimeNodeList.Video
         If WorkMovieTimeNodeNodeByOnClickGroupChildMovieTimeNodeNode Is Nothing Then Return False
-        Dim WorkMovieTimeNodeNodeByOnClickGroupChildMovieTimeNodeNodeCommonTimeNode As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.CommonMediaNode = WorkMovieTimeNodeNodeByOnClickGroupChildMovieTimeNodeNode.CommonMediaNode
-        If WorkMovieTimeNodeNodeByOnClickGroupChildMovieTimeNodeNodeCommonTimeNode Is Nothing Then Return False
+        Dim workVideoMediaNode As Zalrovan.Mos.Mos2016.Core.PowerPoint2016Wrapper.Presentation.CommonMediaNode = WorkMovieTimeNodeNodeByOnClickGroupChildMovieTimeNodeNode.CommonMediaNode
+        If workVideoMediaNode Is Nothing Then Return False
         ' The check passes only when Mute is True and Volume is non-zero.
-        If WorkMovieTimeNodeNodeByOnClickGroupChildMovieTimeNodeNodeCommonTimeNode.Mute = False Then Return False
-        If WorkMovieTimeNodeNodeByOnClickGroupChildMovieTimeNodeNodeCommonTimeNode.Volume = 0 Then Return False
+        If workVideoMediaNode.Mute = False Then Return False
+        If workVideoMediaNode.Volume = 0 Then Return False
         Return True
 
     End Function

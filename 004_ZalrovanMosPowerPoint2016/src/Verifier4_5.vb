@@ -16,12 +16,12 @@ Public Class Verifier4_5_1
     Private ReadOnly CheckSizeSlideTitles As New List(Of String)(New String() {"アジェンダ", "市場分析（２）"})
 
     Protected Overrides Function VerifyInner() As Boolean
-        Dim expectedSize As DocumentFormat.OpenXml.Presentation.SlideSize = Me.WorkDocument.Document.PresentationPart.Presentation.SlideSize
-        Dim actualSize As DocumentFormat.OpenXml.Presentation.SlideSize = Me.AnswerDocument.Document.PresentationPart.Presentation.SlideSize
+        Dim workSize As DocumentFormat.OpenXml.Presentation.SlideSize = Me.WorkDocument.Document.PresentationPart.Presentation.SlideSize
+        Dim answerSize As DocumentFormat.OpenXml.Presentation.SlideSize = Me.AnswerDocument.Document.PresentationPart.Presentation.SlideSize
         ' Slide size must equal the answer in both width and height, in EMU. For example, 4:3
         ' is 9144000 x 6858000 EMU, which is 10 x 7.5 inches.
-        If Me.IsSameVal_OpenXmlSimpleType(expectedSize.Cx, actualSize.Cx, Nothing) = False Then Return False
-        If Me.IsSameVal_OpenXmlSimpleType(expectedSize.Cy, actualSize.Cy, Nothing) = False Then Return False
+        If Me.IsSameVal_OpenXmlSimpleType(workSize.Cx, answerSize.Cx, Nothing) = False Then Return False
+        If Me.IsSameVal_OpenXmlSimpleType(workSize.Cy, answerSize.Cy, Nothing) = False Then Return False
         'スライドタイトルをキーにオフセットチェックをする
         For Each title As String In CheckSizeSlideTitles
             ' Only the first graphic frame on each listed slide is checked.

@@ -41,8 +41,8 @@ Public Class Verifier4_6_2
             Return False
         End If
 
-        Dim workAnswerTiming = answerSlide.Timing
-        If (workAnswerTiming Is Nothing) Then
+        Dim answerTiming = answerSlide.Timing
+        If (answerTiming Is Nothing) Then
             Return False
         End If
 
@@ -51,8 +51,8 @@ Public Class Verifier4_6_2
             Return False
         End If
 
-        Dim workAnswerTimeNodeList = workAnswerTiming.TimeNodeList
-        If (workAnswerTimeNodeList Is Nothing) Then
+        Dim answerTimeNodeList = answerTiming.TimeNodeList
+        If (answerTimeNodeList Is Nothing) Then
             Return False
         End If
 
@@ -66,11 +66,11 @@ Public Class Verifier4_6_2
             Return False
         End If
 
-        Dim workAnswerFirstNode = workAnswerTimeNodeList.GetCommonTimeNodeById(1)
+        Dim answerFirstNode = answerTimeNodeList.GetCommonTimeNodeById(1)
 
         ' The node with id 1 must also hold a sequence node whose concurrency and next action
         ' equal the model's.
-        If (IsSameCommonTimeNode1(workFirstNode, workAnswerFirstNode) = False) Then
+        If (IsSameCommonTimeNode1(workFirstNode, answerFirstNode) = False) Then
             Return False
         End If
 
@@ -80,11 +80,11 @@ Public Class Verifier4_6_2
             Return False
         End If
 
-        Dim workAnswerSecondNode = workAnswerTimeNodeList.GetCommonTimeNodeById(2)
+        Dim answerSecondNode = answerTimeNodeList.GetCommonTimeNodeById(2)
 
         ' The node with id 2 is compared only by duration and node type. Its children are
         ' checked separately below.
-        If (IsSameCommonTimeNode2(workSecondNode, workAnswerSecondNode) = False) Then
+        If (IsSameCommonTimeNode2(workSecondNode, answerSecondNode) = False) Then
             Return False
         End If
 
@@ -95,22 +95,22 @@ Public Class Verifier4_6_2
             Return False
         End If
 
-        Dim workAnswerSecondNodeChildTimeNodeList = workAnswerSecondNode.ChildTimeNodeList
+        Dim answerSecondNodeChildTimeNodeList = answerSecondNode.ChildTimeNodeList
         Dim workParallelTimeNodes = workSecondNodeChildTimeNodeList.ParallelTimeNodeList
 
-        Dim workAnswerParallelTimeNodes = workAnswerSecondNodeChildTimeNodeList.ParallelTimeNodeList
+        Dim answerParallelTimeNodes = answerSecondNodeChildTimeNodeList.ParallelTimeNodeList
 
         ' Counts must match before the element-by-element walk, or indexing the answer list
         ' could go out of range.
-        If (workParallelTimeNodes.Count <> workAnswerParallelTimeNodes.Count) Then
+        If (workParallelTimeNodes.Count <> answerParallelTimeNodes.Count) Then
             Return False
         End If
 
 
         '最初の要素ノードは同じであることを確認する
         Dim workFirstParallelNode = workParallelTimeNodes(0)
-        Dim workAnswerFirstParallelNode = workAnswerParallelTimeNodes(0)
-        If (IsSameShape(workFirstParallelNode, workAnswerFirstParallelNode) = False) Then
+        Dim answerFirstParallelNode = answerParallelTimeNodes(0)
+        If (IsSameShape(workFirstParallelNode, answerFirstParallelNode) = False) Then
             Return False
         End If
 
@@ -118,10 +118,10 @@ Public Class Verifier4_6_2
         '一つ目以降の子段落内にある効果指定ノードを定義を比較する
         For index = 1 To workParallelTimeNodes.Count - 1
             Dim workParallelNode = workParallelTimeNodes(index)
-            Dim workAnswerParallelNode = workAnswerParallelTimeNodes(index)
+            Dim answerParallelNode = answerParallelTimeNodes(index)
 
             '効果指定ノード内のアニメーション効果ノード内の[stCn]定義を解析して、目標要素を得る
-            If (IsSameParallelTimeNode(workParallelNode, workAnswerParallelNode) = False) Then
+            If (IsSameParallelTimeNode(workParallelNode, answerParallelNode) = False) Then
                 Return False
             End If
         Next
@@ -194,22 +194,22 @@ Public Class Verifier4_6_2
             Return False
         End If
 
-        Dim workAnswerFirstNodeChildTimeNodeList = answerCommonTimeNode.ChildTimeNodeList
+        Dim answerFirstNodeChildTimeNodeList = answerCommonTimeNode.ChildTimeNodeList
         Dim workFirstSequenceTimeNode = workFirstNodeChildTimeNodeList.SequenceTimeNode
 
         If (workFirstSequenceTimeNode Is Nothing) Then
             Return False
         End If
 
-        Dim workAnswerFirstSequenceTimeNode = workAnswerFirstNodeChildTimeNodeList.SequenceTimeNode
+        Dim answerFirstSequenceTimeNode = answerFirstNodeChildTimeNodeList.SequenceTimeNode
 
         ' Xor on the two flags fails when exactly one sequence runs concurrently.
-        If (workFirstSequenceTimeNode.Concurrent Xor workAnswerFirstSequenceTimeNode.Concurrent) Then
+        If (workFirstSequenceTimeNode.Concurrent Xor answerFirstSequenceTimeNode.Concurrent) Then
             Return False
         End If
 
         ' The next action must match too, so a sequence set to advance differently fails.
-        If (Not workFirstSequenceTimeNode.NextAction = workAnswerFirstSequenceTimeNode.NextAction) Then
+        If (Not workFirstSequenceTimeNode.NextAction = answerFirstSequenceTimeNode.NextAction) Then
             Return False
         End If
 

@@ -20,19 +20,19 @@ Public Class Verifier4_7_1
 
         ' Picks the first shape whose preset geometry is MathPlus. Shapes without preset
         ' geometry are skipped rather than dereferenced.
-        Dim blockArow = Function(shape As P.Presentation.Shape) shape.ShapeProperties.PresetGeometry IsNot Nothing AndAlso
+        Dim isMathPlus = Function(shape As P.Presentation.Shape) shape.ShapeProperties.PresetGeometry IsNot Nothing AndAlso
                                                shape.ShapeProperties.PresetGeometry.Preset = DrawingML.ShapeTypeValues.MathPlus
-        Dim workBlockArow = workSlide.ShapeTree.FirstOrDefault(blockArow)
-        If workBlockArow Is Nothing Then Return False
-        Dim answerBlockArow = answerSlide.ShapeTree.FirstOrDefault(blockArow)
+        Dim workPlusShape = workSlide.ShapeTree.FirstOrDefault(isMathPlus)
+        If workPlusShape Is Nothing Then Return False
+        Dim answerPlusShape = answerSlide.ShapeTree.FirstOrDefault(isMathPlus)
 
         ' The aspect-ratio lock must be set the same way as in the answer.
-        If Not IsSameVal_OpenXmlSimpleType(workBlockArow.NonVisualShapeProperties.NonVisualShapeDrawingProperties.ShapeLocks.NoChangeAspect,
-                                           answerBlockArow.NonVisualShapeProperties.NonVisualShapeDrawingProperties.ShapeLocks.NoChangeAspect, Nothing) Then Return False
+        If Not IsSameVal_OpenXmlSimpleType(workPlusShape.NonVisualShapeProperties.NonVisualShapeDrawingProperties.ShapeLocks.NoChangeAspect,
+                                           answerPlusShape.NonVisualShapeProperties.NonVisualShapeDrawingProperties.ShapeLocks.NoChangeAspect, Nothing) Then Return False
 
 
-        Dim workXfrm = workBlockArow.ShapeProperties.Transform2D
-        Dim answerXfrm = answerBlockArow.ShapeProperties.Transform2D
+        Dim workXfrm = workPlusShape.ShapeProperties.Transform2D
+        Dim answerXfrm = answerPlusShape.ShapeProperties.Transform2D
 
         ' Position is passed to IsSameValue with 101 and size with 100. The four checks run in
         ' order, and the first mismatch returns False.

@@ -45,9 +45,9 @@ Public Class Verifier4_7_2
 
         ' This selects any run whose size is not 4000, in hundredths of a point (40 pt). If
         ' such a run is found, the check fails.
-        Dim sameFontSize = Function(rp As DrawingML.RunProperties) Not rp.FontSize.Value = Verifier4_7_2.FontSize
-        Dim workFontSize = runPropList.FirstOrDefault(sameFontSize)
-        If workFontSize IsNot Nothing Then Return False
+        Dim hasOtherFontSize = Function(rp As DrawingML.RunProperties) Not rp.FontSize.Value = Verifier4_7_2.FontSize
+        Dim otherSizeRunProperties = runPropList.FirstOrDefault(hasOtherFontSize)
+        If otherSizeRunProperties IsNot Nothing Then Return False
 
         'transform2Dをチェック
         If workSp.ShapeProperties Is Nothing Then Return False

@@ -59,26 +59,25 @@ Public Class Verifier5_6_4
     ''' <remarks></remarks>
     Private Function IsSameNoteMaster() As Boolean
 
-        ' Here aGF holds the candidate's notes master and wGF holds the answer's notes master.
-        Dim aGF As NotesMaster = WorkDocument.NotesMaster
-        If aGF Is Nothing Then Return False
-        Dim wGF As NotesMaster = AnswerDocument.NotesMaster
+        Dim workNotesMaster As NotesMaster = WorkDocument.NotesMaster
+        If workNotesMaster Is Nothing Then Return False
+        Dim answerNotesMaster As NotesMaster = AnswerDocument.NotesMaster
 
         'ShapeTree
-        Dim aST As List(Of Shape) = aGF.CommonSlideData.ShapeTree
-        Dim wST As List(Of Shape) = wGF.CommonSlideData.ShapeTree
+        Dim workShapes As List(Of Shape) = workNotesMaster.CommonSlideData.ShapeTree
+        Dim answerShapes As List(Of Shape) = answerNotesMaster.CommonSlideData.ShapeTree
 
         ' Shapes are paired by index, so the number and order of the notes master shapes must
         ' match the answer.
-        If Not aST.Count = wST.Count Then Return False
+        If Not workShapes.Count = answerShapes.Count Then Return False
 
-        For i = 0 To aST.Count - 1
-            Dim aSp As Shape = aST(i)
-            Dim wSp As Shape = wST(i)
+        For i = 0 To workShapes.Count - 1
+            Dim workShape As Shape = workShapes(i)
+            Dim answerShape As Shape = answerShapes(i)
 
             'サイズ
-            If Object.Equals(aSp.Rectangle, Nothing) Then Return False
-            If Not aSp.Rectangle.Equals(wSp.Rectangle) Then Return False
+            If Object.Equals(workShape.Rectangle, Nothing) Then Return False
+            If Not workShape.Rectangle.Equals(answerShape.Rectangle) Then Return False
 
         Next
 

@@ -45,23 +45,23 @@ Public Class Verifier5_7_1
             Return False
         End If
 
-        Dim workBlipFill As Drawing.SourceRectangle = workPic.BlipFill.SourceRectangle
-        If (workBlipFill Is Nothing) Then
+        Dim workSourceRectangle As Drawing.SourceRectangle = workPic.BlipFill.SourceRectangle
+        If (workSourceRectangle Is Nothing) Then
             Return False
         End If
-        Dim answerBlipFill As Drawing.SourceRectangle = answerPic.BlipFill.SourceRectangle
+        Dim answerSourceRectangle As Drawing.SourceRectangle = answerPic.BlipFill.SourceRectangle
         ' All four crop edges must equal the answer exactly; there is no tolerance here, unlike
         ' the position checks in Verifier5_7_3.
-        If (workBlipFill.Bottom <> answerBlipFill.Bottom) Then
+        If (workSourceRectangle.Bottom <> answerSourceRectangle.Bottom) Then
             Return False
         End If
-        If (workBlipFill.Left <> answerBlipFill.Left) Then
+        If (workSourceRectangle.Left <> answerSourceRectangle.Left) Then
             Return False
         End If
-        If (workBlipFill.Right <> answerBlipFill.Right) Then
+        If (workSourceRectangle.Right <> answerSourceRectangle.Right) Then
             Return False
         End If
-        If (workBlipFill.Top <> answerBlipFill.Top) Then
+        If (workSourceRectangle.Top <> answerSourceRectangle.Top) Then
             Return False
         End If
 
@@ -74,10 +74,10 @@ Public Class Verifier5_7_1
             Return False
         End If
         ' タイル
-        Dim workTile As DocumentFormat.OpenXml.Drawing.FillRectangle = _
+        Dim workFillRectangle As DocumentFormat.OpenXml.Drawing.FillRectangle = _
             workStretch.Elements(Of DocumentFormat.OpenXml.Drawing.FillRectangle).FirstOrDefault()
         ' Any fill rectangle under the stretch fails the check, whatever its values.
-        If (workTile IsNot Nothing) Then
+        If (workFillRectangle IsNot Nothing) Then
             Return False
         End If
 

@@ -93,9 +93,9 @@ Public Class Verifier5_7_3
             ElseIf ((workShape.ShapeProperties Is Nothing) AndAlso (answerShape.ShapeProperties Is Nothing)) Then
                 Continue For
             End If
-            Dim workShpProp As Drawing.Transform2D = workShape.ShapeProperties.Transform2D
-            Dim answerShpProp As Drawing.Transform2D = answerShape.ShapeProperties.Transform2D
-            If Not IsSameTransform2D(workShpProp, answerShpProp) Then
+            Dim workShapeXfrm As Drawing.Transform2D = workShape.ShapeProperties.Transform2D
+            Dim answerShapeXfrm As Drawing.Transform2D = answerShape.ShapeProperties.Transform2D
+            If Not IsSameTransform2D(workShapeXfrm, answerShapeXfrm) Then
                 Return False
             End If
         Next
