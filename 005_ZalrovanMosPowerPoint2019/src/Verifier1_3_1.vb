@@ -29,13 +29,13 @@ Public Class Verifier1_3_1
         ' drawing fails here.
         If Not workSlide.ShapeTree.Count = answerSlide.ShapeTree.Count Then Return False
 
-        'WordArtオブジェクトの取得
-        Dim WorkWordArt As IEnumerable(Of AlternateContent) = workSlide.ShapeTree.GetAlternateContent()
+        'インクオブジェクトの取得
+        Dim workInks As IEnumerable(Of AlternateContent) = workSlide.ShapeTree.GetAlternateContent()
 
         ' Every alternate-content element on the slide is read as an ink drawing, and each one
         ' must pass the brush checks.
-        For Each WordArt As AlternateContent In WorkWordArt
-            Dim inkBrushProperties As Dictionary(Of String, String) = GetInkBrushProperty(WordArt.Choice.ContentPart.InkXML)
+        For Each ink As AlternateContent In workInks
+            Dim inkBrushProperties As Dictionary(Of String, String) = GetInkBrushProperty(ink.Choice.ContentPart.InkXML)
             ' tip and rasterOp must be present and inkEffects must be absent. Other keys are
             ' checked only when present, so a missing width or color still passes.
             If Not inkBrushProperties.ContainsKey("tip") Then Return False
@@ -57,7 +57,7 @@ Public Class Verifier1_3_1
                         If Not pair.Value.Equals("1") Then Return False
                 End Select
             Next
-            Dim inkTransform As DocumentFormat.OpenXml.Office2010.PowerPoint.Transform2D = WordArt.Choice.ContentPart.Source.Elements(Of DocumentFormat.OpenXml.Office2010.PowerPoint.Transform2D)().FirstOrDefault
+            Dim inkTransform As DocumentFormat.OpenXml.Office2010.PowerPoint.Transform2D = ink.Choice.ContentPart.Source.Elements(Of DocumentFormat.OpenXml.Office2010.PowerPoint.Transform2D)().FirstOrDefault
             If minX > inkTransform.Offset.X.Value Then minX = inkTransform.Offset.X.Value
             If minY > inkTransform.Offset.Y.Value Then minY = inkTransform.Offset.Y.Value
 

@@ -25,31 +25,31 @@ Public Class Verifier1_4_5
 
         ' Only the first audio element of each slide is used. SlideCount and RepeatCount are
         ' checked on the learner's audio alone.
-        Dim nvpPr As Presentation.Audio = targetSlide.Source.Descendants(Of Presentation.Audio).FirstOrDefault
-        Dim nvpPr2 As Presentation.Audio = answerSlide.Source.Descendants(Of Presentation.Audio).FirstOrDefault
-        If nvpPr Is Nothing Then
+        Dim workAudio As Presentation.Audio = targetSlide.Source.Descendants(Of Presentation.Audio).FirstOrDefault
+        Dim answerAudio As Presentation.Audio = answerSlide.Source.Descendants(Of Presentation.Audio).FirstOrDefault
+        If workAudio Is Nothing Then
             Return False
         End If
 
         '停止中の表示設定を出題、解答で比較する
         If Not Me.IsSameVal_OpenXmlSimpleType(
-            nvpPr.CommonMediaNode.ShowWhenStopped,
-            nvpPr2.CommonMediaNode.ShowWhenStopped) Then
+            workAudio.CommonMediaNode.ShowWhenStopped,
+            answerAudio.CommonMediaNode.ShowWhenStopped) Then
             Return False
         End If
 
         'スライド数の指定がないこと
-        If nvpPr.CommonMediaNode.SlideCount IsNot Nothing Then
+        If workAudio.CommonMediaNode.SlideCount IsNot Nothing Then
             Return False
         End If
         '繰り返し回数の指定がないこと
-        If nvpPr.CommonMediaNode.CommonTimeNode.RepeatCount IsNot Nothing Then
+        If workAudio.CommonMediaNode.CommonTimeNode.RepeatCount IsNot Nothing Then
             Return False
         End If
         'Fillを出題と解答で比較
         If Not Me.IsSameVal_OpenXmlSimpleType(
-            nvpPr.CommonMediaNode.CommonTimeNode.Fill,
-            nvpPr2.CommonMediaNode.CommonTimeNode.Fill) Then
+            workAudio.CommonMediaNode.CommonTimeNode.Fill,
+            answerAudio.CommonMediaNode.CommonTimeNode.Fill) Then
             Return False
         End If
 

@@ -24,37 +24,37 @@ Public Class Verifier1_6_4
         Dim workHandoutMaster As HandoutMaster = workHandoutMasters.FirstOrDefault()
 
         ' The header placeholder must exist and hold no text at all.
-        Dim dateTimeShape As Shape = workHandoutMaster.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp As Shape) sp.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.Header)
-        If dateTimeShape Is Nothing Then Return False
-        If dateTimeShape.InnerText.Equals(String.Empty) = False Then Return False
+        Dim headerShape As Shape = workHandoutMaster.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp As Shape) sp.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.Header)
+        If headerShape Is Nothing Then Return False
+        If headerShape.InnerText.Equals(String.Empty) = False Then Return False
 
-        Dim dateTimeShape2 As Shape = workHandoutMaster.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp As Shape) sp.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.DateAndTime)
-        If dateTimeShape2 Is Nothing Then Return False
-        If dateTimeShape2.TextBody Is Nothing Then Return False
+        Dim dateTimeShape As Shape = workHandoutMaster.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp As Shape) sp.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.DateAndTime)
+        If dateTimeShape Is Nothing Then Return False
+        If dateTimeShape.TextBody Is Nothing Then Return False
         ' The date text is checked on the whole shape and again as a single paragraph, so the same
         ' words split over two paragraphs fail.
-        If MeanDateAndTimeText.Equals(dateTimeShape2.InnerText) = False Then Return False
-        Dim dateAndTimeTextBody As PowerPoint2016Wrapper.Presentation.TextBody = dateTimeShape2.TextBody
+        If MeanDateAndTimeText.Equals(dateTimeShape.InnerText) = False Then Return False
+        Dim dateAndTimeTextBody As PowerPoint2016Wrapper.Presentation.TextBody = dateTimeShape.TextBody
         If dateAndTimeTextBody.Paragraphs Is Nothing Then Return False
         If dateAndTimeTextBody.Paragraphs.Count <> 1 Then Return False
         Dim dateAndTimeParagraph As Paragraph = dateAndTimeTextBody.Paragraphs.FirstOrDefault()
         If MeanDateAndTimeText.Equals(dateAndTimeParagraph.Text) = False Then Return False
 
-        Dim dateTimeShape3 As Shape = workHandoutMaster.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp As Shape) sp.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.Footer)
-        If dateTimeShape3 Is Nothing Then Return False
-        If dateTimeShape3.TextBody Is Nothing Then Return False
-        Dim footerTextBody As PowerPoint2016Wrapper.Presentation.TextBody = dateTimeShape3.TextBody
+        Dim footerShape As Shape = workHandoutMaster.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp As Shape) sp.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.Footer)
+        If footerShape Is Nothing Then Return False
+        If footerShape.TextBody Is Nothing Then Return False
+        Dim footerTextBody As PowerPoint2016Wrapper.Presentation.TextBody = footerShape.TextBody
         If footerTextBody.Paragraphs Is Nothing Then Return False
         If footerTextBody.Paragraphs.Count <> 1 Then Return False
         Dim footerParagraph As Paragraph = footerTextBody.Paragraphs.FirstOrDefault()
         ' The footer is checked only through its single paragraph.
         If MeanFooterText.Equals(footerParagraph.Text) = False Then Return False
 
-        Dim dateTimeShape4 As Shape = workHandoutMaster.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp As Shape) sp.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.SlideNumber)
-        If dateTimeShape4 Is Nothing Then Return False
+        Dim slideNumberShape As Shape = workHandoutMaster.CommonSlideData.ShapeTree.FirstOrDefault(Function(sp As Shape) sp.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.SlideNumber)
+        If slideNumberShape Is Nothing Then Return False
         ' The whole shape text must equal the field text, so any extra words beside the number
         ' fail.
-        If dateTimeShape4.InnerText.Equals(MeanSlideNumberText) = False Then Return False
+        If slideNumberShape.InnerText.Equals(MeanSlideNumberText) = False Then Return False
 
         Return True
     End Function

@@ -32,21 +32,21 @@ Public Class Verifier2_5_1
             Return False
         End If
 
-        Dim workGf As DocumentFormat.OpenXml.Presentation.GroupShape = workFirstSlide.ShapeTree.Source.Elements(Of DocumentFormat.OpenXml.Presentation.GroupShape).FirstOrDefault()
-        Dim answerGf As DocumentFormat.OpenXml.Presentation.GroupShape = answerFirstSlide.ShapeTree.Source.Elements(Of DocumentFormat.OpenXml.Presentation.GroupShape).FirstOrDefault()
+        Dim workGroupShape As DocumentFormat.OpenXml.Presentation.GroupShape = workFirstSlide.ShapeTree.Source.Elements(Of DocumentFormat.OpenXml.Presentation.GroupShape).FirstOrDefault()
+        Dim answerGroupShape As DocumentFormat.OpenXml.Presentation.GroupShape = answerFirstSlide.ShapeTree.Source.Elements(Of DocumentFormat.OpenXml.Presentation.GroupShape).FirstOrDefault()
 
         ' Only p:sp children are compared, and they are paired by position, so reordering shapes
         ' inside the group fails. Pictures or groups nested inside the group are not checked.
-        Dim awsShapes = workGf.Elements(Of DocumentFormat.OpenXml.Presentation.Shape)()
-        Dim answerShapes = answerGf.Elements(Of DocumentFormat.OpenXml.Presentation.Shape)()
-        If awsShapes.Count <> answerShapes.Count Then
+        Dim workShapes = workGroupShape.Elements(Of DocumentFormat.OpenXml.Presentation.Shape)()
+        Dim answerShapes = answerGroupShape.Elements(Of DocumentFormat.OpenXml.Presentation.Shape)()
+        If workShapes.Count <> answerShapes.Count Then
             Return False
         End If
-        For i As Integer = 0 To awsShapes.Count - 1
-            Dim awsShape As DocumentFormat.OpenXml.Presentation.Shape = awsShapes(i)
+        For i As Integer = 0 To workShapes.Count - 1
+            Dim workShape As DocumentFormat.OpenXml.Presentation.Shape = workShapes(i)
             Dim answerShape As DocumentFormat.OpenXml.Presentation.Shape = answerShapes(i)
 
-            If Not Me.IsSameShape(awsShape, answerShape) Then
+            If Not Me.IsSameShape(workShape, answerShape) Then
                 Return False
             End If
         Next

@@ -16,12 +16,12 @@ Public Class Verifier4_1_3
 
     Protected Overrides Function VerifyInner() As Boolean
 
-        Dim colSlideLayouts As IEnumerable(Of SlideMaster) = WorkDocument.SlideMasters
+        Dim colSlideMasters As IEnumerable(Of SlideMaster) = WorkDocument.SlideMasters
 
         ' Exactly one slide master is allowed; a second master fails the check.
-        If colSlideLayouts.Count <> 1 Then Return False
+        If colSlideMasters.Count <> 1 Then Return False
 
-        Dim objSlideMaster As SlideMaster = colSlideLayouts.FirstOrDefault()
+        Dim objSlideMaster As SlideMaster = colSlideMasters.FirstOrDefault()
         Dim colParts As IEnumerable(Of SlideLayoutPart) = objSlideMaster.Source.SlideMasterPart.SlideLayoutParts
         ' The layout is found by the name stored in its common slide data.
         Dim objSlideLayoutPart As SlideLayoutPart = colParts.FirstOrDefault(Function(sp) sp.SlideLayout.CommonSlideData.Name.Value.Equals(MeanTitleText))

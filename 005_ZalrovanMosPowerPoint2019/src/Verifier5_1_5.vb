@@ -24,23 +24,23 @@ Public Class Verifier5_1_5
         Dim yAdd As Long = 0
 
         ' スライドを取得
-        Dim pstSlide As Presentation.Slide = MyBase.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
+        Dim workSlide As Presentation.Slide = MyBase.WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
 
-        If pstSlide Is Nothing Then
+        If workSlide Is Nothing Then
             Return False
         End If
 
         Dim ansSlide As Presentation.Slide = MyBase.AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
 
         ' スライドシェイプ数のチェック
-        If pstSlide.ShapeTree.Count <> ansSlide.ShapeTree.Count Then
+        If workSlide.ShapeTree.Count <> ansSlide.ShapeTree.Count Then
             ' The shape count must equal the answer slide's, so an extra or missing stroke fails
             ' before any pen settings are read.
             Return False
         End If
 
         ' スライドのアルタネートコンテンツ取得
-        Dim inkObjects = pstSlide.ShapeTree.GetAlternateContent
+        Dim inkObjects = workSlide.ShapeTree.GetAlternateContent
 
         If inkObjects Is Nothing Then
             Return False

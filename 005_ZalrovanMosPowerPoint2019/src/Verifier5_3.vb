@@ -442,11 +442,11 @@ Public Class Verifier5_3_5
         Next
 
         Dim AnswerUnknown3DModel_Light As Xml.XmlNodeList = AnswerUnknownXml.GetElementsByTagName("am3d:ptLight")
-        For Each WorkPtLightNode As Xml.XmlNode In AnswerUnknown3DModel_Light
+        For Each AnswerPtLightNode As Xml.XmlNode In AnswerUnknown3DModel_Light
 
-            Dim AnswerPtLightClr As Xml.XmlNode = WorkPtLightNode.SelectSingleNode("am3d:clr", AnswerUnknownNsManager)
-            Dim AnswerPtLightIntensity As Xml.XmlNode = WorkPtLightNode.SelectSingleNode("am3d:intensity", AnswerUnknownNsManager)
-            Dim AnswerPtLightPos As Xml.XmlNode = WorkPtLightNode.SelectSingleNode("am3d:pos", AnswerUnknownNsManager)
+            Dim AnswerPtLightClr As Xml.XmlNode = AnswerPtLightNode.SelectSingleNode("am3d:clr", AnswerUnknownNsManager)
+            Dim AnswerPtLightIntensity As Xml.XmlNode = AnswerPtLightNode.SelectSingleNode("am3d:intensity", AnswerUnknownNsManager)
+            Dim AnswerPtLightPos As Xml.XmlNode = AnswerPtLightNode.SelectSingleNode("am3d:pos", AnswerUnknownNsManager)
 
             Dim AnswerPtLight = New Object3DPtLight(AnswerPtLightClr.OuterXml, AnswerPtLightIntensity.OuterXml, AnswerPtLightPos.OuterXml)
 

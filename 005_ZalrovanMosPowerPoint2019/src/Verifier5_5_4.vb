@@ -64,76 +64,76 @@ Public Class Verifier5_5_4
 
 
         ' The tmRoot node's child list holds both the main sequence and the p:audio media node.
-        Dim mainSeq As PowerPoint2016Wrapper.Presentation.CommonTimeNode = t.TimeNodeList.ParallelTimeNode.CommonTimeNode
-        Dim mainSeqChilds As PowerPoint2016Wrapper.Presentation.SequenceTimeNode = mainSeq.ChildTimeNodeList.SequenceTimeNode
-        If mainSeqChilds Is Nothing Then
+        Dim rootCommonTimeNode As PowerPoint2016Wrapper.Presentation.CommonTimeNode = t.TimeNodeList.ParallelTimeNode.CommonTimeNode
+        Dim mainSequence As PowerPoint2016Wrapper.Presentation.SequenceTimeNode = rootCommonTimeNode.ChildTimeNodeList.SequenceTimeNode
+        If mainSequence Is Nothing Then
             Return False
         End If
         ' 前への条件
-        Dim pPres = mainSeqChilds.Source.Elements(Of Presentation.PreviousConditionList).FirstOrDefault()
-        If pPres Is Nothing Then
+        Dim previousConditions = mainSequence.Source.Elements(Of Presentation.PreviousConditionList).FirstOrDefault()
+        If previousConditions Is Nothing Then
             Return False
         End If
 
         '次への自動連係
-        Dim nPres = mainSeqChilds.Source.Elements(Of Presentation.NextConditionList).FirstOrDefault()
-        If nPres Is Nothing Then
+        Dim nextConditions = mainSequence.Source.Elements(Of Presentation.NextConditionList).FirstOrDefault()
+        If nextConditions Is Nothing Then
             Return False
         End If
 
         '継続時間 不定 ノードの種類 メインシーケンス
-        If mainSeqChilds.CommonTimeNode Is Nothing Then
+        If mainSequence.CommonTimeNode Is Nothing Then
             Return False
         End If
 
-        If mainSeqChilds.CommonTimeNode.Duration <> "indefinite" Then
+        If mainSequence.CommonTimeNode.Duration <> "indefinite" Then
             Return False
         End If
 
         ' ノードの種類
-        If mainSeqChilds.CommonTimeNode.NodeType <> Presentation.TimeNodeValues.MainSequence Then
+        If mainSequence.CommonTimeNode.NodeType <> Presentation.TimeNodeValues.MainSequence Then
             Return False
         End If
 
         ' 音楽
-        Dim childParallelTimeNodeAudio As PowerPoint2016Wrapper.Presentation.CommonTimeNode = mainSeqChilds.CommonTimeNode
+        Dim mainSequenceCommonTimeNode As PowerPoint2016Wrapper.Presentation.CommonTimeNode = mainSequence.CommonTimeNode
         ' Exactly one click group is allowed under the main sequence, so a second animation fails
         ' the check.
-        If childParallelTimeNodeAudio.ChildTimeNodeList Is Nothing Then
+        If mainSequenceCommonTimeNode.ChildTimeNodeList Is Nothing Then
             Return False
         End If
 
         ' 数
-        If childParallelTimeNodeAudio.ChildTimeNodeList.ParallelTimeNodeList.Count <> 1 Then
+        If mainSequenceCommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList.Count <> 1 Then
             Return False
         End If
 
-        Dim audioException = childParallelTimeNodeAudio.ChildTimeNodeList.ParallelTimeNodeList.FirstOrDefault()
+        Dim clickGroup = mainSequenceCommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList.FirstOrDefault()
 
-        If audioException.CommonTimeNode Is Nothing Then
+        If clickGroup.CommonTimeNode Is Nothing Then
             Return False
         End If
-        Dim audioExceptionCommon = audioException.CommonTimeNode
+        Dim clickGroupCommonTimeNode = clickGroup.CommonTimeNode
         ' 補完開始
-        If audioExceptionCommon.Fill <> Presentation.TimeNodeFillValues.Hold Then
+        If clickGroupCommonTimeNode.Fill <> Presentation.TimeNodeFillValues.Hold Then
             Return False
         End If
 
         ' 開始条件
-        If audioExceptionCommon.StartConditionList Is Nothing Then
+        If clickGroupCommonTimeNode.StartConditionList Is Nothing Then
             Return False
         End If
 
         ' クリック時
-        Dim startExce = audioExceptionCommon.StartConditionList
+        Dim clickGroupStartConditions = clickGroupCommonTimeNode.StartConditionList
         ' A delay of "indefinite" means the group waits for a trigger instead of starting on a
         ' timer.
-        If startExce.FirstOrDefault(Function(c) c.Delay IsNot Nothing AndAlso c.Delay.Equals("indefinite")) Is Nothing Then
+        If clickGroupStartConditions.FirstOrDefault(Function(c) c.Delay IsNot Nothing AndAlso c.Delay.Equals("indefinite")) Is Nothing Then
             Return False
         End If
 
         '音楽
-        Dim startAudio = mainSeqChilds.CommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList.FirstOrDefault().CommonTimeNode.StartConditionList
+        Dim startAudio = mainSequence.CommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList.FirstOrDefault().CommonTimeNode.StartConditionList
         ' This reads the same group again and also requires an onBegin event among its conditions.
         If startAudio.FirstOrDefault(Function(c) c.Delay IsNot Nothing AndAlso c.Delay.Equals("indefinite") AndAlso c.[Event] = Presentation.TriggerEventValues.OnBegin) Is Nothing Then
             Return False
@@ -143,14 +143,14 @@ Public Class Verifier5_5_4
         ' オーディオのタイム
 
         ' 数
-        If audioException.CommonTimeNode.ChildTimeNodeList Is Nothing Then
+        If clickGroup.CommonTimeNode.ChildTimeNodeList Is Nothing Then
             Return False
         End If
         ' Exactly one nested group is allowed, and it must start with delay "0".
-        If audioException.CommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList.Count <> 1 Then
+        If clickGroup.CommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList.Count <> 1 Then
             Return False
         End If
-        Dim audioTime = audioException.CommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList.FirstOrDefault()
+        Dim audioTime = clickGroup.CommonTimeNode.ChildTimeNodeList.ParallelTimeNodeList.FirstOrDefault()
 
         If audioTime.CommonTimeNode Is Nothing Then
             Return False
@@ -224,7 +224,7 @@ Public Class Verifier5_5_4
         ' Only p:audio elements directly under the root's child list are searched. The first spTgt
         ' spid must equal the picture's id, so an audio node that targets a different shape is
         ' ignored.
-        Dim audioFinalElement = mainSeq.ChildTimeNodeList.Source.Elements(Of Presentation.Audio)().FirstOrDefault(Function(p) p.Descendants(Of Presentation.ShapeTarget)().FirstOrDefault() IsNot Nothing AndAlso p.Descendants(Of Presentation.ShapeTarget)().FirstOrDefault().ShapeId IsNot Nothing AndAlso p.Descendants(Of Presentation.ShapeTarget)().FirstOrDefault().ShapeId.Value.Equals(audioId))
+        Dim audioFinalElement = rootCommonTimeNode.ChildTimeNodeList.Source.Elements(Of Presentation.Audio)().FirstOrDefault(Function(p) p.Descendants(Of Presentation.ShapeTarget)().FirstOrDefault() IsNot Nothing AndAlso p.Descendants(Of Presentation.ShapeTarget)().FirstOrDefault().ShapeId IsNot Nothing AndAlso p.Descendants(Of Presentation.ShapeTarget)().FirstOrDefault().ShapeId.Value.Equals(audioId))
 
         ' 手順5 対象のオーディオ
         If audioFinalElement Is Nothing Then
