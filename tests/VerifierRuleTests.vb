@@ -72,6 +72,11 @@ Public Class VerifierRuleTests
         Return $"<p:pic><p:nvPicPr><p:cNvPr id=""4"" name=""{name}""/><p:cNvPicPr/><p:nvPr>{extension}</p:nvPr></p:nvPicPr><p:blipFill/><p:spPr/></p:pic>"
     End Function
 
+    ' A shape that is no placeholder: a text box.
+    Private Shared Function TextBox(id As Integer, name As String, text As String) As String
+        Return $"<p:sp><p:nvSpPr><p:cNvPr id=""{id}"" name=""{name}""/><p:cNvSpPr txBox=""1""/><p:nvPr/></p:nvSpPr><p:spPr/><p:txBody><a:bodyPr/><a:p><a:r><a:t>{text}</a:t></a:r></a:p></p:txBody></p:sp>"
+    End Function
+
     ' A deck of eight slides with one custom show of the given slides (numbered from 1).
     Private Shared Sub WriteCustomShow(path As String, name As String, ParamArray slides As Integer())
         WriteDeck(path, "1", "2", "3", "4", "5", "6", "7", "8")
@@ -84,13 +89,14 @@ Public Class VerifierRuleTests
     End Sub
 #End Region
 
-    ' Verifier1_5_1: the slide found by its title, its timing tree (a muted video node) and the picture the node
+    ' Verifier1_5_1: the slide found by its title (its title placeholder's text, whatever shape comes first), its timing tree (a muted video node) and the picture the node
     ' targets, found by id.
     <Fact>
     Public Sub TheVideoTimingIsReadFromTheSlideFoundByTitle()
         Dim timing = Function(mute As String) $"<p:timing><p:tnLst><p:par><p:cTn id=""1"" dur=""indefinite"" restart=""never"" nodeType=""tmRoot""><p:childTnLst><p:video><p:cMediaNode mute=""{mute}""><p:cTn id=""2"" fill=""remove"" display=""0""><p:stCondLst><p:cond delay=""indefinite""/></p:stCondLst></p:cTn><p:tgtEl><p:spTgt spid=""4""/></p:tgtEl></p:cMediaNode></p:video></p:childTnLst></p:cTn></p:par></p:tnLst></p:timing>"
         Dim answer As Action(Of String) = Sub(path) WriteSlides(path, Slide(Title("当店のご案内")))
         Assert.True(Verify("1-5-1", "p1-5-2.pptx", answer, Sub(path) WriteSlides(path, Slide(Title("表紙")), Slide(Title("当店のご案内") & Picture("ferret"), timing("1")))))
+        Assert.True(Verify("1-5-1", "p1-5-2.pptx", answer, Sub(path) WriteSlides(path, Slide(TextBox(3, "メモ", "注意") & Title("当店のご案内") & Picture("ferret"), timing("1")))))
         Assert.False(Verify("1-5-1", "p1-5-2.pptx", answer, Sub(path) WriteSlides(path, Slide(Title("当店のご案内") & Picture("ferret"), timing("0")))))
         Assert.False(Verify("1-5-1", "p1-5-2.pptx", answer, Sub(path) WriteSlides(path, Slide(Title("当店のご案内") & Picture("cat"), timing("1")))))
         Assert.False(Verify("1-5-1", "p1-5-2.pptx", answer, Sub(path) WriteSlides(path, Slide(Title("ご案内") & Picture("ferret"), timing("1")))))

@@ -31,7 +31,7 @@ Public Class Verifier4_3_4
 
         ' プレースホルダーの数量が異なれば不正
         Dim workPlaceholders = targetWorkSlid.ShapeTree.Where(
-            Function(s) s.PlaceHolderType <> Nothing AndAlso Not s.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.SlideNumber)
+            Function(s) s.PlaceHolderType <> Shape.NotPlaceholder AndAlso s.PlaceHolderType <> Nothing AndAlso Not s.PlaceHolderType = DocumentFormat.OpenXml.Presentation.PlaceholderValues.SlideNumber)
         ' Any non-slide-number placeholder fails, whatever the answer slide holds.
         If workPlaceholders.Count <> 0 Then
             Return False

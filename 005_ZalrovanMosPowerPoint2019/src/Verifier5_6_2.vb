@@ -15,15 +15,16 @@ Public Class Verifier5_6_2
 
     Protected Overrides Function VerifyInner() As Boolean
 
-        ' Both slides are found by title. Below, shapes whose placeholder type is 0 or Object are
-        ' allowed, and any other placeholder on the learner's slide fails the check.
+        ' Both slides are found by title. Below, shapes that are no placeholder and placeholders
+        ' of type 0 (Title) or Object are allowed; any other placeholder on the learner's slide
+        ' fails the check.
         Dim workSlide = WorkDocument.Slides.GetBySlideTitle(MeanTitleText)
         Dim answerSlide = AnswerDocument.Slides.GetBySlideTitle(MeanTitleText)
         If workSlide Is Nothing Then Return False
 
         'タイトル とコンテンツ のレイアウト（タイトルのみのレイアウト）なので　title,body がない
         If workSlide.ShapeTree.Where(
-            Function(s) ((s.PlaceHolderType <> 0) AndAlso (s.PlaceHolderType <> PlaceholderValues.Object))
+            Function(s) ((s.PlaceHolderType <> PowerPoint2016Wrapper.Presentation.Shape.NotPlaceholder) AndAlso (s.PlaceHolderType <> 0) AndAlso (s.PlaceHolderType <> PlaceholderValues.Object))
             ).Count <> 0 Then Return False
 
         ' mc:AlternateContent requires="cx" となっている拡張パートがあることまでのチェック

@@ -18,6 +18,11 @@ Namespace PowerPoint2016Wrapper.Presentation
         Private _shapeProperties As ShapeProperties
         Private _shapeStyle As ShapeStyle
 
+        ''' <summary>
+        ''' PlaceHolderType of a shape that is no placeholder; it equals no placeholder type.
+        ''' </summary>
+        Public Const NotPlaceholder As PlaceholderValues = CType(-1, PlaceholderValues)
+
         Public Sub New(document As PresentationDocument, slide As Slide, sp As DocumentFormat.OpenXml.Presentation.Shape)
             MyBase.New(document, sp)
             _slide = slide
@@ -114,15 +119,15 @@ Namespace PowerPoint2016Wrapper.Presentation
         Public ReadOnly Property PlaceHolderType As PlaceholderValues
             Get
                 If Source.NonVisualShapeProperties Is Nothing Then
-                    Return Nothing
+                    Return NotPlaceholder
                 End If
 
                 If Source.NonVisualShapeProperties.ApplicationNonVisualDrawingProperties Is Nothing Then
-                    Return Nothing
+                    Return NotPlaceholder
                 End If
 
                 If Source.NonVisualShapeProperties.ApplicationNonVisualDrawingProperties.PlaceholderShape Is Nothing Then
-                    Return Nothing
+                    Return NotPlaceholder
                 End If
 
                 ' A placeholder with no type attribute is reported as Object, which is the schema
