@@ -77,6 +77,50 @@ Public Class VerifierRuleTests
         Return $"<p:sp><p:nvSpPr><p:cNvPr id=""{id}"" name=""{name}""/><p:cNvSpPr txBox=""1""/><p:nvPr/></p:nvSpPr><p:spPr/><p:txBody><a:bodyPr/><a:p><a:r><a:t>{text}</a:t></a:r></a:p></p:txBody></p:sp>"
     End Function
 
+    ' Adds a SmartArt graphic to a slide (numbered from 1): its data model of one document point, its layout, style
+    ' and colours, and the drawing PowerPoint keeps of it, which holds the given shapes.
+    Private Shared Sub AddDiagram(path As String, slide As Integer, Optional shapes As String = "")
+        Const Diagram As String = "xmlns:dgm=""http://schemas.openxmlformats.org/drawingml/2006/diagram"""
+        Using document = Packaging.PresentationDocument.Open(path, True)
+            Dim presentation = document.PresentationPart
+            Dim part = CType(presentation.GetPartById(presentation.Presentation.SlideIdList.Elements(Of P.SlideId)()(slide - 1).RelationshipId), SlidePart)
+            Dim data = part.AddNewPart(Of DiagramDataPart)()
+            data.DataModelRoot = New DGM.DataModelRoot($"<dgm:dataModel {Diagram}><dgm:ptLst><dgm:pt modelId=""1"" type=""doc""><dgm:prSet/></dgm:pt></dgm:ptLst></dgm:dataModel>")
+            Dim layout = part.AddNewPart(Of DiagramLayoutDefinitionPart)()
+            layout.LayoutDefinition = New DGM.LayoutDefinition($"<dgm:layoutDef {Diagram}/>")
+            Dim style = part.AddNewPart(Of DiagramStylePart)()
+            style.StyleDefinition = New DGM.StyleDefinition($"<dgm:styleDef {Diagram}/>")
+            Dim colors = part.AddNewPart(Of DiagramColorsPart)()
+            colors.ColorsDefinition = New DGM.ColorsDefinition($"<dgm:colorsDef {Diagram}/>")
+            part.AddNewPart(Of DiagramPersistLayoutPart)().Drawing = New DocumentFormat.OpenXml.Office.Drawing.Drawing(
+                $"<dsp:drawing xmlns:dsp=""http://schemas.microsoft.com/office/drawing/2008/diagram"" {Namespaces}><dsp:spTree><dsp:nvGrpSpPr><dsp:cNvPr id=""0"" name=""""/><dsp:cNvGrpSpPr/></dsp:nvGrpSpPr><dsp:grpSpPr/>{shapes}</dsp:spTree></dsp:drawing>")
+            part.Slide.CommonSlideData.ShapeTree.Append(New P.GraphicFrame(
+                $"<p:graphicFrame {Namespaces}><p:nvGraphicFramePr><p:cNvPr id=""5"" name=""SmartArt""/><p:cNvGraphicFramePr/><p:nvPr/></p:nvGraphicFramePr><p:xfrm><a:off x=""0"" y=""0""/><a:ext cx=""0"" cy=""0""/></p:xfrm><a:graphic><a:graphicData uri=""http://schemas.openxmlformats.org/drawingml/2006/diagram"">" &
+                $"<dgm:relIds {Diagram} r:dm=""{part.GetIdOfPart(data)}"" r:lo=""{part.GetIdOfPart(layout)}"" r:qs=""{part.GetIdOfPart(style)}"" r:cs=""{part.GetIdOfPart(colors)}""/></a:graphicData></a:graphic></p:graphicFrame>"))
+            part.Slide.Save()
+        End Using
+        ' The program pairs the drawing with the layout by number, in the folder PowerPoint keeps both in
+        ' (diagrams/layout1.xml, diagrams/drawing1.xml); the SDK puts them at graphics/layout1.xml and diagrams/drawing.xml.
+        Dim moves = {("graphics/layout1.xml", "diagrams/layout1.xml"), ("diagrams/drawing.xml", "diagrams/drawing1.xml")}
+        Using zip = ZipFile.Open(path, ZipArchiveMode.Update)
+            For Each entry In zip.Entries.ToList()
+                Dim text As String
+                Using reader As New StreamReader(entry.Open())
+                    text = reader.ReadToEnd()
+                End Using
+                Dim name As String = entry.FullName
+                For Each move In moves
+                    text = text.Replace(move.Item1, move.Item2)
+                    name = name.Replace(move.Item1, move.Item2)
+                Next
+                entry.Delete()
+                Using writer As New StreamWriter(zip.CreateEntry(name).Open())
+                    writer.Write(text)
+                End Using
+            Next
+        End Using
+    End Sub
+
     ' A deck of eight slides with one custom show of the given slides (numbered from 1).
     Private Shared Sub WriteCustomShow(path As String, name As String, ParamArray slides As Integer())
         WriteDeck(path, "1", "2", "3", "4", "5", "6", "7", "8")
@@ -173,6 +217,20 @@ Public Class VerifierRuleTests
         Dim answer As Action(Of String) = Sub(path) WriteSlides(path, audio("afterEffect"))
         Assert.True(Verify("4-3-2", "p4-3-3.pptx", answer, Sub(path) WriteSlides(path, audio("afterEffect"))))
         Assert.False(Verify("4-3-2", "p4-3-3.pptx", answer, Sub(path) WriteSlides(path, audio("clickEffect"))))
+    End Sub
+
+    ' Verifier3_4_1: the SmartArt text on the slide ことわざとは is the answer's, and on the slide 雨降って地固まる the text box
+    ' テキスト ボックス 7 holds the answer's text and is the target of an animation.
+    <Fact>
+    Public Sub TheTextBoxWithTheAnswersTextIsAnimated()
+        Dim deck = Function(animated As Boolean) CType(
+            Sub(path As String)
+                WriteSlides(path, Slide(Title("ことわざとは")), Slide(Title("雨降って地固まる") & TextBox(3, "テキスト ボックス 7", "雨が降った後は"),
+                    If(animated, "<p:timing><p:tnLst><p:par><p:cTn id=""1"" dur=""indefinite"" restart=""never"" nodeType=""tmRoot""><p:childTnLst><p:set><p:cBhvr><p:cTn id=""2"" dur=""1""/><p:tgtEl><p:spTgt spid=""3""/></p:tgtEl></p:cBhvr></p:set></p:childTnLst></p:cTn></p:par></p:tnLst></p:timing>", "")))
+                AddDiagram(path, 1)
+            End Sub, Action(Of String))
+        Assert.True(Verify("3-4-1", "p3-4-2.pptx", deck(True), deck(True)))
+        Assert.False(Verify("3-4-1", "p3-4-2.pptx", deck(True), deck(False)))
     End Sub
 
     ' IsSuccess lets a verifier's exception through: real mode's marking counts such a task as failed,

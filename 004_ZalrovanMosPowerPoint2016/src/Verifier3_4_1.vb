@@ -94,6 +94,9 @@ Public Class Verifier3_4_1
         Dim tb7A = s7A.ShapeTree.GetShapeByName(Slide7ShapeName)
         If Not tb7W.Text.Equals(tb7A.Text) Then Return False
 
+        ' The text box is the target of an animation on its slide.
+        If s7W.Timing Is Nothing OrElse s7W.Timing.Source.Descendants(Of DocumentFormat.OpenXml.Presentation.ShapeTarget)().FirstOrDefault(Function(st) st.ShapeId.HasValue AndAlso st.ShapeId.Value.Equals(tb7W.AnimationId)) Is Nothing Then Return False
+
         Return True
     End Function
 End Class
