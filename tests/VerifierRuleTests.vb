@@ -233,6 +233,21 @@ Public Class VerifierRuleTests
         Assert.False(Verify("3-4-1", "p3-4-2.pptx", deck(True), deck(False)))
     End Sub
 
+    ' Verifier5_3_5: the circles of the SmartArt on the slide 色による分類 have the answer's shape, fill and outline (width,
+    ' colour, transparency).
+    <Fact>
+    Public Sub TheCirclesHaveTheAnswersFillAndOutline()
+        Dim deck = Function(fill As String, outline As String) CType(
+            Sub(path As String)
+                WriteSlides(path, Slide(Title("色による分類")))
+                AddDiagram(path, 1, "<dsp:sp modelId=""{7A3B1C2D-0000-4000-8000-000000000001}""><dsp:nvSpPr><dsp:cNvPr id=""0"" name=""""/><dsp:cNvSpPr/></dsp:nvSpPr><dsp:spPr><a:prstGeom prst=""ellipse""><a:avLst/></a:prstGeom>" &
+                    $"<a:solidFill><a:schemeClr val=""{fill}""/></a:solidFill><a:ln w=""19050""><a:solidFill><a:srgbClr val=""FF0000""><a:alpha val=""{outline}""/></a:srgbClr></a:solidFill></a:ln></dsp:spPr></dsp:sp>")
+            End Sub, Action(Of String))
+        Assert.True(Verify("5-3-5", "p5-3-f.pptx", deck("bg2", "70000"), deck("bg2", "70000")))
+        Assert.False(Verify("5-3-5", "p5-3-f.pptx", deck("bg2", "70000"), deck("lt1", "70000")))
+        Assert.False(Verify("5-3-5", "p5-3-f.pptx", deck("bg2", "70000"), deck("bg2", "100000")))
+    End Sub
+
     ' IsSuccess lets a verifier's exception through: real mode's marking counts such a task as failed,
     ' practice mode ends the practice (TestManager).
     <Fact>

@@ -40,6 +40,12 @@ Public Class Verifier5_3_5
                 Return False
             End If
 
+            '塗りつぶしの色、枠線の幅・色・透過性が同じ
+            If workShape.ShapeProperties.Source.GetFirstChild(Of DocumentFormat.OpenXml.Drawing.SolidFill)()?.OuterXml <> ansShape.ShapeProperties.Source.GetFirstChild(Of DocumentFormat.OpenXml.Drawing.SolidFill)()?.OuterXml _
+                OrElse workShape.ShapeProperties.OutLine?.Source.OuterXml <> ansShape.ShapeProperties.OutLine?.Source.OuterXml Then
+                Return False
+            End If
+
             'テキスト確認(もともとテキストがないからnull)
             If ansShape.TextBody IsNot Nothing Then
                 ' String.Equals treats two Nothing values as equal, so two shapes with no text
