@@ -598,6 +598,8 @@ Partial Public Class Excel16Manager
             End If
             workBook.Save()
         Catch ex As COMException
+            If ex.HResult = RPC_NOT_FOUND OrElse ex.HResult = RPC_E_CALL_REJECTED Then Return
+            Throw
         Catch ex As Exception
             If ex.HResult = RPC_NOT_FOUND Then
                 Return
