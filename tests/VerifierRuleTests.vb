@@ -133,8 +133,8 @@ Public Class VerifierRuleTests
     End Sub
 #End Region
 
-    ' Verifier1_5_1: the slide found by its title (its title placeholder's text, whatever shape comes first), its timing tree (a muted video node) and the picture the node
-    ' targets, found by id.
+    ' Verifier1_5_1: the slide found by its title (its title placeholder's text, whatever shape comes first), its
+    ' timing tree (a muted video node) and the picture the node targets, found by id.
     <Fact>
     Public Sub TheVideoTimingIsReadFromTheSlideFoundByTitle()
         Dim timing = Function(mute As String) $"<p:timing><p:tnLst><p:par><p:cTn id=""1"" dur=""indefinite"" restart=""never"" nodeType=""tmRoot""><p:childTnLst><p:video><p:cMediaNode mute=""{mute}""><p:cTn id=""2"" fill=""remove"" display=""0""><p:stCondLst><p:cond delay=""indefinite""/></p:stCondLst></p:cTn><p:tgtEl><p:spTgt spid=""4""/></p:tgtEl></p:cMediaNode></p:video></p:childTnLst></p:cTn></p:par></p:tnLst></p:timing>"
